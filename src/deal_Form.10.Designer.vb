@@ -1,0 +1,62 @@
+Option Strict Off
+Option Explicit On
+Partial Class deal_Form
+	Inherits System.Windows.Forms.Form
+	Friend WithEvents OpenFileDialog1 As System.Windows.Forms.OpenFileDialog
+	Public WithEvents _Company_Option_3 As System.Windows.Forms.RadioButton
+	Public WithEvents _DealPassWord_Text_3 As System.Windows.Forms.TextBox
+	Public WithEvents _LoginPassWord_Text_3 As System.Windows.Forms.TextBox
+	Public WithEvents _LoginId_Text_3 As System.Windows.Forms.TextBox
+	Public WithEvents Deal34_Combo As System.Windows.Forms.ComboBox
+	Public WithEvents Sort34_Combo As System.Windows.Forms.ComboBox
+	Friend WithEvents AutoVerbMenu As System.Windows.Forms.ContextMenuStrip
+	Friend WithEvents Undo As System.Windows.Forms.ToolStripMenuItem
+	Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+	Friend WithEvents Cut As System.Windows.Forms.ToolStripMenuItem
+	Friend WithEvents Copy As System.Windows.Forms.ToolStripMenuItem
+	Friend WithEvents Paste As System.Windows.Forms.ToolStripMenuItem
+	Friend WithEvents Delete As System.Windows.Forms.ToolStripMenuItem
+	Friend WithEvents SelectAll As System.Windows.Forms.ToolStripMenuItem
+	Friend WithEvents OrderMarket_Combo As System.Windows.Forms.ComboBox
+	Public WithEvents _SSTab1_TabPage4 As System.Windows.Forms.TabPage
+	Public WithEvents _oHttpResponse_RichTextBox_0 As System.Windows.Forms.RichTextBox
+	Public WithEvents evaluation_Command As System.Windows.Forms.Button
+	Public WithEvents InputAnalysis_Command As System.Windows.Forms.Button
+	Public WithEvents testfile_Text As System.Windows.Forms.TextBox
+	Public WithEvents oHttpResponseFrame As System.Windows.Forms.GroupBox
+	Public WithEvents _oHttpResponse_Option_2 As System.Windows.Forms.RadioButton
+	Public WithEvents oHttpResponse_Command As System.Windows.Forms.Button
+	Public WithEvents _oHttpResponse_Option_1 As System.Windows.Forms.RadioButton
+	Public WithEvents _oHttpResponse_Option_0 As System.Windows.Forms.RadioButton
+	Public WithEvents _oHttpResponse_RichTextBox_1 As System.Windows.Forms.RichTextBox
+	Public WithEvents _oHttpResponse_RichTextBox_2 As System.Windows.Forms.RichTextBox
+	Friend WithEvents Mail_Frame As System.Windows.Forms.GroupBox
+	Friend WithEvents Mail_Send_Label As System.Windows.Forms.Label
+	Friend WithEvents Mail_Server_Label As System.Windows.Forms.Label
+	Friend WithEvents Mail_Receive_Label As System.Windows.Forms.Label
+	Friend WithEvents Mail_Port_Label As System.Windows.Forms.Label
+	Friend WithEvents Mail_Send_TextBox As System.Windows.Forms.TextBox
+	Friend WithEvents Mail_Server_TextBox As System.Windows.Forms.TextBox
+	Friend WithEvents Mail_Port_TextBox As System.Windows.Forms.TextBox
+	Friend WithEvents Mail_Receive_TextBox As System.Windows.Forms.TextBox
+	Friend WithEvents Mail_Login_Label As System.Windows.Forms.Label
+	Friend WithEvents Mail_Pass_Label As System.Windows.Forms.Label
+	Friend WithEvents Mail_Pass_TextBox As System.Windows.Forms.TextBox
+	Friend WithEvents Mail_Login_TextBox As System.Windows.Forms.TextBox
+	Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
+	Friend WithEvents hostBox As System.Windows.Forms.ComboBox
+	Public WithEvents Label2 As System.Windows.Forms.Label
+	Friend WithEvents getButton As System.Windows.Forms.Button
+	Friend WithEvents CorporateReport_Button As System.Windows.Forms.Button
+	Public WithEvents dde_Command As System.Windows.Forms.Button
+	Public WithEvents refresh_Command As System.Windows.Forms.Button
+	Public WithEvents _uri_Text_10 As System.Windows.Forms.TextBox
+	Public WithEvents _uri_Text_12 As System.Windows.Forms.TextBox
+	Public WithEvents _uri_Text_11 As System.Windows.Forms.TextBox
+	Public WithEvents _uri_Text_14 As System.Windows.Forms.TextBox
+	Public WithEvents _uri_Text_13 As System.Windows.Forms.TextBox
+	Public WithEvents _uri_Text_15 As System.Windows.Forms.TextBox
+	Public WithEvents _kehaine_Text_11 As System.Windows.Forms.TextBox
+	Public WithEvents _kehaine_Text_10 As System.Windows.Forms.TextBox
+	Public WithEvents _kehaine_Text_15 As System.Windows.Forms.TextBox
+End Class

@@ -1,0 +1,79 @@
+Partial Class deal_Form
+    Inherits System.Windows.Forms.Form
+#Region "Windows フォーム デザイナは、以下のプロシージャを必要とします。"
+    'メモ: 以下のプロシージャは Windows フォーム デザイナで必要です。
+    'Windows フォーム デザイナを使用して変更できます。  
+    'コード エディタを使って変更しないでください。
+    Public WithEvents _kakaku_Text_3 As System.Windows.Forms.TextBox
+    Public WithEvents _kakaku_Text_2 As System.Windows.Forms.TextBox
+    Public WithEvents _kakaku_Text_1 As System.Windows.Forms.TextBox
+    Public WithEvents _kakaku_Text_0 As System.Windows.Forms.TextBox
+    Public WithEvents _accountCd_Option_1 As System.Windows.Forms.RadioButton
+    Public WithEvents _accountCd_Option_0 As System.Windows.Forms.RadioButton
+    Public WithEvents Frame10 As System.Windows.Forms.GroupBox
+    Public WithEvents execCondCd_Combo As System.Windows.Forms.ComboBox
+    Public WithEvents Frame9 As System.Windows.Forms.GroupBox
+    Public WithEvents _mgnMaturityCd_Option_1 As System.Windows.Forms.RadioButton
+    Public WithEvents _mgnMaturityCd_Option_0 As System.Windows.Forms.RadioButton
+    Public WithEvents Frame8 As System.Windows.Forms.GroupBox
+    Public WithEvents _tradeType_Option_1 As System.Windows.Forms.RadioButton
+    Public WithEvents _tradeType_Option_0 As System.Windows.Forms.RadioButton
+    Public WithEvents Frame7 As System.Windows.Forms.GroupBox
+    Public WithEvents marketOrderPrice_Text As System.Windows.Forms.TextBox
+    Public WithEvents _marketOrderKbn_Option_1 As System.Windows.Forms.RadioButton
+    Public WithEvents _marketOrderKbn_Option_0 As System.Windows.Forms.RadioButton
+    Public WithEvents yoryoku_Label As System.Windows.Forms.Label
+    Public WithEvents yoryoku_LabelLabel As System.Windows.Forms.Label
+    Public WithEvents _Label1_10 As System.Windows.Forms.Label
+    Public WithEvents nehaba_Label As System.Windows.Forms.Label
+    Public WithEvents _Label1_3 As System.Windows.Forms.Label
+    Public WithEvents Frame5 As System.Windows.Forms.GroupBox
+    Public WithEvents orderValue_Text As System.Windows.Forms.TextBox
+    Public WithEvents tangen_Label As System.Windows.Forms.Label
+    Public WithEvents _Label1_2 As System.Windows.Forms.Label
+    Public WithEvents _Label1_1 As System.Windows.Forms.Label
+    Public WithEvents Frame4 As System.Windows.Forms.GroupBox
+    Public WithEvents _Label1_9 As System.Windows.Forms.Label
+    Public WithEvents _Label1_8 As System.Windows.Forms.Label
+    Public WithEvents _Label1_7 As System.Windows.Forms.Label
+    Public WithEvents _Label1_6 As System.Windows.Forms.Label
+    Public WithEvents _Label1_5 As System.Windows.Forms.Label
+    Public WithEvents _Label1_4 As System.Windows.Forms.Label
+    Public WithEvents meigaramei As System.Windows.Forms.Label
+    Public WithEvents meigara_code As System.Windows.Forms.Label
+    Public WithEvents deal_Frame As System.Windows.Forms.GroupBox
+    Public WithEvents oder_Command As System.Windows.Forms.Button
+    Public WithEvents _SSTab1_TabPage0 As System.Windows.Forms.TabPage
+    Public WithEvents search2_Command As System.Windows.Forms.Button
+    Public WithEvents _Deal2_Option_3 As System.Windows.Forms.RadioButton
+    Public WithEvents _Deal2_Option_2 As System.Windows.Forms.RadioButton
+    Public WithEvents _Deal2_Option_0 As System.Windows.Forms.RadioButton
+    Public WithEvents _Deal2_Option_1 As System.Windows.Forms.RadioButton
+    Public WithEvents Frame12 As System.Windows.Forms.GroupBox
+    Public WithEvents accountCd2_Combo As System.Windows.Forms.ComboBox
+    Public WithEvents _Label1_14 As System.Windows.Forms.Label
+    Public WithEvents Frame11 As System.Windows.Forms.GroupBox
+    Public WithEvents VScroll2 As System.Windows.Forms.VScrollBar
+    Public WithEvents MSFlexGrid2 As AxMSFlexGridLib.AxMSFlexGrid
+    Public WithEvents positionlist_Frame As System.Windows.Forms.GroupBox
+    Public WithEvents oder2_Command As System.Windows.Forms.Button
+    Public WithEvents _marketCd2_Option_3 As System.Windows.Forms.RadioButton
+    Public WithEvents _marketCd2_Option_2 As System.Windows.Forms.RadioButton
+    Public WithEvents _marketCd2_Option_1 As System.Windows.Forms.RadioButton
+    Public WithEvents _marketCd2_Option_0 As System.Windows.Forms.RadioButton
+    Public WithEvents Frame25 As System.Windows.Forms.GroupBox
+    Public WithEvents _Futures2_Option_0 As System.Windows.Forms.RadioButton
+    Public WithEvents _Futures2_Option_1 As System.Windows.Forms.RadioButton
+    Public WithEvents Futures2_Frame As System.Windows.Forms.GroupBox
+    Public WithEvents _uri2_Text_9 As System.Windows.Forms.TextBox
+    Public WithEvents _uri2_Text_8 As System.Windows.Forms.TextBox
+    Public WithEvents _uri2_Text_7 As System.Windows.Forms.TextBox
+    Public WithEvents _uri2_Text_6 As System.Windows.Forms.TextBox
+    Public WithEvents _uri2_Text_5 As System.Windows.Forms.TextBox
+    Public WithEvents _kai2_Text_9 As System.Windows.Forms.TextBox
+    Public WithEvents _kai2_Text_8 As System.Windows.Forms.TextBox
+    Public WithEvents _kai2_Text_7 As System.Windows.Forms.TextBox
+    Public WithEvents _kai2_Text_6 As System.Windows.Forms.TextBox
+    Public WithEvents _kai2_Text_5 As System.Windows.Forms.TextBox
+#End Region
+End Class
