@@ -2,9 +2,7 @@ Option Strict Off
 Option Explicit On
 Module Module1
     '＜　自動売買ログ　＞
-    Private Declare Function CreateMailslot Lib "kernel32" Alias "CreateMailslotA" (ByVal lpName As String, ByVal nMaxMessageSize As Integer, ByVal lReadTimeout As Integer, ByVal lpSecurityAttributes As Integer) As Integer
 
-    Private Declare Function GetMailslotInfo Lib "kernel32" (ByVal hMailslot As Integer, ByRef lpMaxMessageSize As Integer, ByRef lpNextSize As Integer, ByRef lpMessageCount As Integer, ByRef lpReadTimeout As Integer) As Integer
 
     ''' <summary>
     ''' The field order and types form the message layout, and the other program reads the same
@@ -31,11 +29,8 @@ Module Module1
         Dim EndId As Integer '終端識別子　最終データの終わりにエンド子を入れ使うiTesでは「EndID」ここでは固定で使う　全てＴｈｅ　Ｅｎｄは終端子である事を示す。　４
     End Structure
 
-    Private Declare Function CreateFile Lib "kernel32" Alias "CreateFileA" (ByVal lpFileName As String, ByVal dwDesiredAccess As Integer, ByVal dwShareMode As Integer, ByRef lpSecurityAttributes As Integer, ByVal dwCreationDisposition As Integer, ByVal dwFlagsAndAttributes As Integer, ByVal hTemplateFile As Integer) As Integer
 
-    Private Declare Function WriteFile Lib "kernel32" (ByVal hFile As Integer, ByRef lpBuffer As mailslotautodealdata, ByVal nNumberOfBytesToWrite As Integer, ByRef lpNumberOfBytesWritten As Integer, ByVal lpOverlapped As Integer) As Integer
 
-    Private Declare Function CloseHandle Lib "kernel32" (ByVal hObject As Integer) As Integer
 
     Private Const GENERIC_WRITE As Integer = &H40000000
 
@@ -47,9 +42,7 @@ Module Module1
 
     Private Const INVALID_HANDLE_VALUE As Short = -1
 
-    Private Declare Function ReadFile Lib "kernel32" (ByVal hFile As Integer, ByRef lpBuffer As mailslotautodealdata, ByVal nNumberOfBytesToRead As Integer, ByRef lpNumberOfBytesRead As Integer, ByVal lpOverlapped As Integer) As Integer
 
-    Private Declare Function ReadFileBytes Lib "kernel32" Alias "ReadFile" (ByVal hFile As Integer, ByVal lpBuffer() As Byte, ByVal nNumberOfBytesToRead As Integer, ByRef lpNumberOfBytesRead As Integer, ByVal lpOverlapped As Integer) As Integer
 
     Public MailslotNotOpen As Boolean 'スロットのオープンを禁止する
 
@@ -119,7 +112,6 @@ Module Module1
     Public EvaluationEnddate As Date
 
     'デバック用関数
-    Declare Function timeGetTime Lib "WINMM" () As Integer
     Public StartTimeGetTime(100) As Integer
 
 
@@ -270,18 +262,13 @@ Module Module1
     End Sub
 
 #Region "Win32宣言"
-    Declare Function SetWindowPos Lib "USER32" (ByVal hWnd As Integer, ByVal hWndInsertAfter As Integer, ByVal X As Integer, ByVal Y As Integer, ByVal cx As Integer, ByVal cy As Integer, ByVal uFlags As Integer) As Integer
     Public Const HWND_TOPMOST As Short = -1
     Public Const HWND_NOTOPMOST As Short = -2
     Public Const SWP_NOMOVE As Short = &H2S
     Public Const SWP_NOSIZE As Short = &H1S
 
-    Declare Function GetActiveWindow Lib "user32.dll" () As Integer
 
-    Public Declare Function LockWindowUpdate Lib "user32.dll" (ByVal hWndLock As Integer) As Integer
 
-    Public Declare Function WinHelp Lib "USER32" Alias "WinHelpA" (ByVal hWndMain As Integer, ByVal lpszHelp As String _
-    , ByVal uCommand As Integer, ByVal dwData As Integer) As Integer
 #End Region
 
     Public Function JudgeCode(ByRef bytCode() As Byte) As String

@@ -31,7 +31,8 @@ Partial Friend Class deal_Form
         string3 = string2t
         If TrialCompileMode = True Then
             trialpassdate = CDate(string3)
-        Else
+        ElseIf IsDate(string2) Then
+            ' A literal that doesn't decode to a date leaves no trial date, so the trial fails.
             trialpassdate = CDate(string2)
         End If
 
@@ -82,7 +83,7 @@ Partial Friend Class deal_Form
             ' calvafencontinue and calvafenpasscheck, which the label block below reads.
             calvafencontinuecheck()
 
-            calvafendaycheck(VB.Today)
+            calvafendaycheck((VB.Today))
         Else
             ' The trial passes only if its end date is not before nowdate and not before today,
             ' and nowdate is not exactly the date literal here. If nowdate was never assigned it

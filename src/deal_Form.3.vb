@@ -128,7 +128,7 @@ Partial Friend Class deal_Form
                     Kteguard_Anser_Cipher = calvafenstartversion
                     Encipher(Kteguard_Anser_Cipher, "calvafencipher")
                     eccipherautoversion = Kteguard_Anser_Cipher
-                    subPutKtecRege(0)
+                    subPutDravatixRege(0)
                     '20101104 追加
                     MsgBox("「株てくおーと」の利用可能期間が経過しました。", vbExclamation, "株てくおーと")
                 Else
@@ -137,7 +137,7 @@ Partial Friend Class deal_Form
                         Kteguard_Anser_Cipher = "2000/01/01" '機能使用不可日
                         Encipher(Kteguard_Anser_Cipher, calvafenstartdate & calvafenstartversion)
                         calvafenday = Kteguard_Anser_Cipher
-                        subPutKtecRege(0)
+                        subPutDravatixRege(0)
                     Else
 
                     End If

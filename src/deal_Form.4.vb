@@ -51,11 +51,11 @@ Partial Friend Class deal_Form
 
     Private Function PrevInstance() As Boolean
         Dim procName As String
-        procName = Process.GetCurrentProcess.ProcessName
+        procName = System.Diagnostics.Process.GetCurrentProcess.ProcessName
 
         ' The count includes this process, so more than one means another copy with the same name
         ' is running.
-        If Process.GetProcessesByName(procName).Length > 1 Then
+        If System.Diagnostics.Process.GetProcessesByName(procName).Length > 1 Then
             Return True
         Else
             Return False

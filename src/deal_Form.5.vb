@@ -29,7 +29,7 @@ Partial Friend Class deal_Form
 		
 		Dim ret As Short
 		
-		subGetKtecRege(6)
+		subGetDravatixRege(6)
 		
 		'ホスト名
 		Me.hostBox.Items.Clear()
@@ -88,9 +88,9 @@ Partial Friend Class deal_Form
 		Dim ptr As String
 		Dim key As String
 		
-		subGetKtecRege(1)
+		subGetDravatixRege(1)
 		
-		' calvafencompanyid counts from 1 while the option array counts from 0. subGetKtecRege(1)
+		' calvafencompanyid counts from 1 while the option array counts from 0. subGetDravatixRege(1)
 		' must run first so the id and the stored text fields are loaded.
 		Company_Option(calvafencompanyid - 1).Checked = True
 		
@@ -168,7 +168,7 @@ Partial Friend Class deal_Form
 		Dim versionstr As String
 		
 		pos = 0
-		subGetKtecRege(pos)
+		subGetDravatixRege(pos)
 		
 		' Date and version parts are read from index 1 and joined without separators before being
 		' enciphered for display.
@@ -196,7 +196,7 @@ Partial Friend Class deal_Form
 			Encipher(ptr, key)
 			eccipherautoversion = ptr
 			pos = 0
-			subPutKtecRege(pos)
+			subPutDravatixRege(pos)
 			
 			If calvafenday = "" Then
 				
@@ -207,7 +207,7 @@ Partial Friend Class deal_Form
 				Encipher(ptr, key)
 				calvafenday = ptr
 				pos = 0
-				subPutKtecRege(pos)
+				subPutDravatixRege(pos)
 				
 				
 			Else

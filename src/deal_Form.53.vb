@@ -218,7 +218,7 @@ Partial Friend Class deal_Form
                             ' this fixed key, equals that joined string.
                             If calvafencontinuationpasscheckdate = calvafencontinuationpasswordstr Then
                                 calvafencontinuationpassword = inputpassword
-                                subPutKtecRege(0)
+                                subPutDravatixRege(0)
                                 License_Frame.Text = "ライセンス情報 (自動売買不可ユーザ)"
                                 Limit_Label.Text = "利用期限：　期限はありません。"
                                 calvafencontinue = True
@@ -256,7 +256,7 @@ Partial Friend Class deal_Form
                                     calvafencontinuationpasscheckdate = calvafenstartdate & calvafenstartversion
                                     Encipher(calvafencontinuationpasswordstr, calvafencontinuationpasscheckdate)
                                     calvafenday = calvafencontinuationpasswordstr
-                                    subPutKtecRege(0)
+                                    subPutDravatixRege(0)
                                     License_Frame.Text = "ライセンス情報 (自動売買可能ユーザ)"
                                     Limit_Label.Text = "利用期限：　" & Format(System.DateTime.FromOADate(Today.ToOADate + 90), "yyyy/MM/dd") & "　までです。"
                                     calvafenpasscheck = True

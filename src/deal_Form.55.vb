@@ -6,14 +6,6 @@ Partial Friend Class deal_Form
 
 #Region "NTP SERVER付随情報"
 
-    ''' <summary>
-    ''' These are byte offsets inside the 48-byte NTP header. The reference timestamp (16), root
-    ''' delay (4), root dispersion (8) and precision (3) are read further down with literal offsets.
-    ''' </summary>
-    Private Const NTP_REF_ID As Integer = &HC&              ' REF_ID
-    Private Const NTP_ORG_TIMESTAMP As Integer = &H18&      ' ORG.timestamp
-    Private Const NTP_RECV_TIMESTAMP As Integer = &H20&     ' RECV.timestamp
-    Private Const NTP_TRANS_TIMESTAMP As Integer = &H28&    ' Transmit Timestamp
 #End Region
 
 

@@ -261,7 +261,7 @@ Partial Friend Class deal_Form
                 End If
 
                 'SetDefcodeの再設定判断
-                subPutKtecRege(50)
+                subPutDravatixRege(50)
             End If
         End If
     End Sub
