@@ -798,7 +798,7 @@ Partial Friend Class deal_Form
         ' The product code decides which contract's market data is requested. Its characters 4 and
         ' 5 are also used as the month below.
         Dim productCode As String = fncGetFtProductCode3(inputdata, meigaracode)
-        strURI = "https://nomura.sprint.simplex-tech.co.jp/fopwebpresen/json/MarketData.do?productCode=" & productCode
+        strURI = BrokerUrl(3) & "/fopwebpresen/json/MarketData.do?productCode=" & productCode
         GetoHttp(strURI, "Get_先物株価表示")
         ' The quote is parsed from Module1.ObjWebResponse, which GetoHttp is expected to have
         ' filled. A failed fetch shows up as whatever that response then holds.

@@ -79,7 +79,7 @@ Partial Friend Class deal_Form
         ' The product code is taken from outvalue(1), where fncGetSendParm leaves the value of the
         ' field named in parm(1). The function's return value is not used.
         productCode = outvalue(1)
-        strURI = "https://nomura.sprint.simplex-tech.co.jp/fopwebpresen/json/MarketData.do?productCode=" & productCode
+        strURI = BrokerUrl(3) & "/fopwebpresen/json/MarketData.do?productCode=" & productCode
         GetoHttp(strURI, "Get_先物株価表示")
         subGetKabuka3f(ObjWebResponse, sell, buy, Upper, last, meigaraname, baseprice, lowerlimit, upperlimit)
         ' The saved form text is put back into the ByRef inputdata. The caller thus gets the form

@@ -305,16 +305,16 @@ Partial Friend Class deal_Form
 				If Mid(Url, 1, 2) = ".." Then
 					' A leading ".." is dropped and the rest is appended to the mobile trade path.
 					' Other relative links only get the host prepended.
-					urlBn = "https://s20.si1.kabu.co.jp/Light/Trade" & Mid(Url, 3, Len(Url) - 2)
+					urlBn = BrokerUrl(4) & "/Light/Trade" & Mid(Url, 3, Len(Url) - 2)
 				Else
-					urlBn = "https://s20.si1.kabu.co.jp" & Url
+					urlBn = BrokerUrl(4) & Url
 				End If
 			Else
 				Url = fncchardel(fncchardel(fncchardel(aMatch.Groups("url").Value, vbCr), vbLf), vbTab)
 				If Mid(Url, 1, 5) = "https" Then
 					urlBn = Url
 				Else
-					urlBn = "https://s20.si1.kabu.co.jp/ap/PC/Trade/OrderDeriv/" & Url
+					urlBn = BrokerUrl(4) & "/ap/PC/Trade/OrderDeriv/" & Url
 				End If
 			End If
 			

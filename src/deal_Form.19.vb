@@ -392,7 +392,7 @@ Partial Friend Class deal_Form
                     ' A link exists only when the quoted value is longer than 3 characters. Its
                     ' first 3 characters are dropped.
                     If Len(Trade3(2)) - 3 >= 1 Then
-                        Requestlist(x).https = "https://s20.si1.kabu.co.jp/Members/Trade/" & Mid(Trade3(2), 4, Len(Trade3(2)) - 3)
+                        Requestlist(x).https = BrokerUrl(4) & "/Members/Trade/" & Mid(Trade3(2), 4, Len(Trade3(2)) - 3)
 
                         ' 取消詳細を取得してアカウント情報を得る
                         strURI = Requestlist(x).https

@@ -116,7 +116,7 @@ Partial Friend Class deal_Form
 						' characters dropped. It must be at least 4 characters long to yield
 						' anything.
 						If Len(spData1(2)) - 3 >= 1 Then
-							Requestlist(m).https = "https://s20.si1.kabu.co.jp/Members/Trade/" & Mid(spData1(2), 4, Len(spData1(2)) - 3)
+							Requestlist(m).https = BrokerUrl(4) & "/Members/Trade/" & Mid(spData1(2), 4, Len(spData1(2)) - 3)
 							strURI = Requestlist(m).https
 							If strURI <> "" Then
 								' This makes one extra request per order to read its account kind.

@@ -326,7 +326,7 @@ Partial Friend Class deal_Form
                     Call token(bSource(j + 29 + n), "?", xSource, t3)
 
                     ' The query part is the piece after "?" with its quotes removed.
-                    Positionlist(buf).https = "https://s20.si1.kabu.co.jp/Members/Trade/KabuSell/SK01101.asp?" & fncchardel(xSource(2), Chr(34))
+                    Positionlist(buf).https = BrokerUrl(4) & "/Members/Trade/KabuSell/SK01101.asp?" & fncchardel(xSource(2), Chr(34))
                     Positionlist(buf).tradeType = "現物売り"
 
                     buf = CShort(buf + 1)

@@ -65,7 +65,7 @@ Partial Friend Class deal_Form
             Else
                 ' The captured link is relative, so the host is prefixed. The mobile layout stores
                 ' only the placeholder "https".
-                http = "https://s20.si1.kabu.co.jp" & fncchardel(fncchardel(fncchardel(m.Groups.Item("url").Value, Chr(13)), Chr(10)), Chr(9))
+                http = BrokerUrl(4) & fncchardel(fncchardel(fncchardel(m.Groups.Item("url").Value, Chr(13)), Chr(10)), Chr(9))
             End If
 
             ' Splitting on "&" and dropping a leading "amp;" turns HTML "&amp;" back into "&". For

@@ -488,28 +488,28 @@ Partial Friend Class deal_Form
                             token(recvData2(cnt4 + 35 + hasadd), sep, recvData3, cnt5)
                             ' Drops the first six characters of the quoted link before adding the
                             ' fixed prefix.
-                            Positionlist(cnt).https = "https://s20.si1.kabu.co.jp/Members/" & Mid(recvData3(2), 7,
+                            Positionlist(cnt).https = BrokerUrl(4) & "/Members/" & Mid(recvData3(2), 7,
       Len(recvData3(2)) - 6)
                             Positionlist(cnt).tradeType = "返済（売埋）"
 
                         ElseIf Deal2_Option(1).Checked = True And has2 = "売" Then
                             sep = """"
                             token(recvData2(cnt4 + 35 + hasadd), sep, recvData3, cnt5)
-                            Positionlist(cnt).https = "https://s20.si1.kabu.co.jp/Members/" & Mid(recvData3(2), 7,
+                            Positionlist(cnt).https = BrokerUrl(4) & "/Members/" & Mid(recvData3(2), 7,
       Len(recvData3(2)) - 6)
                             Positionlist(cnt).tradeType = "返済（買埋）"
 
                         ElseIf Deal2_Option(2).Checked = True And has2 = "買" Then
                             sep = """"
                             token(recvData2(cnt4 + 38 + hasadd), sep, recvData3, cnt5)
-                            Positionlist(cnt).https = "https://s20.si1.kabu.co.jp/Members/" & Mid(recvData3(2), 7,
+                            Positionlist(cnt).https = BrokerUrl(4) & "/Members/" & Mid(recvData3(2), 7,
       Len(recvData3(2)) - 6)
                             Positionlist(cnt).tradeType = "返済（現引）"
 
                         ElseIf Deal2_Option(2).Checked = True And has2 = "売" Then
                             sep = """"
                             token(recvData2(cnt4 + 38 + hasadd), sep, recvData3, cnt5)
-                            Positionlist(cnt).https = "https://s20.si1.kabu.co.jp/Members/" & Mid(recvData3(2), 7,
+                            Positionlist(cnt).https = BrokerUrl(4) & "/Members/" & Mid(recvData3(2), 7,
       Len(recvData3(2)) - 6)
                             Positionlist(cnt).tradeType = "返済（現渡）"
 

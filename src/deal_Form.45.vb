@@ -419,11 +419,11 @@ Partial Friend Class deal_Form
         Intargetpath = False
         ' Next(60) returns 0 to 59; 60 is excluded.
         randomtime = cRadom.Next(60)
-        ' firstcalvafen is False when another instance is already running.
+        ' A second instance doesn't open the auto-trade mailslot.
         If PrevInstance() Then
-            firstcalvafen = False
+            MailslotNotOpen = True
         Else
-            firstcalvafen = True
+            MailslotNotOpen = False
         End If
         TrialCompileMode = False
         search2_Command_Simulation = False
@@ -562,6 +562,12 @@ Partial Friend Class deal_Form
                 LoginId_Text.Item(3).Text = GetSetting("DRAVATIX", "Addin", "KabudotcomLoginId", "")
                 LoginPassWord_Text.Item(3).Text = GetSetting("DRAVATIX", "Addin", "KabudotcomLoginPassWord", "")
                 DealPassWord_Text.Item(3).Text = GetSetting("DRAVATIX", "Addin", "KabudotcomDealPassWord", "")
+
+                ' Each broker's site, by company id; the default is the broker's own host.
+                BrokerUrl(1) = GetSetting("DRAVATIX", "Addin", "CalvaFenBrokerUrl1", "https://member.rakuten-sec.co.jp")
+                BrokerUrl(2) = GetSetting("DRAVATIX", "Addin", "CalvaFenBrokerUrl2", "https://www.deal.matsui.co.jp")
+                BrokerUrl(3) = GetSetting("DRAVATIX", "Addin", "CalvaFenBrokerUrl3", "https://nomura.sprint.simplex-tech.co.jp")
+                BrokerUrl(4) = GetSetting("DRAVATIX", "Addin", "CalvaFenBrokerUrl4", "https://s20.si1.kabu.co.jp")
 
 
             Case 3

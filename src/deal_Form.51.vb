@@ -319,6 +319,9 @@ Partial Friend Class deal_Form
                 SaveSetting("DRAVATIX", "Addin", "KabudotcomLoginId", CStr(LoginId_Text(3).Text))
                 SaveSetting("DRAVATIX", "Addin", "KabudotcomLoginPassWord", CStr(LoginPassWord_Text(3).Text))
                 SaveSetting("DRAVATIX", "Addin", "KabudotcomDealPassWord", CStr(DealPassWord_Text(3).Text))
+                For i As Integer = 1 To 4
+                    SaveSetting("DRAVATIX", "Addin", "CalvaFenBrokerUrl" & i, BrokerUrl(i))
+                Next
 
             Case 2
                 SaveSetting("DRAVATIX", "Addin", "CalvaFenAppPath", apppath)

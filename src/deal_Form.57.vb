@@ -500,7 +500,7 @@ Partial Friend Class deal_Form
 
         ' The login page is loaded and given its full wait before the form fields are looked up by
         ' id.
-        strURI = "https://www.rakuten-sec.co.jp/ITS/V_ACT_Login.html"
+        strURI = BrokerUrl(1) & "/ITS/V_ACT_Login.html"
         WaitCount = 100
         Call SubNavigate(strURI, WaitCount)
 
@@ -521,7 +521,7 @@ Partial Friend Class deal_Form
         ' the member site.
         subGetSessionID(ObjWebResponse)
         SessionID = SessionID
-        basedir = "https://member.rakuten-sec.co.jp"
+        basedir = BrokerUrl(1)
 
         CorporateReport_Button.Enabled = True
         login_Command.Enabled = False

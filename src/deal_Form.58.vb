@@ -3,16 +3,89 @@ Option Explicit On
 Partial Friend Class deal_Form
     Inherits System.Windows.Forms.Form
 
-    Private Sub statusbar_init()
-    End Sub
+    ''' <summary>Each broker's site by company id (1-4), from the CalvaFenBrokerUrl settings.</summary>
+    Private BrokerUrl(4) As String
 
-    Private Function AnalysisPasswordGet(ByRef id As String) As String
-        Return ""
-    End Function
+    ''' <summary>The mailslot that the analysis program sends its auto-trade signals to.</summary>
+    Private Const AutoDealMailslotName As String = "\\.\mailslot\calvafen\autodeal"
 
+    ''' <summary>
+    ''' Logs in to the chosen broker (subLogin1-4 do its pages and set LoginSuccess, the session
+    ''' tokens, basedir and the date), then checks the licence against the broker's date, opens the
+    ''' auto-trade mailslot and starts Timer1.
+    ''' </summary>
     Private Sub login_Command_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles login_Command.Click
+        LoginSuccess = False
+        Module1.Cookie = New System.Net.CookieContainer
+        Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
+        Select Case calvafencompanyid
+            Case 1
+                subLogin1()
+            Case 2
+                subLogin2()
+            Case 3
+                subLogin3()
+            Case 4
+                subLogin4()
+        End Select
+        Me.Cursor = System.Windows.Forms.Cursors.Default
+        If LoginSuccess = False Then
+            Exit Sub
+        End If
+
+        ' With a non-zero id the licence is checked against the broker's date (nowdate).
+        Call subPassCheck(calvafencompanyid)
+
+        MailslotAutoDealSlotOpen(AutoDealMailslotName)
+
+        autologoutcntrollasttime = Now()
+        Timer1.Enabled = True
+        login_Command.Enabled = False
+        Login_Button2.Enabled = False
+        logout_Command.Enabled = True
+        search_Command.Enabled = True
+        search2_Command.Enabled = True
+        search3_Command.Enabled = True
+        Ft_Check.Enabled = True
     End Sub
 
+    ''' <summary>
+    ''' Logs out of the broker (subLogout1-4 mail the buying-power report when YoryokuMailSend is
+    ''' set and request the logout page, not failing on a session that is already gone), then
+    ''' resets the session and the buttons.
+    ''' </summary>
     Private Sub logout_Command_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles logout_Command.Click
+        Timer1.Enabled = False
+        Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
+        Select Case calvafencompanyid
+            Case 1
+                subLogout1()
+            Case 2
+                subLogout2()
+            Case 3
+                subLogout3()
+            Case 4
+                subLogout4()
+        End Select
+        Me.Cursor = System.Windows.Forms.Cursors.Default
+        YoryokuMailSend = False
+        LoginSuccess = False
+        TickDataSimulationLogin = False
+        JoinvestFtLogin = False
+        Login1mobile = False
+        Login4mobile = False
+        SessionID = ""
+        basedir = ""
+        Module1.Cookie = New System.Net.CookieContainer
+        SubPositionFileDelete()
+
+        login_Command.Enabled = True
+        Login_Button2.Enabled = True
+        logout_Command.Enabled = False
+        search_Command.Enabled = False
+        search2_Command.Enabled = False
+        search3_Command.Enabled = False
+        Ft_Check.Enabled = False
+        CorporateReport_Button.Enabled = False
     End Sub
 End Class

@@ -3,6 +3,12 @@ Option Explicit On
 Partial Friend Class deal_Form
     Inherits System.Windows.Forms.Form
 
+    Private Sub subLogin1()
+    End Sub
+
+    Private Sub subLogout1()
+    End Sub
+
     Private Sub subSearch11(ByRef meigaracode As String)
     End Sub
 

@@ -3,6 +3,12 @@ Option Explicit On
 Partial Friend Class deal_Form
     Inherits System.Windows.Forms.Form
 
+    Private Sub subLogin2()
+    End Sub
+
+    Private Sub subLogout2()
+    End Sub
+
     Private Sub subSearch12(ByRef meigaracode As String)
     End Sub
 

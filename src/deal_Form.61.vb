@@ -3,6 +3,12 @@ Option Explicit On
 Partial Friend Class deal_Form
     Inherits System.Windows.Forms.Form
 
+    Private Sub subLogin3()
+    End Sub
+
+    Private Sub subLogout3()
+    End Sub
+
     Private Sub subSearch13(ByRef meigaracode As String)
     End Sub
 

@@ -3,6 +3,12 @@ Option Explicit On
 Partial Friend Class deal_Form
     Inherits System.Windows.Forms.Form
 
+    Private Sub subLogin4()
+    End Sub
+
+    Private Sub subLogout4()
+    End Sub
+
     Private Sub subSearch14(ByRef meigaracode As String)
     End Sub
 
