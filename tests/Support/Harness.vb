@@ -81,7 +81,25 @@ Module Harness
         Ui.Run(Sub() GetType(Control).GetMethod("OnMouseDown", Flags).Invoke(control, New Object() {New MouseEventArgs(button, 1, x, y, 0)}))
     End Sub
 
+    ''' <summary>
+    ''' Holds modifier keys down (or releases them with Keys.None) as the program reads them through
+    ''' Control.ModifierKeys: Mono's X11 driver keeps the key state in a table.
+    ''' </summary>
+    Public Sub HoldKeys(ByVal keys As Keys)
+        Ui.Run(Sub()
+                   Dim xplat = GetType(Form).Assembly.GetType("System.Windows.Forms.XplatUI")
+                   Dim driver = xplat.GetField("driver", BindingFlags.Static Or BindingFlags.NonPublic).GetValue(Nothing)
+                   Dim keyboardField = driver.GetType().GetField("Keyboard", BindingFlags.Static Or Flags)
+                   Dim keyboard = keyboardField.GetValue(If(keyboardField.IsStatic, Nothing, driver))
+                   Dim table = DirectCast(keyboard.GetType().GetField("key_state_table", Flags).GetValue(keyboard), Byte())
+                   table(&H10) = If((keys And Keys.Shift) <> 0, CByte(&H80), CByte(0))
+                   table(&H11) = If((keys And Keys.Control) <> 0, CByte(&H80), CByte(0))
+                   table(&H12) = If((keys And Keys.Alt) <> 0, CByte(&H80), CByte(0))
+               End Sub)
+    End Sub
+
     Public Sub Close(ByVal form As deal_Form)
+        HoldKeys(Keys.None)
         Ui.Run(Sub() form.Dispose())
         Ui.TakeDialogs()
     End Sub
