@@ -1,6 +1,5 @@
 ' Stand-in for AxMSFlexGridLib (the MSFlexGrid ActiveX grid, not to be had here): a Windows Forms
 ' control that stores and draws its cells, with the members src/ calls.
-Imports System.ComponentModel
 
 Namespace AxMSFlexGridLib
 

@@ -1,6 +1,5 @@
 ' Stand-in for AxComctlLib.AxStatusBar (the Common Controls StatusBar ActiveX control, not to be
 ' had here): Windows Forms' own StatusBar with the designer's ISupportInitialize and OcxState.
-Imports System.ComponentModel
 
 Namespace AxComctlLib
 

@@ -4,9 +4,6 @@
 ' The file is named by the environment variable CALVAFEN_DDE_DATA, else dde.txt beside the program.
 ' A Request answers CF_TEXT with a trailing NUL; Connect fails for a topic the file lacks; an advised
 ' item raises Advise when its value in the file changes.
-Imports System.ComponentModel
-Imports System.IO
-Imports System.Text
 
 Namespace NDde.Client
 

@@ -1,7 +1,5 @@
 ' Stand-in for Microsoft.VisualBasic.Compatibility.VB6 (the VB6 compatibility library, not to be
 ' had here): the control arrays and the list and twips helpers that src/ calls.
-Imports System.ComponentModel
-Imports System.Runtime.CompilerServices
 
 Namespace Global.Microsoft.VisualBasic.Compatibility.VB6
 

@@ -3,9 +3,6 @@
 ' Mailslots are carried by loopback UDP datagrams: a slot name maps to a fixed port on 127.0.0.1,
 ' the one reader binds it, and each written record is one datagram, so the 80-byte
 ' mailslotautodealdata records pass from one process to another on this machine.
-Imports System.Net
-Imports System.Net.Sockets
-Imports System.Runtime.InteropServices
 
 Public Module WindowsApi
     Private Const MAILSLOT_NO_MESSAGE As Integer = -1

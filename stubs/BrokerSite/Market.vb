@@ -1,5 +1,3 @@
-Imports System.IO
-Imports System.Text
 
 ''' <summary>A price level of the order book.</summary>
 Public Class Level

@@ -7,7 +7,6 @@
 '   mono BrokerSite.exe PORT DATAFILE LOGINID PASSWORD DEALPASSWORD
 '
 ' HttpListener finds its certificate as PORT.cer and PORT.pvk in ~/.config/.mono/httplistener.
-Imports System.Net
 
 Module Program
     Function Main(ByVal args As String()) As Integer

@@ -1,8 +1,3 @@
-Imports System.Collections.Specialized
-Imports System.IO
-Imports System.Net
-Imports System.Text
-Imports System.Web
 
 ''' <summary>One request as a broker's pages see it: the path below /n, its query and form fields.</summary>
 Public Class SiteRequest

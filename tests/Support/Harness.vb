@@ -1,5 +1,3 @@
-Imports System.Reflection
-Imports Calvafen
 
 ''' <summary>Opens the program's main form as a start does and reaches its private state and handlers.</summary>
 Module Harness

@@ -1,5 +1,3 @@
-Imports System.Diagnostics
-Imports System.Net.Sockets
 
 ''' <summary>
 ''' Starts the brokers' stand-in (stubs/BrokerSite) once for the run, with a localhost certificate

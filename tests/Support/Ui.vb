@@ -1,5 +1,3 @@
-Imports System.Reflection
-Imports System.Threading
 
 ''' <summary>
 ''' Runs the tests' form code on one UI thread, as the program has one, and answers the message
