@@ -2,7 +2,8 @@
 ' Windows DLLs here). Same names and signatures, so Module1's calls reach these instead.
 ' Mailslots are carried by loopback UDP datagrams: a slot name maps to a fixed port on 127.0.0.1,
 ' the one reader binds it, and each written record is one datagram, so the 80-byte
-' mailslotautodealdata records pass from one process to another on this machine.
+' mailslotautodealdata records pass from one process to another on this machine. The ports lie in
+' the 1000 from CALVAFEN_MAILSLOT_PORTS (default 40000).
 
 Public Module WindowsApi
     Private Const MAILSLOT_NO_MESSAGE As Integer = -1
@@ -33,7 +34,9 @@ Public Module WindowsApi
         For Each b In Text.Encoding.UTF8.GetBytes(key)
             hash = CUInt((CULng(hash Xor b) * 16777619UL) And &HFFFFFFFFUL)
         Next
-        Return 40000 + CInt(hash Mod 20000UI)
+        Dim first As Integer
+        If Not Integer.TryParse(Environment.GetEnvironmentVariable("CALVAFEN_MAILSLOT_PORTS"), first) Then first = 40000
+        Return first + CInt(hash Mod 1000UI)
     End Function
 
     Private Function AddHandle(ByVal slot As Mailslot) As Integer

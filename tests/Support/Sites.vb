@@ -7,7 +7,8 @@ Public Module Sites
     Public Const LoginId As String = "user0001"
     Public Const Password As String = "pass0001"
     Public Const DealPassword As String = "deal0001"
-    Public Const Port As Integer = 44321
+    ''' <summary>The stand-in's port: CALVAFEN_TEST_PORT, else 44321.</summary>
+    Public ReadOnly Property Port As Integer = If(Environment.GetEnvironmentVariable("CALVAFEN_TEST_PORT") Is Nothing, 44321, CInt(Environment.GetEnvironmentVariable("CALVAFEN_TEST_PORT")))
 
     Private server As Process
 
