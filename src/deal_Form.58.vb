@@ -89,3 +89,30 @@ Partial Friend Class deal_Form
         CorporateReport_Button.Enabled = False
     End Sub
 End Class
+Partial Friend Class deal_Form
+    ''' <summary>
+    ''' A left click on an order with a cancel link (column 0 starts with "https") opens the
+    ''' broker's cancel screen for it, which asks for confirmation (the grid's row 2 is
+    ''' Requestlist(VScroll1.Value + 1)), then searches the list again. Rows without a link and
+    ''' the header do nothing.
+    ''' </summary>
+    Private Sub MSFlexGrid1_MouseDownEvent(ByVal eventSender As System.Object, ByVal eventArgs As AxMSFlexGridLib.DMSFlexGridEvents_MouseDownEvent) Handles MSFlexGrid1.MouseDownEvent
+        Dim id As Short
+        If eventArgs.Button = 1 Then
+            If MSFlexGrid1.Row >= 2 Then
+                id = VScroll1.Value + MSFlexGrid1.Row - 1
+                MSFlexGrid1.Col = 0
+                If Mid(MSFlexGrid1.Text, 1, 5) = "https" Then
+                    ' Manual cancels run under system ID 0, as manual orders do.
+                    autodealdata.MultisystemId = 0
+                    LockWindowUpdate(GetActiveWindow())
+                    Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
+                    SubCancelExec(id)
+                    LockWindowUpdate(0)
+                    Me.Cursor = System.Windows.Forms.Cursors.Default
+                    search3_Command_Click(search3_Command, New System.EventArgs())
+                End If
+            End If
+        End If
+    End Sub
+End Class
