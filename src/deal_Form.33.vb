@@ -301,6 +301,8 @@ Partial Friend Class deal_Form
 
                     '分析連番取得
                     token(COL1(NTP_REF_ID), "：", COL2, col2Count)
+                    ' Futures lines carry it in field 12; stock lines have 口座 before it, so field 13.
+                    If COL2(1) <> "分析番号" Then token(COL1(NTP_REF_ID + 1), "：", COL2, col2Count)
 
                     If COL2(1) = "分析番号" Then
                         analysisno = CInt(COL2(2))

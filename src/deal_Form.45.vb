@@ -458,6 +458,8 @@ Partial Friend Class deal_Form
 
         '//////////////////////////////////////////////////////////////////////////////////////////
         Call subGetDravatixRege(4) ' ktecsystemdir
+        ' The analysis program's stock table (ktec.sys, ktec.fin) in ktecsystemdir, for searchmeigaraidx.
+        Call ktecsystem()
         Call subGetDravatixRege(5)
         Call subGetDravatixRege(7)
         ' Any value other than 1, including 0, selects the first DDE server button.

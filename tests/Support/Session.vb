@@ -7,6 +7,7 @@ Module Session
         Catch ex As ArgumentException
         End Try
         Sites.PointProgramAtSites()
+        Signals.PointProgramAtKtec()
         Dim form = Harness.Open(keepSettings:=True)
         Harness.PassLicence(form)
         Ui.Run(Sub()
