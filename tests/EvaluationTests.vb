@@ -66,4 +66,53 @@ Public Class EvaluationTests
             Harness.Close(form)
         End Try
     End Sub
+
+    <Fact>
+    Public Sub PresetWeekGathersItsLogsAndEvaluatesThem()
+        Dim monday = Today.AddDays(-7 - (Today.DayOfWeek + 6) Mod 7)
+        Dim archive = Path.Combine(AppFolder, "old", monday.ToString("yyyyMM"))
+        Directory.CreateDirectory(archive)
+        Logs.Put("evaluation_log.txt", Path.Combine(archive, "AUTO_DEAL_SUCCESS_SIMULATION_1_" & monday.ToString("yyyyMMdd") & ".txt"))
+        Logs.Put("evaluation_log.txt", "AUTO_DEAL_SUCCESS_SIMULATION_1_" & monday.AddDays(2).ToString("yyyyMMdd") & ".txt")
+        Dim form = Session.Open(1)
+        Try
+            Ui.Run(Sub() form.DateTimePicker1.Value = monday.AddDays(2))
+            Harness.HoldKeys(Keys.Control Or Keys.Alt)
+            Ui.Reply("1")
+            Harness.MouseDown(form.evaluation_Command, MouseButtons.Right)
+            Harness.HoldKeys(Keys.None)
+            Assert.Contains("を作成しました。", Ui.TakeDialogs().Last())
+            Dim evaluation = Path.Combine(AppFolder, "Evaluation")
+            Assert.Equal(monday.ToString("yyyy/MM/dd"), File.ReadAllLines(Path.Combine(evaluation, "evaluation_day.txt"))(0))
+            Assert.Equal(2, Directory.GetFiles(evaluation, "AUTO_DEAL_SUCCESS_SIMULATION_1_*.txt").Length)
+
+            Harness.Click(form.evaluation_Command)
+            Dim name = "AUTO_DEAL_SUCCESS_SIMULATION_SYSTEM_EVALUATION_システム評価（" & monday.ToString("yyyy年MM月dd日") & "の週の全システム評価）_1_" & Today.ToString("yyyyMMdd") & ".txt"
+            Assert.Contains("売買回数：6", File.ReadAllLines(Path.Combine(evaluation, name)))
+        Finally
+            Harness.Close(form)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub InputAnalysisReadsASavedPositionPage()
+        Dim page = Path.Combine(AppFolder, "Data", "ft_position.html")
+        Dim form = Session.Open(1)
+        Try
+            Ui.Reply(New Action(Of Form)(Sub(f)
+                                             f.Controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = page
+                                             f.Controls.OfType(Of Button)().First(Function(b) b.Text = "Open").PerformClick()
+                                         End Sub))
+            Harness.DoubleClick(form.testfile_Text)
+            Assert.Equal(page, Ui.Run(Function() form.testfile_Text.Text))
+            Harness.Click(form.InputAnalysis_Command)
+            Assert.Equal(1S, Harness.Field(form, "Requestlistcount"))
+            Dim position = Harness.Field(form, "Positionlist")(1)
+            Assert.Equal({"1006", "225先物(03月)", "返済（売埋）", "2", "200000", "0.3", "38100", "0"},
+                         {position.meigaracode, position.meigara, position.tradeType, position.positionValue, position.Profit, position.Profitrate, position.nowPrice, position.waitValue})
+            Assert.True(Ui.Run(Function() form.Timer1.Enabled))
+        Finally
+            Harness.Close(form)
+        End Try
+    End Sub
 End Class

@@ -74,6 +74,11 @@ Module Harness
         Ui.Run(Sub() GetType(Control).GetMethod("OnClick", Flags).Invoke(control, New Object() {EventArgs.Empty}))
     End Sub
 
+    ''' <summary>A double click on a control, through the handlers the form attached to it.</summary>
+    Public Sub DoubleClick(ByVal control As Control)
+        Ui.Run(Sub() GetType(Control).GetMethod("OnDoubleClick", Flags).Invoke(control, New Object() {EventArgs.Empty}))
+    End Sub
+
     ''' <summary>A mouse press on a control with modifier keys held, through its MouseDown handlers.</summary>
     Public Sub MouseDown(ByVal control As Control, ByVal button As MouseButtons, Optional ByVal x As Integer = 1, Optional ByVal y As Integer = 1)
         Ui.Run(Sub() GetType(Control).GetMethod("OnMouseDown", Flags).Invoke(control, New Object() {New MouseEventArgs(button, 1, x, y, 0)}))
