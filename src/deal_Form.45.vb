@@ -458,6 +458,7 @@ Partial Friend Class deal_Form
 
         '//////////////////////////////////////////////////////////////////////////////////////////
         Call subGetDravatixRege(4) ' ktecsystemdir
+        Call ktecsystem()
         Call subGetDravatixRege(5)
         Call subGetDravatixRege(7)
         ' Any value other than 1, including 0, selects the first DDE server button.

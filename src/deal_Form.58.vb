@@ -15,26 +15,32 @@ Partial Friend Class deal_Form
     ''' auto-trade mailslot and starts Timer1.
     ''' </summary>
     Private Sub login_Command_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles login_Command.Click
-        LoginSuccess = False
-        Module1.Cookie = New System.Net.CookieContainer
-        Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
-        Select Case calvafencompanyid
-            Case 1
-                subLogin1()
-            Case 2
-                subLogin2()
-            Case 3
-                subLogin3()
-            Case 4
-                subLogin4()
-        End Select
-        Me.Cursor = System.Windows.Forms.Cursors.Default
-        If LoginSuccess = False Then
-            Exit Sub
-        End If
+        ' A tick-data simulation login (login_Command_MouseDown) reaches no broker: its orders are
+        ' simulated and its prices come from the tick data, so there is no broker's date either.
+        If TickDataSimulationLogin = True Then
+            LoginSuccess = True
+        Else
+            LoginSuccess = False
+            Module1.Cookie = New System.Net.CookieContainer
+            Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
+            Select Case calvafencompanyid
+                Case 1
+                    subLogin1()
+                Case 2
+                    subLogin2()
+                Case 3
+                    subLogin3()
+                Case 4
+                    subLogin4()
+            End Select
+            Me.Cursor = System.Windows.Forms.Cursors.Default
+            If LoginSuccess = False Then
+                Exit Sub
+            End If
 
-        ' With a non-zero id the licence is checked against the broker's date (nowdate).
-        Call subPassCheck(calvafencompanyid)
+            ' With a non-zero id the licence is checked against the broker's date (nowdate).
+            Call subPassCheck(calvafencompanyid)
+        End If
 
         MailslotAutoDealSlotOpen(AutoDealMailslotName)
 
@@ -56,18 +62,23 @@ Partial Friend Class deal_Form
     ''' </summary>
     Private Sub logout_Command_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles logout_Command.Click
         Timer1.Enabled = False
-        Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
-        Select Case calvafencompanyid
-            Case 1
-                subLogout1()
-            Case 2
-                subLogout2()
-            Case 3
-                subLogout3()
-            Case 4
-                subLogout4()
-        End Select
-        Me.Cursor = System.Windows.Forms.Cursors.Default
+        ' A tick-data simulation login has no broker session; its simulated holdings are removed.
+        If TickDataSimulationLogin = True Then
+            SubPositionFileDelete()
+        Else
+            Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
+            Select Case calvafencompanyid
+                Case 1
+                    subLogout1()
+                Case 2
+                    subLogout2()
+                Case 3
+                    subLogout3()
+                Case 4
+                    subLogout4()
+            End Select
+            Me.Cursor = System.Windows.Forms.Cursors.Default
+        End If
         YoryokuMailSend = False
         LoginSuccess = False
         TickDataSimulationLogin = False
@@ -77,7 +88,6 @@ Partial Friend Class deal_Form
         SessionID = ""
         basedir = ""
         Module1.Cookie = New System.Net.CookieContainer
-        SubPositionFileDelete()
 
         login_Command.Enabled = True
         Login_Button2.Enabled = True

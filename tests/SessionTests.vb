@@ -1,0 +1,78 @@
+''' <summary>Issue 3: Timer1's work, the administrator's tick-data login and the analysis-password check.</summary>
+Public Class SessionTests
+    <Fact>
+    Public Sub PriceNoticeSpeaksOnceWhenThePriceComesToMeetTheCondition()
+        Dim form = Harness.Open()
+        Dim speech = Path.Combine(AppFolder, "Agent_Speak_" & Format(Now, "yyyyMMdd") & ".txt")
+        Dim character As AgentObjects.AgentCharacter = Nothing
+        Try
+            Ui.Run(Sub()
+                       Dim agent As New AgentObjects.Agent
+                       File.WriteAllText(Path.Combine(AppFolder, "notice.acs"), "")
+                       agent.Characters.Load("Agentid", Path.Combine(AppFolder, "notice.acs"))
+                       character = agent.Characters("Agentid")
+                       SetField(form, "auto_Agent", agent)
+                       SetField(form, "calvafenagentload", True)
+                       form.OperatorComboBox.SelectedIndex = 1
+                       form.TargetPriceTextBox.Text = "1200"
+                       form.kakaku_Text(3).Text = "1,195"
+                   End Sub)
+            Harness.Invoke(form, "Timer1_Tick", form.Timer1, EventArgs.Empty)
+            Assert.Equal("", character.LastSpoken)
+
+            Ui.Run(Sub() form.kakaku_Text(3).Text = "1,205")
+            Harness.Invoke(form, "Timer1_Tick", form.Timer1, EventArgs.Empty)
+            Assert.Equal("現在株価 1205 が 判定条件 ＞＝（以上） 1200 を満たしました。", character.LastSpoken)
+
+            Ui.Run(Sub() character.Speak(""))
+            Harness.Invoke(form, "Timer1_Tick", form.Timer1, EventArgs.Empty)
+            Assert.Equal("", character.LastSpoken)
+        Finally
+            Harness.Close(form)
+            File.Delete(Path.Combine(AppFolder, "notice.acs"))
+            File.Delete(speech)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AdministratorsCtrlShiftRightClickLogsInOnTickDataAndLogoutRemovesItsHoldings()
+        Dim form = Harness.Open()
+        Dim holdings = Path.Combine(AppFolder, "一般口座_持ち株情報_現物_証券会社_" & CStr(Harness.Field(form, "calvafencompanyid")) & ".txt")
+        Try
+            Harness.PassAdministrator(form)
+            Harness.HoldKeys(Keys.Control Or Keys.Shift)
+            Ui.Reply(MsgBoxResult.Yes)
+            Harness.MouseDown(form.login_Command, MouseButtons.Right)
+            Harness.HoldKeys(Keys.None)
+            Assert.Single(Ui.TakeDialogs())
+            Assert.True(CBool(Harness.Field(form, "TickDataSimulationLogin")))
+            Assert.True(CBool(Harness.Field(form, "LoginSuccess")))
+            Ui.Run(Sub() Assert.True(form.Timer1.Enabled))
+
+            File.WriteAllText(holdings, "")
+            Harness.Click(form.logout_Command)
+            Assert.False(File.Exists(holdings))
+            Assert.False(CBool(Harness.Field(form, "TickDataSimulationLogin")))
+            Assert.False(CBool(Harness.Field(form, "LoginSuccess")))
+        Finally
+            Harness.Close(form)
+            File.Delete(holdings)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AnalysisPasswordIsRefused()
+        Try
+            DeleteSetting("DRAVATIX")
+        Catch ex As ArgumentException
+        End Try
+        SaveSetting("DRAVATIX", "Common", "AnalysisPassKey", "analysis:0001")
+        SaveSetting("DRAVATIX", "Common", "AnalysisPassWord", "password")
+        Dim form = Harness.Open(keepSettings:=True)
+        Try
+            Assert.False(CBool(Harness.Field(form, "analysispasscheck")))
+        Finally
+            Harness.Close(form)
+        End Try
+    End Sub
+End Class
