@@ -458,7 +458,6 @@ Partial Friend Class deal_Form
 
         '//////////////////////////////////////////////////////////////////////////////////////////
         Call subGetDravatixRege(4) ' ktecsystemdir
-        ' The analysis program's stock table (ktec.sys, ktec.fin) in ktecsystemdir, for searchmeigaraidx.
         Call ktecsystem()
         Call subGetDravatixRege(5)
         Call subGetDravatixRege(7)
