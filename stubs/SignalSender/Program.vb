@@ -103,7 +103,7 @@ Module Program
 
     Private Function Send(ByVal args As String()) As Integer
         Dim record As New mailslotautodealdata
-        Dim boxed As Object = record
+        Dim boxed As ValueType = record
         For Each arg In args.Skip(1)
             Dim parts = arg.Split("="c)
             Dim field = GetType(mailslotautodealdata).GetField(parts(0))

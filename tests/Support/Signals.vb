@@ -15,6 +15,21 @@ Module Signals
         SaveSetting("DRAVATIX", "Addin", "DravatixSystemDir", KtecFolder)
     End Sub
 
+    ''' <summary>
+    ''' A form for broker 1 logged in by the administrator's tick-data simulation login (no broker
+    ''' session): the signals' orders are simulated, with names and units from the stock table.
+    ''' </summary>
+    Public Function TickDataLoggedIn() As deal_Form
+        Dim form = Session.Open(1)
+        Harness.PassAdministrator(form)
+        Harness.HoldKeys(Keys.Control Or Keys.Shift)
+        Ui.Reply(DialogResult.Yes)
+        Harness.MouseDown(form.login_Command, MouseButtons.Right)
+        Harness.HoldKeys(Keys.None)
+        Ui.TakeDialogs()
+        Return form
+    End Function
+
     ''' <summary>Sends one record to the program's slot, e.g. Send("MsgId=3", "DscrCd=6501"); fields not given are 0.</summary>
     Public Sub Send(ByVal ParamArray fields() As String)
         Assert.Equal(0, Run("send", fields))

@@ -1,0 +1,88 @@
+''' <summary>Issue 7: auto-trade signals from the analysis program's stand-in, read by Timer1 after login.</summary>
+Public Class AutoTradeTests
+    Implements IDisposable
+
+    Private ReadOnly Ymd As String = Today.ToString("yyyyMMdd")
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Logs.Clean()
+    End Sub
+
+    ''' <summary>Waits (Timer1 polls once a second; each logged order pauses 3 s) until a file in the program's folder holds a line that contains the text.</summary>
+    Private Function WaitForLine(ByVal name As String, ByVal text As String) As String
+        Dim found As String = Nothing
+        Ui.WaitFor(Function()
+                       Dim file = Path.Combine(AppFolder, name)
+                       If IO.File.Exists(file) Then found = IO.File.ReadAllLines(file).FirstOrDefault(Function(l) l.Contains(text))
+                       Return found IsNot Nothing
+                   End Function, 30000)
+        Assert.NotNull(found)
+        Return found
+    End Function
+
+    <Fact>
+    Public Sub TestSignalFillsTheOrderTabAndPlacesNothing()
+        Dim form = Signals.TickDataLoggedIn()
+        Try
+            Signals.Send("MsgId=1", "DscrCd=7203", "DealType=3", "OrderValue=2", "OrderPriceId=9", "TickPrice=2520", "AccountCd=1")
+            Assert.True(Ui.WaitFor(Function() form.meigara_code.Text = "7203", 10000))
+            Ui.Run(Sub()
+                       Assert.Equal(0, form.SSTab1.SelectedIndex)
+                       Assert.True(form.Deal_Option(1).Checked)
+                       Assert.True(form.tradeType_Option(1).Checked)
+                       Assert.True(form.accountCd_Option(1).Checked)
+                       Assert.Equal("TOYOTA", form.meigaramei.Text)
+                       Assert.Equal("200", form.orderValue_Text.Text)
+                       Assert.Equal("2520", form.marketOrderPrice_Text.Text)
+                   End Sub)
+            Assert.Empty(Directory.GetFiles(AppFolder, "AUTO_DEAL_SUCCESS_*"))
+            Assert.Empty(Directory.GetFiles(AppFolder, "*持ち株情報*"))
+        Finally
+            Harness.Close(form)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SimulationSignalsLogTheOrdersAndKeepTheHolding()
+        Dim form = Signals.TickDataLoggedIn()
+        Dim holdings = "一般口座_持ち株情報_信用買い_証券会社_1.txt"
+        Dim log = "AUTO_DEAL_SUCCESS_SIMULATION_1_" & Ymd & ".txt"
+        Try
+            Signals.Send("MsgId=3", "DscrCd=6501", "DealType=2", "OrderValue=3", "OrderPriceId=9", "TickPrice=4050")
+            Assert.Matches("^6501,HITACHI,4050,300,\d\d:\d\d:\d\d," & Today.ToString("yyyy/MM/dd") & ",1,1$", WaitForLine(holdings, "6501,"))
+            Assert.Contains(",新規注文シミュレーション,マルチシステム番号：000,取引種別：信用買い,価格：4050,株数：300,", WaitForLine(log, "新規注文"))
+
+            Signals.Send("MsgId=3", "DscrCd=6501", "OderType=1", "DealType=3", "OrderValue=3", "OrderPriceId=9", "TickPrice=4100")
+            Assert.Contains(",返済注文シミュレーション,マルチシステム番号：000,取引種別：返済（売埋）,価格：4100,株数：300,", WaitForLine(log, "返済注文"))
+            Assert.True(Ui.WaitFor(Function() Logs.Read(holdings).Length = 0, 10000))
+        Finally
+            Harness.Close(form)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TickSignalIsReplayedAtItsOwnTimeAndPrice()
+        Dim form = Signals.TickDataLoggedIn()
+        Dim tick = Today.AddDays(-1).AddHours(10).AddMinutes(15)
+        Try
+            Signals.Send("MsgId=4", "DscrCd=6501", "DealType=2", "OrderValue=1", "TickPrice=4060", "TickDateTime=" & tick.ToString("yyyy/MM/dd HH:mm:ss"))
+            Assert.Equal("6501,HITACHI,4060,100,10:15:00," & tick.ToString("yyyy/MM/dd") & ",1,1", WaitForLine("一般口座_持ち株情報_信用買い_証券会社_1.txt", "6501,"))
+            Assert.StartsWith("10:15:00,新規注文シミュレーション,", WaitForLine("AUTO_DEAL_SUCCESS_TICKDATA_SIMULATION_1_" & tick.ToString("yyyyMMdd") & ".txt", "価格：4060"))
+        Finally
+            Harness.Close(form)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub DummySimulationSignalIsLoggedAsTheDummyLogins()
+        Dim form = Signals.TickDataLoggedIn()
+        Try
+            Signals.Send("MsgId=5", "DscrCd=6501", "DealType=2", "OrderValue=1", "OrderPriceId=9", "TickPrice=4070", "AccountCd=1")
+            Assert.Matches("^6501,HITACHI,4070,100,\d\d:\d\d:\d\d," & Today.ToString("yyyy/MM/dd") & ",2,1$", WaitForLine("特定口座_持ち株情報_信用買い_証券会社_1.txt", "6501,"))
+            Assert.Contains("価格：4070", WaitForLine("AUTO_DEAL_SUCCESS_CALVAFENDUMMY_SIMULATION_1_" & Ymd & ".txt", "新規注文シミュレーション"))
+            Assert.Contains("価格：4070", WaitForLine("AUTO_DEAL_SUCCESS_SIMULATION_1_" & Ymd & ".txt", "新規注文シミュレーション"))
+        Finally
+            Harness.Close(form)
+        End Try
+    End Sub
+End Class
