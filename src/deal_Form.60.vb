@@ -48,33 +48,65 @@ Partial Friend Class deal_Form
     End Sub
 
     ''' <summary>
-    ''' The buying-power page first (subGetKabuka2 shows StkYoryoku or MrgYoryoku), then the order
-    ''' input page of the code. An unknown code clears the search box (through meigaracode, which
-    ''' search_Command_Click2 passes on ByRef) and shows the program's message.
+    ''' The buying-power page first (subGetKabuka2/2f show StkYoryoku, MrgYoryoku or FtYoryoku),
+    ''' then the order input page of the code; for futures the contract (期近/期先) is picked from the
+    ''' contract list by fncGetNK225NewOrder, which reads meigara_code. An unknown code clears the
+    ''' search box (through meigaracode, which search_Command_Click2 passes on ByRef) and shows the
+    ''' program's message.
     ''' </summary>
     Private Sub subSearch12(ByRef meigaracode As String)
+        Dim link As String
         GetoHttp(basedir & "/yoryoku?" & attrSrcKey, "Get_Yoryoku2")
-        subGetYoryoku(ObjWebResponse)
-        GetoHttp(basedir & "/order/new?dscrCD=" & UrlEncode(meigaracode) & "&tradeKind=" & IIf(Deal_Option(0).Checked, "0", "1") & "&" & attrSrcKey, "Get_NewOrder2")
-        If fncGetDscrNm(ObjWebResponse) = "" Then
-            new_order_deal_init()
-            meigaracode = ""
-            If AutoDealMsgControl = False Then
-                MsgBox("銘柄コードが不正です。", MsgBoxStyle.Exclamation, "株てくおーと")
+        If Deal_Option(2).Checked Then
+            subGetFtYoryoku(ObjWebResponse)
+            meigara_code.Text = meigaracode
+            GetoHttp(basedir & "/future/list?" & attrSrcKey, "Get_FtList2")
+            link = fncGetNK225NewOrder(ObjWebResponse)
+            If link <> "" Then
+                GetoHttp(basedir & link, "Get_FtNewOrder2")
+                new_order_form_Change2f(ObjWebResponse, meigaracode)
+                Exit Sub
             End If
-            Exit Sub
+        Else
+            subGetYoryoku(ObjWebResponse)
+            GetoHttp(basedir & "/order/new?dscrCD=" & UrlEncode(meigaracode) & "&tradeKind=" & IIf(Deal_Option(0).Checked, "0", "1") & "&" & attrSrcKey, "Get_NewOrder2")
+            If fncGetDscrNm(ObjWebResponse) <> "" Then
+                meigara_code.Text = meigaracode
+                new_order_form_Change2(ObjWebResponse)
+                Exit Sub
+            End If
         End If
-        meigara_code.Text = meigaracode
-        new_order_form_Change2(ObjWebResponse)
+        new_order_deal_init()
+        meigaracode = ""
+        If AutoDealMsgControl = False Then
+            MsgBox("銘柄コードが不正です。", MsgBoxStyle.Exclamation, "株てくおーと")
+        End If
     End Sub
 
     ''' <summary>
-    ''' Posts the input page's fields (1010 cash, 2010 margin) with subNewOderFormSendParm2, then the
-    ''' confirm page, which carries the same fields (1110/2110 have none of their own), with the
+    ''' Posts the input page's fields (1010 cash, 2010 margin, 7010 futures) with its builder, then
+    ''' the confirm page, which carries the same fields (1110/2110 have none of their own), with the
     ''' trading password, and logs the result.
     ''' </summary>
     Private Sub subOder12()
         Dim pageId As Short
+        If Deal_Option(2).Checked Then
+            ' Futures 7010: a stop order (fncCounterbid) or a W-limit order have their own builders.
+            sendparm = fncMakeSendParm(NewOrderFormResponseText, FtNewId2)
+            If fncCounterbid() Then
+                subNewOderFormSendParm2f2()
+            ElseIf WLimitOption <> 0 Then
+                subNewOderFormSendParm2fw()
+            Else
+                subNewOderFormSendParm2f()
+            End If
+            If fncPostConfirm2(NewOrderFormResponseText, FtNewId2, "FtNewOrder2") Then
+                OutPrintSuccessInfomation("新規注文," & fncNewOderFormInfomationf(), "注文を受け付けました。")
+            Else
+                OutPrintErrInfomation("新規注文", fncGetErrInfomation2(ObjWebResponse))
+            End If
+            Exit Sub
+        End If
         If Deal_Option(0).Checked Then
             pageId = StkNewId2
         Else
@@ -90,7 +122,7 @@ Partial Friend Class deal_Form
     End Sub
 
     ''' <summary>
-    ''' The holdings of the chosen kind (現物売, 信用返, 現引渡) and account. The panel is reset
+    ''' The holdings of the chosen kind (現物売, 信用返, 現引渡, 先物) and account. The panel is reset
     ''' without position_order_deal_init, which would set the account combo back to 一般.
     ''' </summary>
     Private Sub subSearch22()
@@ -101,8 +133,10 @@ Partial Friend Class deal_Form
             kind = "0"
         ElseIf Deal2_Option(1).Checked Then
             kind = "1"
-        Else
+        ElseIf Deal2_Option(2).Checked Then
             kind = "2"
+        Else
+            kind = "3"
         End If
         GetoHttp(basedir & "/position?kind=" & kind & "&account=" & accountCd2_Combo.SelectedIndex & "&" & attrSrcKey, "Get_Position2")
         position_lst_form_Change2(ObjWebResponse, oHttpStatus)
@@ -117,23 +151,45 @@ Partial Friend Class deal_Form
         PositionOrderValue = Value
         PositionOrderMeigaracode = meigaracode
         GetoHttp(https, "Get_PositionOrder2")
-        If fncGetDscrNm(ObjWebResponse) = "" Then
+        If oHttpStatus = False Then
+            Exit Sub
+        End If
+        If fncGetErrInfomation2(ObjWebResponse) <> "" Then
             If AutoDealMsgControl = False Then
                 MsgBox("返済注文を依頼中です。", MsgBoxStyle.Exclamation, "株てくおーと")
             End If
             Exit Sub
         End If
-        position_order_form_Change2(ObjWebResponse, Value, idx)
+        If Deal2_Option(3).Checked Then
+            position_order_form_Change2f(ObjWebResponse, Value, meigaracode, idx)
+        Else
+            position_order_form_Change2(ObjWebResponse, Value, idx)
+        End If
         position_order_deal_visibletrue()
     End Sub
 
     ''' <summary>
-    ''' The repay order: 3010 cash sell, 4010 margin repay, 5010 現引, 6010 現渡, with
+    ''' The repay order: 8010 futures, 3010 cash sell, 4010 margin repay, 5010 現引, 6010 現渡, with
     ''' subPositionOderFormSendParm2 and the position rows of subPositionRepayCountSendParm, then
     ''' the confirm page with the trading password.
     ''' </summary>
     Private Sub subOoder22()
         Dim pageId As Short
+        If Deal2_Option(3).Checked Then
+            ' Futures 8010; the quantity goes per lot (fncGetFtPositionValueNumber).
+            sendparm = fncMakeSendParm(PositionOrderFormResponseText, FtRepayPositionId2)
+            If WLimitOption <> 0 Then
+                subPositionOderFormSendParm2fw()
+            Else
+                subPositionOderFormSendParm2f()
+            End If
+            If fncPostConfirm2(PositionOrderFormResponseText, FtRepayPositionId2, "FtPositionOrder2") Then
+                OutPrintSuccessInfomation("返済注文," & fncPositionOderFormInfomationf(), "注文を受け付けました。")
+            Else
+                OutPrintErrInfomation("返済注文", fncGetErrInfomation2(ObjWebResponse))
+            End If
+            Exit Sub
+        End If
         If Deal2_Option(0).Checked Then
             pageId = StkPositionId2
         ElseIf Deal2_Option(1).Checked Then
@@ -159,7 +215,10 @@ Partial Friend Class deal_Form
         req_lst_form_Change2(ObjWebResponse)
     End Sub
 
+    ''' <summary>The futures order list with the same filters.</summary>
     Private Sub subSearch32f()
+        GetoHttp(basedir & "/orders?ft=1&status=" & Status3_Combo.SelectedIndex & "&sort=" & Sort3_Combo.SelectedIndex & "&dscrCD=" & UrlEncode(meigara_search_code3_Text.Text) & "&" & attrSrcKey, "Get_FtOrderList2")
+        req_lst_form_Change2f(ObjWebResponse)
     End Sub
 
     ''' <summary>

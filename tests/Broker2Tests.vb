@@ -197,6 +197,71 @@ Public Class Broker2Tests
         End Try
     End Sub
 
+    ' ---- 先物 ----
+
+    <Fact>
+    Public Sub FuturesSearchShowsTheContract()
+        Dim form = Session.LoggedIn(Id)
+        Try
+            Search(form, "1005", 2)
+            Ui.Run(Sub()
+                       Assert.Matches("^日経２２５ミニ（(03|06|09|12)月）$", form.meigaramei.Text)
+                       Assert.Equal({"38,000", "38,200", "37,900", "38,100", "+100", "45,000"}, Enumerable.Range(0, 6).Select(Function(i) form.kakaku_Text(i).Text))
+                       Assert.Equal({"12", "38,105", "38,100", "15"}, {form.uri_Text(7).Text, form.kehaine_Text(7).Text, form.kehaine_Text(8).Text, form.kai_Text(8).Text})
+                       Assert.Equal({"1 枚", "34,300 円 ～　41,900 円", "10,000,000 円"}, {form.tangen_Label.Text, form.nehaba_Label.Text, form.yoryoku_Label.Text})
+                   End Sub)
+        Finally
+            Harness.Close(form)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub FuturesOrderIsListedAndCancelled()
+        Dim form = Session.LoggedIn(Id)
+        Try
+            Search(form, "1006", 2)
+            Ui.Run(Sub()
+                       form.tradeType_Option(1).Checked = True
+                       form.orderValue_Text.Text = "3"
+                       form.marketOrderPrice_Text.Text = "38200"
+                   End Sub)
+            Harness.Click(form.oder_Command)
+            Assert.Contains(File.ReadAllLines(SuccessLog), Function(l) l.Contains("新規注文,"))
+            Assert.Contains(ListOrders(form, "", True), Function(r) r(3) = "1006" AndAlso r(5) = "先新:売" AndAlso r(6) = "先物" AndAlso r(7) = "3")
+            PressCell(form.MSFlexGrid1, 2)
+            Assert.Contains(File.ReadAllLines(SuccessLog), Function(l) l.Contains("取消注文,") AndAlso l.Contains("1006"))
+            Assert.DoesNotContain(ListOrders(form, "", True), Function(r) r(3) = "1006")
+        Finally
+            Harness.Close(form)
+            DeleteLogs()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub FuturesHoldingIsRepaid()
+        Dim form = Session.LoggedIn(Id)
+        Try
+            ' The 先物買 holding of 1005 (data file, # broker 2): 2 contracts.
+            Holdings(form, 3, 0)
+            Ui.Run(Sub() Assert.Equal({"返済（売埋）", "1005", "2"}, {Cell(form.MSFlexGrid2, 2, 1), Cell(form.MSFlexGrid2, 2, 2), Cell(form.MSFlexGrid2, 2, 4)}))
+            PressCell(form.MSFlexGrid2, 2)
+            Ui.Run(Sub()
+                       Assert.True(form.oder2_Command.Visible)
+                       Assert.Equal({"1005", "返済（売埋）", "2", "38,100"}, {form.meigara_code2.Text, form.tradeType2_Label.Text, form.orderValue2_Text.Text, form.kakaku2_Text(3).Text})
+                       form.marketOrderKbn2_Option(1).Checked = True
+                   End Sub)
+            Harness.Click(form.oder2_Command)
+            Assert.Contains(File.ReadAllLines(SuccessLog), Function(l) l.Contains("返済注文,"))
+            Assert.Contains(ListOrders(form, "", True), Function(r) r(5) = "先返:売" AndAlso r(7) = "2" AndAlso r(8) = "成行")
+        Finally
+            Harness.Close(form)
+            DeleteLogs()
+            For Each f In Directory.GetFiles(AppFolder, "*持ち株情報*_2.txt")
+                IO.File.Delete(f)
+            Next
+        End Try
+    End Sub
+
     ' ---- helpers ----
 
     Private Shared Sub Search(ByVal form As deal_Form, ByVal code As String, ByVal deal As Integer)
@@ -216,9 +281,10 @@ Public Class Broker2Tests
         Harness.Click(form.search2_Command)
     End Sub
 
-    ''' <summary>The order grid's filled rows (cells 0-8) after 検索 with a code, 全状態, newest first.</summary>
-    Private Shared Function ListOrders(ByVal form As deal_Form, ByVal code As String) As List(Of String())
+    ''' <summary>The order grid's filled rows (cells 0-8) after 検索 with a code, 全状態, newest first (futures: 先物取引 checked).</summary>
+    Private Shared Function ListOrders(ByVal form As deal_Form, ByVal code As String, Optional ByVal futures As Boolean = False) As List(Of String())
         Ui.Run(Sub()
+                   form.Ft_Check.Checked = futures
                    form.Status3_Combo.SelectedIndex = 0
                    form.Sort3_Combo.SelectedIndex = 0
                    form.meigara_search_code3_Text.Text = code
