@@ -25,7 +25,7 @@ Public Class Broker2Tests
                        Assert.Equal(power, form.yoryoku_Label.Text)
                    End Sub)
         Finally
-            Harness.Close(form)
+            Finish(form)
         End Try
     End Sub
 
@@ -37,7 +37,7 @@ Public Class Broker2Tests
             Assert.Contains(Ui.TakeDialogs(), Function(d) d.Contains("銘柄コードが不正です。"))
             Ui.Run(Sub() Assert.Equal("", form.meigara_search_code_Text.Text))
         Finally
-            Harness.Close(form)
+            Finish(form)
         End Try
     End Sub
 
@@ -51,7 +51,7 @@ Public Class Broker2Tests
                                            Ui.Run(Sub() Assert.Equal("2,530", form.kakaku_Text(3).Text))
                                        End Sub)
         Finally
-            Harness.Close(form)
+            Finish(form)
         End Try
     End Sub
 
@@ -71,8 +71,7 @@ Public Class Broker2Tests
             Assert.Contains(File.ReadAllLines(SuccessLog), Function(l) l.Contains("新規注文,") AndAlso l.Contains("6501"))
             Assert.Contains(ListOrders(form, "6501"), Function(r) r(5) = "現物:買" AndAlso r(7) = quantity AndAlso r(8) = If(limit, "4,000", "成行"))
         Finally
-            Harness.Close(form)
-            DeleteLogs()
+            Finish(form)
         End Try
     End Sub
 
@@ -89,10 +88,7 @@ Public Class Broker2Tests
                    End Sub)
             Assert.True(IO.File.Exists(Path.Combine(AppFolder, file)))
         Finally
-            Harness.Close(form)
-            For Each f In Directory.GetFiles(AppFolder, "*持ち株情報*_2.txt")
-                IO.File.Delete(f)
-            Next
+            Finish(form)
         End Try
     End Sub
 
@@ -116,7 +112,7 @@ Public Class Broker2Tests
                                            Ui.Run(Sub() Assert.Equal("2,540", form.kakaku2_Text(3).Text))
                                        End Sub)
         Finally
-            Harness.Close(form)
+            Finish(form)
         End Try
     End Sub
 
@@ -141,11 +137,7 @@ Public Class Broker2Tests
             Assert.Contains(Ui.TakeDialogs(), Function(d) d.Contains("返済注文を依頼中です。"))
             Ui.Run(Sub() Assert.False(form.oder2_Command.Visible))
         Finally
-            Harness.Close(form)
-            DeleteLogs()
-            For Each f In Directory.GetFiles(AppFolder, "*持ち株情報*_2.txt")
-                IO.File.Delete(f)
-            Next
+            Finish(form)
         End Try
     End Sub
 
@@ -173,8 +165,7 @@ Public Class Broker2Tests
             Assert.Contains(File.ReadAllLines(SuccessLog), Function(l) l.Contains("取消注文,") AndAlso l.Contains("7203"))
             Assert.DoesNotContain(ListOrders(form, "7203"), Function(r) r(7) = "700")
         Finally
-            Harness.Close(form)
-            DeleteLogs()
+            Finish(form)
         End Try
     End Sub
 
@@ -192,8 +183,7 @@ Public Class Broker2Tests
             Assert.Contains(File.ReadAllLines(ErrorLog), Function(l) l.EndsWith("新規注文,取引暗証番号が正しくありません。"))
             Assert.False(IO.File.Exists(SuccessLog))
         Finally
-            Harness.Close(form)
-            DeleteLogs()
+            Finish(form)
         End Try
     End Sub
 
@@ -211,7 +201,7 @@ Public Class Broker2Tests
                        Assert.Equal({"1 枚", "34,300 円 ～　41,900 円", "10,000,000 円"}, {form.tangen_Label.Text, form.nehaba_Label.Text, form.yoryoku_Label.Text})
                    End Sub)
         Finally
-            Harness.Close(form)
+            Finish(form)
         End Try
     End Sub
 
@@ -232,8 +222,7 @@ Public Class Broker2Tests
             Assert.Contains(File.ReadAllLines(SuccessLog), Function(l) l.Contains("取消注文,") AndAlso l.Contains("1006"))
             Assert.DoesNotContain(ListOrders(form, "", True), Function(r) r(3) = "1006")
         Finally
-            Harness.Close(form)
-            DeleteLogs()
+            Finish(form)
         End Try
     End Sub
 
@@ -254,11 +243,7 @@ Public Class Broker2Tests
             Assert.Contains(File.ReadAllLines(SuccessLog), Function(l) l.Contains("返済注文,"))
             Assert.Contains(ListOrders(form, "", True), Function(r) r(5) = "先返:売" AndAlso r(7) = "2" AndAlso r(8) = "成行")
         Finally
-            Harness.Close(form)
-            DeleteLogs()
-            For Each f In Directory.GetFiles(AppFolder, "*持ち株情報*_2.txt")
-                IO.File.Delete(f)
-            Next
+            Finish(form)
         End Try
     End Sub
 
@@ -325,8 +310,10 @@ Public Class Broker2Tests
         End Try
     End Sub
 
-    Private Shared Sub DeleteLogs()
-        For Each f In {SuccessLog, ErrorLog, Path.Combine(AppFolder, "AUTO_DEAL_SUCCESS_ALL_DATA.txt")}
+    ''' <summary>Closes the form and deletes the logs and holdings files that the program wrote.</summary>
+    Private Shared Sub Finish(ByVal form As deal_Form)
+        Harness.Close(form)
+        For Each f In {SuccessLog, ErrorLog, Path.Combine(AppFolder, "AUTO_DEAL_SUCCESS_ALL_DATA.txt")}.Concat(Directory.GetFiles(AppFolder, "*持ち株情報*証券会社_2*.txt"))
             IO.File.Delete(f)
         Next
     End Sub
