@@ -224,7 +224,7 @@ Public Class Broker2
             Else
                 Dim holding = RepayHolding(f)
                 If holding Is Nothing Then Throw New ArgumentException("返済する建玉がありません。")
-                Dim side As String = If(holding.Kind.EndsWith("買"), "売", "買")
+                Dim side As String = If(holding.Kind = "現物" OrElse holding.Kind.EndsWith("買"), "売", "買")
                 Dim kind = "現物"
                 If holding.Kind.StartsWith("先物") Then
                     kind = "先物返済"
