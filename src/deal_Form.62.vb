@@ -287,22 +287,126 @@ Partial Friend Class deal_Form
         Call showreqlst(Requestlistcount)
     End Sub
 
-    Private Sub subSearch34f()
-    End Sub
-
+    ''' <summary>
+    ''' Futures (PC site): the contract link of the chosen month from the futures board
+    ''' (fncGetNFutureHttp4, which sets FtNewMonth4), its order page, the near month's last trading
+    ''' day (Futures0Limitday) and the open position counts (fncGetFtPosition4), then the tab
+    ''' through new_order_form_Change4f. No contract for the code leaves the search box empty.
+    ''' </summary>
     Private Sub subSearch14f(ByRef meigaracode As String)
+        Dim http As String
+        Dim errtext As String
+        Dim page As String
+
+        Call GetoHttp(BrokerUrl(4) & "/ap/PC/Trade/OrderDeriv/Board", "Get_先物銘柄一覧表示")
+        http = ""
+        If oHttpStatus = True Then
+            http = fncGetNFutureHttp4(ObjWebResponse, meigaracode)
+        End If
+        errtext = ""
+        If http <> "" Then
+            Call GetoHttp(BrokerUrl(4) & http, "Get_先物新規注文フォーム表示")
+            errtext = fncGetErrInfomation4(ObjWebResponse, "先物新規注文フォーム表示")
+        End If
+        If http = "" Or oHttpStatus = False Or errtext <> "" Then
+            If errtext <> "" And AutoDealMsgControl = False Then
+                MsgBox(errtext, MsgBoxStyle.Exclamation, "株てくおーと（カブドットコム証券）")
+            End If
+            Call new_order_deal_init()
+            meigaracode = ""
+            Exit Sub
+        End If
+        page = ObjWebResponse
+        Futures0Limitday = fncGetNFutureLastDay4(page)
+        Call GetoHttp(BrokerUrl(4) & "/ap/PC/Trade/OrderDeriv/PositionList", "Get_先物建玉一覧表示")
+        If oHttpStatus = True Then
+            Call fncGetFtPosition4(ObjWebResponse)
+        End If
+        Call new_order_form_Change4f(page, meigaracode)
     End Sub
 
+    ''' <summary>The futures order: page 7030 with subNewOderFormSendParm4f (4fw for a W limit), confirm 7130.</summary>
     Private Sub subOder14f()
+        Dim errtext As String = ""
+
+        sendparm = fncMakeSendParm(NewOrderFormResponseText, FtNewId4)
+        If WLimitOption = 0 Then
+            Call subNewOderFormSendParm4f(NewOrderFormResponseText)
+        Else
+            Call subNewOderFormSendParm4fw(NewOrderFormResponseText)
+        End If
+        If fncPostOrder4(NewOrderFormResponseText, FtNewConfirmId4, "新規注文", errtext) Then
+            Call OutPrintSuccessInfomation("新規注文," & fncNewOderFormInfomationf(), "注文を受け付けました。")
+        Else
+            Call OutPrintErrInfomation("新規注文", errtext)
+        End If
     End Sub
 
+    ''' <summary>The futures positions (fncGetFtPositionlist4) and their 先物口座 files.</summary>
     Private Sub subSearch24f()
+        Dim filename As String
+        Dim page As String
+
+        Call GetoHttp(BrokerUrl(4) & "/ap/PC/Trade/OrderDeriv/PositionList", "Get_先物建玉一覧表示")
+        page = ObjWebResponse
+        If oHttpStatus = True And fncGetErrInfomation4(page, "先物建玉一覧表示") = "" Then
+            Positionlistcount = fncGetFtPositionlist4(page)
+        Else
+            Positionlistcount = 0
+        End If
+        filename = apppath & "先物口座_持ち株情報_先物買い_証券会社_" & calvafencompanyid & ".txt"
+        Call position_lst_output(filename, "返済（売埋）")
+        filename = apppath & "先物口座_持ち株情報_先物売り_証券会社_" & calvafencompanyid & ".txt"
+        Call position_lst_output(filename, "返済（買埋）")
+        VScroll2.Maximum = Positionlistcount + VScroll2.LargeChange - 1
+        Call showposition(Positionlistcount)
     End Sub
 
     Private Sub ShowPositionOrderForm4f(ByRef https As String, ByRef Value As String, ByRef meigaracode As String, ByVal idx As Short)
+        Dim errtext As String
+
+        Call GetoHttp(https, "Get_先物返済注文フォーム表示")
+        errtext = fncGetErrInfomation4(ObjWebResponse, "先物返済注文フォーム表示")
+        If oHttpStatus = False Or errtext <> "" Then
+            If errtext <> "" And AutoDealMsgControl = False Then
+                MsgBox(errtext, MsgBoxStyle.Exclamation, "株てくおーと（カブドットコム証券）")
+            End If
+            Exit Sub
+        End If
+        Call position_order_form_Change4f(ObjWebResponse, Value, meigaracode, idx)
+        Call position_order_deal_visibletrue()
     End Sub
 
+    ''' <summary>The futures repay order: page 8030 with subPositionOderFormSendParm4f (4fw for a W limit), confirm 8130.</summary>
     Private Sub subOoder24f()
+        Dim errtext As String = ""
+
+        sendparm = fncMakeSendParm(PositionOrderFormResponseText, FtRepayPositionId4)
+        If WLimitOption = 0 Then
+            Call subPositionOderFormSendParm4f(PositionOrderFormResponseText)
+        Else
+            Call subPositionOderFormSendParm4fw(PositionOrderFormResponseText)
+        End If
+        If fncPostOrder4(PositionOrderFormResponseText, FtRepayPositionConfirmId4, "返済注文", errtext) Then
+            Call OutPrintSuccessInfomation("返済注文," & fncPositionOderFormInfomationf(), "注文を受け付けました。")
+        Else
+            Call OutPrintErrInfomation("返済注文", errtext)
+        End If
+    End Sub
+
+    ''' <summary>The futures order list (fncGetFtRequestlist4) into Requestlist and the grid.</summary>
+    Private Sub subSearch34f()
+        Dim page As String
+
+        Call GetoHttp(BrokerUrl(4) & "/ap/PC/Trade/OrderDeriv/OrderList", "Get_先物注文照会")
+        page = ObjWebResponse
+        If oHttpStatus = True And fncGetErrInfomation4(page, "先物注文照会") = "" Then
+            Requestlistcount = fncGetFtRequestlist4(page)
+        Else
+            Requestlistcount = 0
+        End If
+        VScroll1.Maximum = Requestlistcount + VScroll1.LargeChange - 1
+        Call showreqlst(Requestlistcount)
     End Sub
 End Class
 Partial Friend Class deal_Form
@@ -432,6 +536,23 @@ Partial Friend Class deal_Form
         Call OutPrintErrInfomation("取消注文", errtext)
     End Sub
 
+    ''' <summary>A futures order's cancel page: its hidden fields (7230) with the trading password.</summary>
     Private Sub ShowFtCancelForm4(ByRef https As String, ByRef Infomation As String, ByRef AccountCd As String, ByRef TradeValue As String, ByRef meigaracode As String)
+        Dim errtext As String
+
+        Call GetoHttp(https, "Get_先物注文取消フォーム表示")
+        errtext = fncGetErrInfomation4(ObjWebResponse, "先物注文取消フォーム表示")
+        If oHttpStatus = True And errtext = "" Then
+            sendparm = fncMakeSendParm(ObjWebResponse, FtCancelConfirmId4) & "&Password=" & UrlEncode(DealPassWord_Text(3).Text)
+            Call subGetAction3(ObjWebResponse)
+            Call PostoHttp(BrokerUrl(4) & actionstring, sendparm, "Post_先物注文取消")
+            errtext = fncGetErrInfomation4(ObjWebResponse, "先物注文取消")
+            If oHttpStatus = True And errtext = "" Then
+                Call OutPrintSuccessInfomation("取消注文," & Infomation, "注文取り消しを受け付けました。")
+                Exit Sub
+            End If
+        End If
+        If errtext = "" Then errtext = "注文取消画面が表示されませんでした。"
+        Call OutPrintErrInfomation("取消注文", errtext)
     End Sub
 End Class

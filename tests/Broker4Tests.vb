@@ -259,4 +259,62 @@ Public Class Broker4Tests
         Assert.Equal(rows, GridRows(form.MSFlexGrid1, 3))
         Assert.Empty(LogLines("SUCCESS"))
     End Sub
+
+    ' ---- 先物 -----------------------------------------------------------------------------------
+
+    ''' <summary>The near quarterly contract month, as the futures board lists it first.</summary>
+    Private Shared Function NearMonth() As String
+        Dim m = Date.Today.Month
+        While m Mod 3 <> 0
+            m += 1
+        End While
+        Return m.ToString("00")
+    End Function
+
+    <Fact>
+    Public Sub FuturesSearchFillsTheTabAndAnOrderIsPlaced()
+        Ui.Run(Sub() form.Futures_Option(0).Checked = True)
+        Assert.Empty(Search("1005", deal:=2))
+        Ui.Run(Sub()
+                   Assert.Equal("日経２２５ミニ（" & NearMonth() & "月）", form.meigaramei.Text)
+                   Assert.Equal({"38,000", "38,200", "37,900", "38,100", "+100", "45,000"}, Enumerable.Range(0, 6).Select(Function(i) form.kakaku_Text(i).Text))
+                   Assert.Equal({"12", "38,105", "38,100", "15"}, {form.uri_Text(7).Text, form.kehaine_Text(7).Text, form.kehaine_Text(8).Text, form.kai_Text(8).Text})
+                   Assert.Equal("34,300 円 ～　41,900 円", form.nehaba_Label.Text)
+                   Assert.Equal("10,000,000 円", form.yoryoku_Label.Text)
+                   Assert.StartsWith("売買条件　　【　買建：1枚　売建：0枚　最終日：", form.deal_Frame.Text)
+               End Sub)
+        OrderFromTab("1", "38,000")
+        Assert.Contains(",新規注文,", LogLines("SUCCESS").Single())
+        Ui.Run(Sub() form.Ft_Check.Checked = True)
+        SearchOrders(0)
+        Assert.Equal({"225ミニ(" & NearMonth() & "月)", "先新:買", "先物", "1", "38,000"}, {4, 5, 6, 7, 8}.Select(Function(c) Cell(form.MSFlexGrid1, 2, c)))
+        Ui.Reply(MsgBoxResult.Yes)
+        ClickRow(form.MSFlexGrid1, 2)
+        Assert.Contains(",取消注文,", LogLines("SUCCESS").Last())
+        Assert.Equal("", Cell(form.MSFlexGrid1, 2, 3))
+    End Sub
+
+    <Fact>
+    Public Sub FuturesPositionIsRepaid()
+        Assert.Empty(SearchHoldings(3, 0))
+        Assert.Equal({"返済（売埋）", "1005", "225ミニ(" & NearMonth() & "月)", "3"}, {1, 2, 3, 4}.Select(Function(c) Cell(form.MSFlexGrid2, 2, c)))
+        ClickRow(form.MSFlexGrid2, 2)
+        Assert.Empty(Ui.TakeDialogs())
+        Ui.Run(Sub()
+                   Assert.Equal("1005", form.meigara_code2.Text)
+                   Assert.Equal("3", form.orderValue2_Text.Text)
+                   Assert.Equal("38,100", form.kakaku2_Text(3).Text)
+                   form.orderValue2_Text.Text = "1"
+                   form.marketOrderKbn2_Option(1).Checked = True
+               End Sub)
+        Ui.Reply(MsgBoxResult.Yes)
+        Harness.Click(form.oder2_Command)
+        Assert.Contains(",返済注文,", LogLines("SUCCESS").Single())
+        Ui.Run(Sub() form.Ft_Check.Checked = True)
+        SearchOrders(0)
+        Assert.Equal("先返:売", Cell(form.MSFlexGrid1, 2, 5))
+        Ui.Reply(MsgBoxResult.Yes)
+        ClickRow(form.MSFlexGrid1, 2)
+        Assert.Contains(",取消注文,", LogLines("SUCCESS").Last())
+    End Sub
 End Class

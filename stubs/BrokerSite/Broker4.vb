@@ -27,7 +27,7 @@ Public Class Broker4
                 Site.EndSession(request.Session)
                 Return Html("ログアウト", "<p>ログアウトしました。</p>" & vbLf & "<a href=""/_mem_bin/members/login.asp"">ログイン</a>")
         End Select
-        If Not path.StartsWith("/members/") Then Return Nothing
+        If Not path.StartsWith("/members/") AndAlso Not path.StartsWith("/ap/pc/") Then Return Nothing
         If request.Session Is Nothing Then Return LoginPage("ログインの有効期限が切れました。再度ログインしてください。")
         Try
             Return MemberPage(path, request)
@@ -78,8 +78,24 @@ Public Class Broker4
                 Return CancelForm(request, "KabuEdit", "KE", "KABUEDIT")
             Case "/members/trade/marginedit/me01101.asp"
                 Return CancelForm(request, "MarginEdit", "ME", "MARGINEDIT")
-            Case "/members/trade/kabuedit/ke01102.asp", "/members/trade/marginedit/me01102.asp"
+            Case "/members/trade/kabuedit/ke01102.asp", "/members/trade/marginedit/me01102.asp", "/ap/pc/trade/orderderiv/cancelorderexecute"
                 Return ExecuteCancel(request)
+            Case "/ap/pc/trade/orderderiv/board"
+                Return FutureBoard()
+            Case "/ap/pc/trade/orderderiv/neworder"
+                Return FutureOrderForm(request, Nothing)
+            Case "/ap/pc/trade/orderderiv/paymentorder"
+                Return FutureOrderForm(request, RepayHolding(request, {"先物買", "先物売"}, request.Value("PositionId")))
+            Case "/ap/pc/trade/orderderiv/neworderconfirm", "/ap/pc/trade/orderderiv/paymentorderconfirm"
+                Return FutureConfirm(request, path.Contains("payment"))
+            Case "/ap/pc/trade/orderderiv/neworderexecute", "/ap/pc/trade/orderderiv/paymentorderexecute"
+                Return Execute(request)
+            Case "/ap/pc/trade/orderderiv/positionlist"
+                Return FuturePositions()
+            Case "/ap/pc/trade/orderderiv/orderlist"
+                Return FutureOrderList()
+            Case "/ap/pc/trade/orderderiv/cancelorder"
+                Return FutureCancelForm(request)
         End Select
         Return Nothing
     End Function
@@ -230,9 +246,9 @@ Public Class Broker4
     End Function
 
     ''' <summary>An order waiting on its confirm page, kept in the session under its GUID.</summary>
-    Private Function Pending(ByVal request As SiteRequest, ByVal code As String, ByVal side As String, ByVal kind As String, ByVal accountType As String, ByVal quantity As Long, ByVal price As Decimal, ByVal holdingId As Integer) As String
+    Private Function Pending(ByVal request As SiteRequest, ByVal code As String, ByVal side As String, ByVal kind As String, ByVal accountType As String, ByVal quantity As Long, ByVal price As Decimal, ByVal holdingId As Integer, Optional ByVal symbol As String = "") As String
         Dim guid = Site.Token(16)
-        request.Session.Values("GUID:" & guid) = String.Join(vbTab, {code, side, kind, accountType, CStr(quantity), price.ToString(Globalization.CultureInfo.InvariantCulture), CStr(holdingId)})
+        request.Session.Values("GUID:" & guid) = String.Join(vbTab, {code, side, kind, accountType, CStr(quantity), price.ToString(Globalization.CultureInfo.InvariantCulture), CStr(holdingId), symbol})
         Return guid
     End Function
 
@@ -285,6 +301,7 @@ Public Class Broker4
             If holding Is Nothing Then Throw New ArgumentException("該当する建玉がありません。")
             order = Account.PlaceRepay(holding, f(1), f(2), CLng(f(4)), price)
         End If
+        If f(7) <> "" Then orderSymbols(order.Id) = f(7)
         request.Session.Values.Remove(key)
         Return Html("注文完了", "<p class=""msg"">ご注文を受け付けました。</p>" & vbLf & "<p>注文番号：" & order.Id & "</p>")
     End Function
@@ -359,8 +376,8 @@ Public Class Broker4
     End Function
 
     ''' <summary>The holding a repay form is for: the session remembers it for the form's post.</summary>
-    Private Function RepayHolding(ByVal request As SiteRequest, ByVal kinds As String()) As Holding
-        Dim holding = Account.FindHolding(CInt(Val(request.Value("Id"))))
+    Private Function RepayHolding(ByVal request As SiteRequest, ByVal kinds As String(), ByVal id As String) As Holding
+        Dim holding = Account.FindHolding(CInt(Val(id)))
         If holding Is Nothing OrElse Not kinds.Contains(holding.Kind) Then Throw New ArgumentException("該当する建玉がありません。")
         If holding.Free <= 0 Then Throw New ArgumentException("返済可能数量がありません。")
         Return holding
@@ -376,7 +393,7 @@ Public Class Broker4
     End Function
 
     Private Function RepayForm(ByVal request As SiteRequest, ByVal folder As String, ByVal prefix As String, ByVal winId As String) As String
-        Dim holding = RepayHolding(request, RepayKinds(prefix))
+        Dim holding = RepayHolding(request, RepayKinds(prefix), request.Value("Id"))
         request.Session.Values("holding") = CStr(holding.Id)
         Dim q = Market.Find(holding.Code)
         Dim sb As New StringBuilder()
@@ -498,6 +515,247 @@ Public Class Broker4
         Account.Cancel(order)
         request.Session.Values.Remove(key)
         Return Html("取消完了", "<p class=""msg"">取消を受け付けました。</p>")
+    End Function
+
+    ' ---- futures (PC site) ----------------------------------------------------------------------
+
+    ''' <summary>The contract month of each futures order (holdings from the data file are in the near month).</summary>
+    Private ReadOnly orderSymbols As New Dictionary(Of Integer, String)
+
+    ''' <summary>A futures contract: the issue, its month and its last trading day.</summary>
+    Private Class Contract
+        Public Code As String
+        Public Month As Date
+        Public ReadOnly Property Symbol As String
+            Get
+                Return "1" & Month.ToString("yyMM") & Product(Code)
+            End Get
+        End Property
+        Public ReadOnly Property LastDay As Date
+            Get
+                Dim d = New Date(Month.Year, Month.Month, 1)
+                While d.DayOfWeek <> DayOfWeek.Friday
+                    d = d.AddDays(1)
+                End While
+                Return d.AddDays(6)
+            End Get
+        End Property
+        Public ReadOnly Property Name As String
+            Get
+                Return FutureName(Code) & " " & Month.ToString("MM")
+            End Get
+        End Property
+    End Class
+
+    Private Shared Function Product(ByVal code As String) As String
+        Select Case code
+            Case "1006" : Return "0018"
+            Case "1005" : Return "0019"
+            Case "1009" : Return "0011"
+        End Select
+        Return "0000"
+    End Function
+
+    Private Shared Function FutureName(ByVal code As String) As String
+        Select Case code
+            Case "1006" : Return "日経平均先物"
+            Case "1005" : Return "日経225mini"
+            Case "1009" : Return "東証マザーズ先物"
+        End Select
+        Return code
+    End Function
+
+    ''' <summary>The near and the next quarterly months of each futures issue in the data file.</summary>
+    Private Function Contracts() As List(Of Contract)
+        Dim near = New Date(Date.Today.Year, Date.Today.Month, 1)
+        While near.Month Mod 3 <> 0
+            near = near.AddMonths(1)
+        End While
+        Dim list As New List(Of Contract)
+        For Each code In {"1006", "1005", "1009"}
+            If Market.Find(code) Is Nothing Then Continue For
+            list.Add(New Contract With {.Code = code, .Month = near})
+            list.Add(New Contract With {.Code = code, .Month = near.AddMonths(3)})
+        Next
+        Return list
+    End Function
+
+    Private Function FindContract(ByVal symbol As String) As Contract
+        Dim c = Contracts().FirstOrDefault(Function(x) x.Symbol = symbol)
+        If c Is Nothing Then Throw New ArgumentException("銘柄が正しくありません。")
+        Return c
+    End Function
+
+    Private Function NearContract(ByVal code As String) As Contract
+        Return Contracts().First(Function(x) x.Code = code)
+    End Function
+
+    Private Function OrderContract(ByVal o As Order) As Contract
+        Dim symbol As String = Nothing
+        If orderSymbols.TryGetValue(o.Id, symbol) Then Return FindContract(symbol)
+        Return NearContract(o.Code)
+    End Function
+
+    Private Function FutureBoard() As String
+        Dim sb As New StringBuilder("<table class=""board"">" & vbLf)
+        For Each c In Contracts()
+            sb.Append("<tr><td class=""s b2"" align=""center"">" & c.Month.ToString("yyyy/MM") & "月限</td><td>" & FutureName(c.Code) & "</td><td><a href='/ap/PC/Trade/OrderDeriv/NewOrder?Symbol=" & c.Symbol & "&Exchange=23'>新規</a></td></tr>" & vbLf)
+        Next
+        Return Html("先物・オプション", sb.Append("</table>").ToString())
+    End Function
+
+    ''' <summary>The new or repay order page of a contract: the quote (ids such as _CurrentPrice), best ask and bid, buying power.</summary>
+    Private Function FutureOrderForm(ByVal request As SiteRequest, ByVal holding As Holding) As String
+        Dim c = If(holding Is Nothing, FindContract(request.Value("Symbol")), NearContract(holding.Code))
+        Dim q = Market.Find(c.Code)
+        Dim unit = If(c.Code = "1009", "Ｐ", "円")
+        Dim change = If(q.Change > 0, "+" & N(q.Change), N(q.Change))
+        Dim sb As New StringBuilder()
+        sb.Append("<h2>" & c.Name & "月限 (最終売買日 " & c.LastDay.ToString("yyyy/MM/dd") & ")</h2>" & vbLf)
+        sb.Append("<div>単位：1枚</div>" & vbLf & "<table class=""quote"">" & vbLf)
+        sb.Append("<tr><td>制限値幅</td><td>：" & N(q.LimitLow) & unit & "～" & N(q.LimitHigh) & unit & "</td></tr>" & vbLf)
+        sb.Append("<tr><td>現値</td><td><span id=""Quote_CurrentPrice"">" & N(q.Price) & "</span> <span>[" & Date.Now.ToString("HH:mm") & "]</span></td></tr>" & vbLf)
+        sb.Append("<tr><td>前日比</td><td><span id=""Quote_Change"">" & change & "</span></td></tr>" & vbLf)
+        sb.Append("<tr><td>売買高</td><td><span id=""Quote_TradingVolume"">" & N(q.Volume) & "</span></td></tr>" & vbLf)
+        sb.Append("<tr><td>始値</td><td><span id=""Quote_OpeningPrice"">" & N(q.Open) & "</span></td></tr>" & vbLf)
+        sb.Append("<tr><td>高値</td><td><span id=""Quote_HighPrice"">" & N(q.High) & "</span></td></tr>" & vbLf)
+        sb.Append("<tr><td>安値</td><td><span id=""Quote_LowPrice"">" & N(q.Low) & "</span></td></tr>" & vbLf)
+        sb.Append("</table>" & vbLf & "<table class=""ita"">" & vbLf)
+        sb.Append("<tr><td>売気</td><td id=""Quote_AskPrice"">" & N(q.Asks(0).Price) & "</td><td>[" & N(q.Asks(0).Quantity) & "]</td></tr>" & vbLf)
+        sb.Append("<tr><td>買気</td><td id=""Quote_BitPrice"">" & N(q.Bids(0).Price) & "</td><td>[" & N(q.Bids(0).Quantity) & "]</td></tr>" & vbLf)
+        sb.Append("</table>" & vbLf)
+        sb.Append("<div>新規建玉可能額&nbsp;" & N(Account.BuyingPower) & "円</div>" & vbLf)
+        sb.Append("<form name=""OrderDeriv"" method=""post"" action=""/ap/PC/Trade/OrderDeriv/" & If(holding Is Nothing, "NewOrderConfirm", "PaymentOrderConfirm") & """>" & vbLf)
+        For Each name In {"__kott", "MarginRequirement", "OptionSellTradeLimit.Value", "OptionBuyTradeLimit.Value", "FutureTradeLimit.Value"}
+            sb.Append(Hidden(name, "0"))
+        Next
+        sb.Append(Hidden("InsAndQuote.InstrumentDeriv.Symbol", c.Symbol))
+        sb.Append(Hidden("InsAndQuote.InstrumentDeriv.SymbolName", c.Name))
+        sb.Append(Hidden("InsAndQuote.InstrumentDeriv.SecurityType", "103"))
+        sb.Append(Hidden("InsAndQuote.InstrumentDeriv.TradeEnd", c.LastDay.ToString("yyyyMMdd")))
+        sb.Append(Hidden("InsAndQuote.InstrumentDeriv.Exchange", "23"))
+        sb.Append(Hidden("InsAndQuote.InstrumentDeriv.StandardTradeUnit", "1"))
+        sb.Append(Hidden("InsAndQuote.InstrumentDeriv.PriceDecimalPointPosition", "0"))
+        sb.Append(Hidden("NewOrPaymentFlag", If(holding Is Nothing, "NEW", "PAYMENT")))
+        sb.Append(Hidden("KabuStationLogoutExecEnable", "0"))
+        sb.Append(Hidden("PosSumSideCode", "0"))
+        If holding IsNot Nothing Then
+            sb.Append(Hidden("BaseDate", holding.OpenDate.ToString("yyyyMMdd")))
+            sb.Append(Hidden("GroupDateType", "0"))
+            sb.Append(Hidden("BuySell", If(holding.Kind = "先物買", "1", "2")))
+            sb.Append(Hidden("PosSumRemainderQty", CStr(holding.Free)))
+            sb.Append("<input id=""positionList_0__PositionId"" name=""positionList[0].PositionId"" type=""hidden"" value=""" & holding.Id & """>" & vbLf)
+            sb.Append("<input id=""positionList_0__RemainderQty"" name=""positionList[0].RemainderQty"" type=""hidden"" value=""" & holding.Free & """>" & vbLf)
+            sb.Append("<input id=""positionList_0__OrderQty"" name=""positionList[0].OrderQty"" type=""text"" value=""" & holding.Free & """>" & vbLf)
+            sb.Append("<input id=""positionList_0__SelectFlag"" name=""positionList[0].SelectFlag"" type=""hidden"" value=""true"">" & vbLf)
+        End If
+        sb.Append(Hidden("effectiveDayViewModel.EffectiveStartDay", Date.Today.ToString("yyyyMMdd")))
+        sb.Append(Hidden("effectiveDayViewModel.EffectiveEndDay_Today", Date.Today.ToString("yyyyMMdd")))
+        sb.Append(LimitSelect())
+        sb.Append("</form>")
+        Return Html(If(holding Is Nothing, "先物新規注文", "先物返済注文"), sb.ToString())
+    End Function
+
+    Private Shared Function FuturePrice(ByVal request As SiteRequest) As Decimal
+        Select Case request.Value("FrontOrderType")
+            Case "20" : Return CDec(request.Value("sashineConditions.Price"))
+            Case "40" : Return CDec(request.Value("wSashineViewModel.BeforeTriggerHitPrice"))
+        End Select
+        Return 0D
+    End Function
+
+    Private Function FutureConfirm(ByVal request As SiteRequest, ByVal repay As Boolean) As String
+        Dim c = FindContract(request.Value("InsAndQuote.InstrumentDeriv.Symbol"))
+        Dim q = Market.Find(c.Code)
+        Dim quantity = CLng(Val(request.Value("Qty")))
+        Dim p = FuturePrice(request)
+        If quantity <= 0 Then Throw New ArgumentException("数量が正しくありません。")
+        If p > 0 AndAlso (p < q.LimitLow OrElse p > q.LimitHigh) Then Throw New ArgumentException("注文単価が値幅制限の範囲外です。")
+        Dim side As String
+        Dim guid As String
+        If repay Then
+            Dim holding = RepayHolding(request, {"先物買", "先物売"}, request.Value("positionList[0].PositionId"))
+            If quantity > holding.Free Then Throw New ArgumentException("返済可能数量を超えています。")
+            side = If(holding.Kind = "先物買", "売", "買")
+            guid = Pending(request, c.Code, side, "先物返済", holding.AccountType, quantity, p, holding.Id, c.Symbol)
+        Else
+            side = If(request.Value("BuySell") = "1", "売", "買")
+            guid = Pending(request, c.Code, side, "先物新規", "一般", quantity, p, 0, c.Symbol)
+        End If
+        Dim sb As New StringBuilder()
+        sb.Append("<table class=""confirm"">" & vbLf & "<tr><th>銘柄</th><td>" & c.Name & "月限</td></tr>" & vbLf)
+        sb.Append("<tr><th>売買</th><td>" & side & "</td></tr>" & vbLf & "<tr><th>数量</th><td>" & quantity & "枚</td></tr>" & vbLf)
+        sb.Append("<tr><th>価格</th><td>" & If(p = 0, "成行", N(p)) & "</td></tr>" & vbLf & "</table>" & vbLf)
+        sb.Append("<form name=""OrderDeriv"" method=""post"" action=""/ap/PC/Trade/OrderDeriv/" & If(repay, "PaymentOrderExecute", "NewOrderExecute") & """>" & vbLf)
+        sb.Append(Hidden("__kott", "0"))
+        sb.Append(Hidden("SymbolName", c.Name))
+        sb.Append(Hidden("BuySellName", side))
+        sb.Append(Hidden("Quantity", CStr(quantity)))
+        sb.Append(Hidden("submit_param.Symbol", c.Symbol))
+        sb.Append(Hidden("submit_param.BuySell", If(side = "売", "1", "2")))
+        sb.Append(Hidden("submit_param.Quantity", CStr(quantity)))
+        sb.Append(Hidden("submit_param.Price", p.ToString(Globalization.CultureInfo.InvariantCulture)))
+        sb.Append(Hidden("submit_param.FrontOrderType", request.Value("FrontOrderType")))
+        sb.Append(Hidden("WINID_MEMBERS_TRADE_" & If(repay, "FUTURESPAYMENT", "FUTURESNEW"), "OD"))
+        sb.Append(Hidden("GUID", guid))
+        sb.Append("取引パスワード <input type=""password"" name=""Password"" size=""12"">" & vbLf & "</form>")
+        Return Html("注文確認", sb.ToString())
+    End Function
+
+    ''' <summary>
+    ''' The futures positions: one table line, 35 '&gt;' pieces a row, three lines below the header
+    ''' that carries 返済; each row also reads as the detail-link pattern of the repay list.
+    ''' </summary>
+    Private Function FuturePositions() As String
+        Dim sb As New StringBuilder()
+        For Each h In Account.Holdings.Where(Function(x) x.Kind = "先物買" OrElse x.Kind = "先物売")
+            Dim c = NearContract(h.Code)
+            Dim q = Market.Find(h.Code)
+            Dim side = Mid(h.Kind, 3, 1)
+            Dim profit = (q.Price - h.Price) * h.Quantity * If(side = "買", 1, -1)
+            Dim link = "<a href=""/ap/PC/Trade/OrderDeriv/PaymentOrder?Symbol=" & c.Symbol & "&PositionId=" & h.Id & """"
+            sb.Append(Row({"<tr", "<td class=""m b2""", "<a href=""/ap/PC/Trade/OrderDeriv/FuturesDetail?Symbol=" & c.Symbol & "&SecurityType=103""", c.Name & "</a",
+                           "<span class=""h""", c.Name & "</span", "先物</td", "<td class=""c""", "<div", "<span", "<FONT COLOR=""#FF0000""", side & "</FONT",
+                           "</span", "</div", "</td", "<td class=""m b2""", c.LastDay.ToString("yyyy/MM/dd") & "</td", "<td class=""r""", "<div class=""m b2""",
+                           h.Quantity & "枚</div", "</td", "<td class=""m b2""", N(q.Price) & "円<br", N(h.Price) & "円</td", "<td class=""r""",
+                           "<FONT COLOR=""#FF0000""", profit & "</FONT", "</td", "<td class=""c""", link, "返済</a", "</td",
+                           "<td class=""c""", h.OpenDate.ToString("yyyy/MM/dd") & "</td", "</tr"}))
+        Next
+        Return Html("先物建玉一覧", "<table class=""list"">" & vbLf &
+                    "<tr><th>銘柄</th><th>売買</th><th>限月</th><th>建玉数</th><th>現値/建単価</th><th>評価損益</th><th>返済</th><th>建日</th></tr>" & vbLf &
+                    "</table>" & vbLf & "<table class=""data"">" & vbLf & sb.ToString() & vbLf & "</table>")
+    End Function
+
+    Private Function FutureOrderList() As String
+        Dim sb As New StringBuilder("<table class=""orders"">" & vbLf)
+        For Each o In Account.Orders.Where(Function(x) x.Kind.StartsWith("先物")).OrderByDescending(Function(x) x.Id)
+            Dim c = OrderContract(o)
+            sb.Append("<TR class=""m""><TD><a href=""FuturesDetail?SecurityType=103&Market=23"">" & c.Name & "</a></TD>" &
+                      "<TD><FONT COLOR=""#FF0000"">" & o.Side & "</FONT></TD><TD><FONT COLOR=""#000000"">" & If(o.Kind = "先物新規", "新規", "返済") & "</FONT></TD>" &
+                      "<TD ALIGN=""right"">" & o.Quantity & "枚</TD><TD ALIGN=""right"">" & If(o.Price > 0, "指値<br>" & N(o.Price) & "円", "成行") & "</TD>" &
+                      "<TD ALIGN=""center"">" & o.Placed.ToString("MM月dd日 HH:mm") & "</TD><TD><a href=""OrderDetail?OrderId=" & o.Id & """>" & o.Status & "</a></TD>" &
+                      "<TD><A HREF=""CancelOrder?OrderId=" & o.Id & """>取消</A></TD></TR>" & vbLf)
+        Next
+        Return Html("先物注文照会", sb.Append("</table>").ToString())
+    End Function
+
+    Private Function FutureCancelForm(ByVal request As SiteRequest) As String
+        Dim order = Account.FindOrder(CInt(Val(request.Value("OrderId"))))
+        If order Is Nothing OrElse Not order.Kind.StartsWith("先物") Then Throw New ArgumentException("該当する注文がありません。")
+        Dim guid = Site.Token(16)
+        request.Session.Values("CANCEL:" & guid) = CStr(order.Id)
+        Dim c = OrderContract(order)
+        Dim sb As New StringBuilder()
+        sb.Append("<table class=""confirm"">" & vbLf & "<tr><th>銘柄</th><td>" & c.Name & "月限</td></tr>" & vbLf & "<tr><th>数量</th><td>" & order.Quantity & "枚</td></tr>" & vbLf & "</table>" & vbLf)
+        sb.Append("<form name=""OrderDeriv"" method=""post"" action=""/ap/PC/Trade/OrderDeriv/CancelOrderExecute"">" & vbLf)
+        sb.Append(Hidden("OrderID", CStr(order.Id)))
+        sb.Append(Hidden("Instrument.Symbol", c.Symbol))
+        sb.Append(Hidden("OrderQty", CStr(order.Quantity)))
+        sb.Append(Hidden("Side", If(order.Side = "売", "1", "2")))
+        sb.Append(Hidden("WINID_MEMBERS_TRADE_FUTURESEDIT", "OD"))
+        sb.Append(Hidden("GUID", guid))
+        sb.Append("取引パスワード <input type=""password"" name=""Password"" size=""12"">" & vbLf & "</form>")
+        Return Html("先物注文取消", sb.ToString())
     End Function
 
     Private ReadOnly Property Market As Market
