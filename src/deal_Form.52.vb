@@ -15,7 +15,7 @@ Partial Friend Class deal_Form
         ' ignored.
         If eventArgs.Button = 1 Then
             ' Rows 0 and 1 are never treated as positions. Data rows start at grid row 2, which
-            ' maps to Positionlist(1) through Row - 1 below.
+            ' maps to Positionlist(VScroll2.Value + 1) through VScroll2.Value + Row - 1 below.
             If MSFlexGrid2.Row >= 2 Then
                 MSFlexGrid2.Col = 0
                 ' Only rows whose first column starts with "https" are acted on. Setting Col to 0
@@ -44,7 +44,7 @@ Partial Friend Class deal_Form
                     DdeDisConnect(1)
 
                     'クリックした列の記録
-                    PositionlistClickIndex = MSFlexGrid2.Row - 1
+                    PositionlistClickIndex = VScroll2.Value + MSFlexGrid2.Row - 1
 
                     '建玉一覧（検索結果）のクリックでログアウト抑止を一時停止
                     If administratorpasscheck = True Then

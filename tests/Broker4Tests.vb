@@ -230,6 +230,36 @@ Public Class Broker4Tests
         Assert.False(Ui.Run(Function() form.oder2_Command.Visible))
     End Sub
 
+    <Fact>
+    Public Sub ClickOnAScrolledHoldingOpensThatHolding()
+        SearchHoldings(0, 0)
+        Ui.Run(Sub() form.VScroll2.Value = 1)
+        Harness.Invoke(form, "VScroll2_Scroll", form.VScroll2, New ScrollEventArgs(ScrollEventType.EndScroll, 1))
+        Assert.Equal("200", Cell(form.MSFlexGrid2, 2, 4))
+        ClickRow(form.MSFlexGrid2, 2)
+        Ui.Run(Sub()
+                   Assert.Equal("200", form.orderValue2_Text.Text)
+                   Assert.Equal("200 株", form.stockValue2_Label.Text)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ReceiptOrderTakesTheWholeMarginHolding()
+        SearchHoldings(2, 1)
+        Assert.Equal({"返済（現引）", "6501", "100"}, {1, 2, 4}.Select(Function(c) Cell(form.MSFlexGrid2, 2, c)))
+        ClickRow(form.MSFlexGrid2, 2)
+        Assert.Equal("返済（現引）", Text(form.tradeType2_Label))
+        Ui.Reply(MsgBoxResult.Yes)
+        Harness.Click(form.oder2_Command)
+        Assert.Contains(",返済注文,", LogLines("SUCCESS").Single())
+        SearchOrders(1)
+        Dim row = GridRows(form.MSFlexGrid1, 5).IndexOf("現引き") + 2
+        Assert.Equal({"6501", "特定", "100"}, {3, 6, 7}.Select(Function(c) Cell(form.MSFlexGrid1, row, c)))
+        Ui.Reply(MsgBoxResult.Yes)
+        ClickRow(form.MSFlexGrid1, row)
+        Assert.Contains(",取消注文,", LogLines("SUCCESS").Last())
+    End Sub
+
     ' ---- 注文照会・取消 -------------------------------------------------------------------------
 
     <Fact>
