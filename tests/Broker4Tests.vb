@@ -175,6 +175,26 @@ Public Class Broker4Tests
         Assert.EndsWith(",新規注文,取引パスワードが正しくありません。", LogLines("ERROR")(0))
     End Sub
 
+    <Fact>
+    Public Sub ExpiredSessionShowsTheSiteMessage()
+        Harness.Invoke(form, "subLogout4")
+        Assert.Equal({"株てくおーと（カブドットコム証券）: ログインの有効期限が切れました。再度ログインしてください。"}, Search("6501"))
+        Assert.Equal("", Text(form.meigara_search_code_Text))
+    End Sub
+
+    <Fact>
+    Public Sub ExpiredSessionLogsInAgainDuringAutoTrading()
+        Harness.Invoke(form, "subLogout4")
+        Ui.Run(Sub()
+                   Harness.SetField(form, "TimerAction", True)
+                   Harness.SetField(form, "AutoDealMsgControl", True)
+               End Sub)
+        Assert.Empty(Search("6501"))
+        Assert.True(CBool(Harness.Field(form, "LoginSuccess")))
+        Search("6501")
+        Assert.Equal("日立製作所", Text(form.meigaramei))
+    End Sub
+
     ' ---- 返済注文 ---------------------------------------------------------------------------
 
     <Fact>
