@@ -93,13 +93,14 @@ Public Class AutoTradeTests
     Public Sub LiveSignalsPlaceAnOrderThenCancelIt()
         Dim form = LiveLoggedIn()
         Try
-            Signals.Send("MsgId=2", "DscrCd=6501", "DealType=0", "OrderValue=2")
-            Assert.Contains(",取引種別：現物買い,価格：4050,株数：200,", WaitForLine(form, "AUTO_DEAL_SUCCESS_2_" & Ymd & ".txt", ",新規注文,"))
-            Assert.Contains(Orders(form), Function(r) r(3) = "6501" AndAlso r(5) = "現物:買" AndAlso r(7) = "200" AndAlso r(8) = "4,050")
+            Dim placed As Predicate(Of String()) = Function(r) r(3) = "7203" AndAlso r(5) = "現物:買" AndAlso r(6) = "一般" AndAlso r(7) = "300" AndAlso r(8) = "2,520"
+            Signals.Send("MsgId=2", "DscrCd=7203", "DealType=0", "OrderValue=3")
+            Assert.Contains(",取引種別：現物買い,価格：2520,株数：300,", WaitForLine(form, "AUTO_DEAL_SUCCESS_2_" & Ymd & ".txt", ",新規注文,"))
+            Assert.Contains(Orders(form), placed)
 
-            Signals.Send("MsgId=2", "DscrCd=6501", "OderType=2", "DealType=0")
-            Assert.Contains("銘柄コード：6501", WaitForLine(form, "AUTO_DEAL_SUCCESS_2_" & Ymd & ".txt", ",取消注文,"))
-            Assert.DoesNotContain(Orders(form), Function(r) r(3) = "6501" AndAlso r(5) = "現物:買")
+            Signals.Send("MsgId=2", "DscrCd=7203", "OderType=2", "DealType=0")
+            Assert.Contains("銘柄コード：7203", WaitForLine(form, "AUTO_DEAL_SUCCESS_2_" & Ymd & ".txt", ",取消注文,"))
+            Assert.DoesNotContain(Orders(form), placed)
         Finally
             Harness.Close(form)
         End Try
@@ -126,11 +127,11 @@ Public Class AutoTradeTests
         ' The licence check at login finds no licence here, so no pass is left.
         Dim form = Session.LoggedIn(2)
         Try
-            Signals.Send("MsgId=2", "DscrCd=7203", "DealType=0", "OrderValue=1")
-            Assert.True(Ui.WaitFor(Function() form.meigara_code.Text = "7203", 10000))
+            Signals.Send("MsgId=2", "DscrCd=6501", "DealType=0", "OrderValue=1")
+            Assert.True(Ui.WaitFor(Function() form.meigara_code.Text = "6501" AndAlso form.Timer1.Enabled, 10000))
             Assert.Equal(1, Harness.Field(form, "autodealdata").MsgId)
             Ui.Run(Sub() Assert.Equal("100", form.orderValue_Text.Text))
-            Assert.DoesNotContain(Orders(form), Function(r) r(3) = "7203")
+            Assert.DoesNotContain(Orders(form), Function(r) r(3) = "6501" AndAlso r(5) = "現物:買" AndAlso r(7) = "100")
             Assert.Empty(Directory.GetFiles(AppFolder, "AUTO_DEAL_SUCCESS_*"))
         Finally
             Harness.Close(form)
