@@ -3,42 +3,352 @@ Option Explicit On
 Partial Friend Class deal_Form
     Inherits System.Windows.Forms.Form
 
+    '-----------------------------------------------------------------------------------------
+    '        楽天証券 (company id 1)
+    '-----------------------------------------------------------------------------------------
+
+    ''' <summary>
+    ''' Logs in to the member site: the login page's form (loginform), the id and password posted to
+    ''' its action, then the session (BV_SessionID, BV_EngineID) from the links of the page that
+    ''' follows, basedir and the site's date. A page without a session id is a refused login.
+    ''' </summary>
     Private Sub subLogin1()
+        Dim strURI As String
+
+        strURI = BrokerUrl(1) & "/ITS/V_ACT_Login.html"
+        Call GetoHttp(strURI, "Get_Login1")
+        If oHttpStatus = False Then
+            Exit Sub
+        End If
+
+        Call subGetAction(ObjWebResponse)
+        sendparm = "loginid=" & System.Web.HttpUtility.UrlEncode(LoginId_Text(calvafencompanyid - 1).Text) & "&passwd=" & System.Web.HttpUtility.UrlEncode(LoginPassWord_Text(calvafencompanyid - 1).Text)
+        strURI = BrokerUrl(1) & actionstring
+        Call PostoHttp(strURI, sendparm, "Post_Login1")
+        If oHttpStatus = False Then
+            Exit Sub
+        End If
+
+        Call subGetSessionID(ObjWebResponse)
+        If SessionID = "" Then
+            MsgBox("ログインできませんでした。ログインＩＤとパスワードを確認して下さい。（楽天証券）", MsgBoxStyle.Exclamation, "株てくおーと")
+            Exit Sub
+        End If
+
+        basedir = BrokerUrl(1)
+        Call subGetDate(ObjWebResponse)
+        LoginSuccess = True
     End Sub
 
+    ''' <summary>
+    ''' Mails the buying power when YoryokuMailSend is set, then requests the logout page. A
+    ''' session that has already ended only gets the site's page back.
+    ''' </summary>
     Private Sub subLogout1()
+        Dim strURI As String
+        Dim ReturnCode As Integer
+
+        If YoryokuMailSend = True Then
+            strURI = basedir & "/app/Yoryoku.do" & fncBvSession1()
+            Call GetoHttp(strURI, "Get_Yoryoku1")
+            Call subGetYoryoku(ObjWebResponse)
+            Call Contract_Mail_Send2("ログアウト情報（楽天証券）", "現物買付余力：" & StkYoryoku & " 円" & vbNewLine & "信用新規建余力：" & MrgYoryoku & " 円", ReturnCode)
+        End If
+
+        strURI = basedir & "/app/MhLogout.do" & fncBvSession1()
+        Call GetoHttp(strURI, "Get_Logout1")
     End Sub
 
+    ''' <summary>The session part of a member-site URL, as the site's own links carry it.</summary>
+    Private Function fncBvSession1() As String
+        fncBvSession1 = ";BV_SessionID=" & SessionID & ";BV_EngineID=" & EngineID
+    End Function
+
+    ''' <summary>
+    ''' Fetches the order-entry page of a stock (現物) or margin (信用) code and fills the tab. A
+    ''' page without the code's fields (an unknown code) clears the search box through meigaracode.
+    ''' </summary>
     Private Sub subSearch11(ByRef meigaracode As String)
+        Dim strURI As String
+        Dim tmp As String
+
+        If Deal_Option(1).Checked = True Then
+            strURI = basedir & "/app/MgnNew.do" & fncBvSession1() & "?dscrCd=" & meigaracode
+        Else
+            strURI = basedir & "/app/StkNew.do" & fncBvSession1() & "?dscrCd=" & meigaracode
+        End If
+        Call GetoHttp(strURI, "Get_NewOrder1")
+
+        parm(1) = "dscrCd"
+        parmcount = 1
+        tmp = fncGetSendParm(ObjWebResponse)
+        If oHttpStatus = False Or getparmcount = 0 Then
+            If oHttpStatus = True And AutoDealMsgControl = False Then
+                MsgBox("銘柄コードが不正です。", MsgBoxStyle.Exclamation, "株てくおーと")
+            End If
+            Call new_order_deal_init()
+            meigaracode = ""
+            Exit Sub
+        End If
+
+        meigara_code.Text = outvalue(1)
+        Call new_order_form_Change(ObjWebResponse)
     End Sub
 
+    ''' <summary>
+    ''' Places the new order shown on the tab: the entry page's fields (1000 cash, 2000 margin) with
+    ''' the tab's values posted to its action, then the confirm page's fields (1100, 2100) with the
+    ''' trading password; the result is logged.
+    ''' </summary>
     Private Sub subOder11()
+        Dim pageid As Short
+
+        If Deal_Option(1).Checked = True Then
+            pageid = 2000
+        Else
+            pageid = 1000
+        End If
+
+        sendparm = fncMakeSendParm(NewOrderFormResponseText, pageid)
+        Call subNewOderFormSendParm()
+        Call subGetAction(NewOrderFormResponseText)
+        Call PostoHttp(basedir & actionstring, sendparm, "Post_NewOrder1")
+
+        Call subGetAction(ObjWebResponse)
+        If oHttpStatus = False Or actionstring = "" Then
+            Call OutPrintErrInfomation("新規注文", "注文の確認画面を表示できませんでした。")
+            Exit Sub
+        End If
+
+        pageid = pageid + 100
+        sendparm = fncMakeSendParm(ObjWebResponse, pageid) & "&password=" & System.Web.HttpUtility.UrlEncode(DealPassWord_Text(calvafencompanyid - 1).Text)
+        Call PostoHttp(basedir & actionstring, sendparm, "Post_NewOrderConfirm1")
+
+        If oHttpStatus = True And InStr(ObjWebResponse, "ご注文を受け付けました") > 0 Then
+            Call OutPrintSuccessInfomation("新規注文," & fncNewOderFormInfomation(), "注文を受け付けました。")
+        Else
+            Call OutPrintErrInfomation("新規注文", "注文が受け付けられませんでした。")
+        End If
     End Sub
 
+    ''' <summary>
+    ''' Lists the holdings of the chosen kind (現物売, 信用返, 現引渡) and account, and writes the
+    ''' 持ち株情報 files.
+    ''' </summary>
     Private Sub subSearch21()
+        Dim strURI As String
+        Dim accountIndex As Short
+
+        ' position_order_deal_init puts the account combo back to its first entry; the chosen
+        ' account is kept.
+        accountIndex = accountCd2_Combo.SelectedIndex
+        Call position_order_deal_init()
+        accountCd2_Combo.SelectedIndex = accountIndex
+
+        If Deal2_Option(0).Checked = True Then
+            strURI = basedir & "/app/StkPositionList.do" & fncBvSession1() & "?accountCd=" & accountIndex
+        ElseIf Deal2_Option(1).Checked = True Then
+            strURI = basedir & "/app/MgnPositionList.do" & fncBvSession1() & "?accountCd=" & accountIndex & "&dealKind=repay"
+        Else
+            strURI = basedir & "/app/MgnPositionList.do" & fncBvSession1() & "?accountCd=" & accountIndex & "&dealKind=receipt"
+        End If
+        Call GetoHttp(strURI, "Get_PositionList1")
+        Call position_lst_form_Change(ObjWebResponse, oHttpStatus)
     End Sub
 
+    ''' <summary>
+    ''' Opens the repay panel for a holding's link: its page fills the panel (idx is the 建日
+    ''' selection to keep on a refresh, -1 at first).
+    ''' </summary>
     Private Sub ShowPositionOrderForm(ByRef https As String, ByRef Value As String, ByVal idx As Short)
+        Dim tmp As String
+
+        PositionOrderhttps = https
+        PositionOrderValue = Value
+
+        Call GetoHttp(https, "Get_PositionOrder1")
+        parm(1) = "dscrCd"
+        parmcount = 1
+        tmp = fncGetSendParm(ObjWebResponse)
+        If oHttpStatus = False Or getparmcount = 0 Then
+            Exit Sub
+        End If
+
+        Call position_order_form_Change(ObjWebResponse, Value, idx)
+        Call position_order_deal_visibletrue()
     End Sub
 
+    ''' <summary>
+    ''' Places the repay order on the panel: the repay page's fields (3000 現物売, 4000 信用返済,
+    ''' 5000 現引, 6000 現渡) with the panel's values, then the confirm page's fields (x100) with the
+    ''' trading password; the result is logged.
+    ''' </summary>
     Private Sub subOoder21()
+        Dim pageid As Short
+
+        If Deal2_Option(0).Checked = True Then
+            pageid = 3000
+        ElseIf Deal2_Option(1).Checked = True Then
+            pageid = 4000
+        ElseIf ReceiptDeliverytradeType = 3 Then
+            pageid = 5000
+        Else
+            pageid = 6000
+        End If
+
+        sendparm = fncMakeSendParm(PositionOrderFormResponseText, pageid)
+        Call subPositionOderFormSendParm()
+        Call subGetAction(PositionOrderFormResponseText)
+        Call PostoHttp(basedir & actionstring, sendparm, "Post_PositionOrder1")
+
+        Call subGetAction(ObjWebResponse)
+        If oHttpStatus = False Or actionstring = "" Then
+            Call OutPrintErrInfomation("返済注文", "注文の確認画面を表示できませんでした。")
+            Exit Sub
+        End If
+
+        pageid = pageid + 100
+        sendparm = fncMakeSendParm(ObjWebResponse, pageid) & "&password=" & System.Web.HttpUtility.UrlEncode(DealPassWord_Text(calvafencompanyid - 1).Text)
+        Call PostoHttp(basedir & actionstring, sendparm, "Post_PositionOrderConfirm1")
+
+        If oHttpStatus = True And InStr(ObjWebResponse, "ご注文を受け付けました") > 0 Then
+            Call OutPrintSuccessInfomation("返済注文," & fncPositionOderFormInfomation(), "注文を受け付けました。")
+        Else
+            Call OutPrintErrInfomation("返済注文", "注文が受け付けられませんでした。")
+        End If
     End Sub
 
+    ''' <summary>
+    ''' Lists the orders with the tab's filters (account, period, kind, order, code): the cash list
+    ''' for Deal3 entries whose item data is 0, else the margin list.
+    ''' </summary>
     Private Sub subSearch31()
+        Dim strURI As String
+
+        If Microsoft.VisualBasic.Compatibility.VB6.GetItemData(Deal3_Combo, Deal3_Combo.SelectedIndex) = 0 Then
+            strURI = basedir & "/app/StkOrderList.do" & fncBvSession1()
+        Else
+            strURI = basedir & "/app/MgnOrderList.do" & fncBvSession1()
+        End If
+        strURI = strURI & "?accountCd=" & accountCd3_Combo.SelectedIndex & "&period=" & Period3_Combo.SelectedIndex & "&dealKind=" & Deal3_Combo.SelectedIndex & "&sort=" & Sort3_Combo.SelectedIndex & "&dscrCd=" & System.Web.HttpUtility.UrlEncode(meigara_search_code3_Text.Text)
+        Call GetoHttp(strURI, "Get_OrderList1")
+        Call req_lst_form_Change(ObjWebResponse)
     End Sub
 
     Private Sub subSearch31f()
     End Sub
 End Class
 Partial Friend Class deal_Form
+    ''' <summary>Searches the shown code again (a four-digit code only).</summary>
     Private Sub subRefresh11()
+        refresh_Command.Enabled = False
+        If IsNumeric(meigara_code.Text) And Len(meigara_code.Text) = 4 Then
+            Call subSearch11(meigara_code.Text)
+        Else
+        End If
+        refresh_Command.Enabled = True
     End Sub
+
+    ''' <summary>
+    ''' Reads the order book of Rakuten's order pages into uri, kehaine and kai at indexes 1 to 16,
+    ''' as subGetKehaines does: from five lines after the line whose second "&gt;" field begins
+    ''' with "成行", each line with at least three "&gt;" fields gives one value, taken in turn as
+    ''' sell quantity, price and buy quantity. Asks come first, then bids.
+    ''' </summary>
     Private Sub subGetKehaine(ByRef inputdata As String, ByRef uri() As String, ByRef kehaine() As String, ByRef kai() As String)
+        Dim wklist(10000) As String
+        Dim wklist2(1000) As String
+        Dim wklist3(1000) As String
+        Dim wkstr As String
+        Dim wkint As Short
+        Dim i As Short
+        Dim j As Short
+        Dim cnt As Short
+        Dim maxcnt As Short
+        Dim wkmaxcnt As Short
+        Dim wk3cnt As Short
+
+        token(inputdata, vbLf, wklist, maxcnt)
+        For cnt = 1 To maxcnt
+            wklist2(1) = ""
+            wklist2(2) = ""
+            wklist2(3) = ""
+            token(wklist(cnt), ">", wklist2, wk3cnt)
+            If Mid(wklist2(2), 1, 2) = "成行" Then
+                i = 1
+                j = 1
+                For wkint = (cnt + 5) To maxcnt
+                    token(wklist(wkint), ">", wklist2, wk3cnt)
+                    If wk3cnt >= 3 Then
+                        token(wklist2(2), "<", wklist3, wkmaxcnt)
+                        If IsNumeric(wklist3(1)) Then
+                            wkstr = wklist3(1)
+                        Else
+                            wkstr = ""
+                        End If
+                        If j = 1 Then
+                            uri(i) = wkstr
+                            j = j + 1
+                        ElseIf j = 2 Then
+                            kehaine(i) = wkstr
+                            j = j + 1
+                        Else
+                            kai(i) = wkstr
+                            i = i + 1
+                            j = 1
+                        End If
+                        If i > 16 Then
+                            Exit Sub
+                        End If
+                    End If
+                Next
+                Exit Sub
+            End If
+        Next
     End Sub
+
+    ''' <summary>Asks for confirmation, then cancels a cash order through its cancel page (1200).</summary>
     Private Sub ShowStkCancelForm(ByRef https As String, ByRef Infomation As String, ByRef AccountCd As String, ByRef TradeValue As String)
+        If AutoDealMsgControl = False Then
+            If MsgBox("取り消しますか？" & vbCrLf & Infomation, MsgBoxStyle.YesNo Or MsgBoxStyle.Information Or MsgBoxStyle.DefaultButton2, "株てくおーと") <> MsgBoxResult.Yes Then
+                Exit Sub
+            End If
+        End If
+        Call subCancelOrder1(https, Infomation, 1200)
     End Sub
+
+    ''' <summary>Asks for confirmation, then cancels a margin order through its cancel page (2200).</summary>
     Private Sub ShowMgnCancelForm(ByRef https As String, ByRef Infomation As String, ByRef AccountCd As String, ByRef TradeValue As String)
+        If AutoDealMsgControl = False Then
+            If MsgBox("取り消しますか？" & vbCrLf & Infomation, MsgBoxStyle.YesNo Or MsgBoxStyle.Information Or MsgBoxStyle.DefaultButton2, "株てくおーと") <> MsgBoxResult.Yes Then
+                Exit Sub
+            End If
+        End If
+        Call subCancelOrder1(https, Infomation, 2200)
     End Sub
+
     Private Sub ShowFtCancelForm(ByRef https As String, ByRef Infomation As String, ByRef AccountCd As String, ByRef TradeValue As String)
+    End Sub
+
+    ''' <summary>
+    ''' The cancel page of an order, its fields (pageid) with the trading password posted to its
+    ''' action, and the result logged.
+    ''' </summary>
+    Private Sub subCancelOrder1(ByRef https As String, ByRef Infomation As String, ByVal pageid As Short)
+        Call GetoHttp(https, "Get_Cancel1")
+        Call subGetAction(ObjWebResponse)
+        If oHttpStatus = False Or actionstring = "" Then
+            Call OutPrintErrInfomation("取消注文", "取消画面を表示できませんでした。")
+            Exit Sub
+        End If
+
+        sendparm = fncMakeSendParm(ObjWebResponse, pageid) & "&password=" & System.Web.HttpUtility.UrlEncode(DealPassWord_Text(calvafencompanyid - 1).Text)
+        Call PostoHttp(basedir & actionstring, sendparm, "Post_Cancel1")
+
+        If oHttpStatus = True And InStr(ObjWebResponse, "取消を受け付けました") > 0 Then
+            Call OutPrintSuccessInfomation("取消注文," & Infomation, "注文取り消しを受け付けました。")
+        Else
+            Call OutPrintErrInfomation("取消注文", "注文を取り消せませんでした。")
+        End If
     End Sub
 End Class
