@@ -1,0 +1,140 @@
+''' <summary>Issues 4-6 for 楽天証券 (company id 1): the three trading tabs against the brokers' stand-in.</summary>
+Public Class Broker1Tests
+    Implements IDisposable
+
+    Private ReadOnly form As deal_Form
+
+    Public Sub New()
+        DeleteLogs()
+        form = Session.LoggedIn(1)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Harness.Close(form)
+        DeleteLogs()
+    End Sub
+
+    Private Shared Function LogFile(ByVal kind As String) As String
+        Return Path.Combine(Harness.AppFolder, "AUTO_DEAL_" & kind & "_1_" & Date.Today.ToString("yyyyMMdd") & ".txt")
+    End Function
+
+    Private Shared Function LogText(ByVal kind As String) As String
+        Return If(File.Exists(LogFile(kind)), File.ReadAllText(LogFile(kind)), "")
+    End Function
+
+    Private Shared Sub DeleteLogs()
+        For Each f In Directory.GetFiles(Harness.AppFolder, "AUTO_DEAL_*")
+            File.Delete(f)
+        Next
+        For Each f In Directory.GetFiles(Harness.AppFolder, "*持ち株情報*")
+            File.Delete(f)
+        Next
+    End Sub
+
+    ''' <summary>Types a code on the 新規注文 tab, with 現物 (0) or 信用 (1), and clicks 検索.</summary>
+    Private Sub Search(ByVal code As String, Optional ByVal deal As Integer = 0)
+        Ui.Run(Sub()
+                   form.Deal_Option(deal).Checked = True
+                   form.meigara_search_code_Text.Text = code
+               End Sub)
+        Harness.Click(form.search_Command)
+    End Sub
+
+    <Fact>
+    Public Sub SearchShowsQuoteBookUnitLimitsAndPower()
+        Search("6501")
+        Ui.Run(Sub()
+                   Assert.Equal("6501", form.meigara_code.Text)
+                   Assert.Equal("日立製作所", form.meigaramei.Text)
+                   Assert.Equal({"4000", "4100", "3950", "4050", "+50", "1,234,500"}, Enumerable.Range(0, 6).Select(Function(i) form.kakaku_Text(i).Text).ToArray())
+                   Assert.True(form.marketCd_Option(0).Checked)
+                   Assert.True(form.marketCd_Option(0).Enabled And form.marketCd_Option(2).Enabled)
+                   Assert.False(form.marketCd_Option(1).Enabled)
+                   ' Asks from the highest down to row 7, bids from row 8.
+                   Assert.Equal("4130", form.kehaine_Text(0).Text)
+                   Assert.Equal("700", form.uri_Text(0).Text)
+                   Assert.Equal("4060", form.kehaine_Text(7).Text)
+                   Assert.Equal("4050", form.kehaine_Text(8).Text)
+                   Assert.Equal("200", form.kai_Text(8).Text)
+                   Assert.Equal("3980", form.kehaine_Text(15).Text)
+                   Assert.Equal("100 株", form.tangen_Label.Text)
+                   Assert.Equal("3350 円 ～　4750 円", form.nehaba_Label.Text)
+                   Assert.Equal("10,000,000 円", form.yoryoku_Label.Text)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub RefreshFetchesTheQuoteAgain()
+        Search("6501")
+        Dim data = File.ReadAllText(Sites.DataFile)
+        Try
+            File.WriteAllText(Sites.DataFile, data.Replace("3950" & vbTab & "4050" & vbTab & "50" & vbTab, "3950" & vbTab & "4070" & vbTab & "70" & vbTab))
+            Harness.Click(form.refresh_Command)
+            Ui.Run(Sub()
+                       Assert.Equal("4070", form.kakaku_Text(3).Text)
+                       Assert.Equal("+70", form.kakaku_Text(4).Text)
+                   End Sub)
+        Finally
+            File.WriteAllText(Sites.DataFile, data)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub LimitAndMarketOrdersArePlacedAndLogged()
+        Search("7203")
+        Ui.Run(Sub()
+                   form.orderValue_Text.Text = "300"
+                   form.marketOrderKbn_Option(0).Checked = True
+                   form.marketOrderPrice_Text.Text = "2500"
+                   form.execCondCd_Combo.SelectedIndex = 0
+               End Sub)
+        Ui.Reply(DialogResult.Yes)
+        Harness.Click(form.oder_Command)
+        Ui.Run(Sub()
+                   form.orderValue_Text.Text = "200"
+                   form.marketOrderKbn_Option(1).Checked = True
+               End Sub)
+        Ui.Reply(DialogResult.Yes)
+        Harness.Click(form.oder_Command)
+        Dim log = LogText("SUCCESS")
+        Assert.Contains(",新規注文,マルチシステム番号：000,取引種別：現物買い,価格：2500,株数：300,市場区分：東証,銘柄コード：7203,", log)
+        Assert.Contains(",新規注文,マルチシステム番号：000,取引種別：現物買い,参考価格：2521,株数：200,", log)
+        Assert.Equal("", LogText("ERROR"))
+        ' The stand-in holds both: the order list shows them, newest first.
+        SearchOrders(6, "7203")
+        Assert.Equal({"7203", "現物　買", "200", "成行"}, GridRow(form.MSFlexGrid1, 2, 3, 5, 7, 8))
+        Assert.Equal({"7203", "現物　買", "300", "2500"}, GridRow(form.MSFlexGrid1, 3, 3, 5, 7, 8))
+    End Sub
+
+    ''' <summary>The 注文照会 tab's search: a Deal3 entry, all accounts, today, newest first, a code.</summary>
+    Private Sub SearchOrders(ByVal deal As Integer, ByVal code As String)
+        Ui.Run(Sub()
+                   form.Deal3_Combo.SelectedIndex = deal
+                   form.accountCd3_Combo.SelectedIndex = 2
+                   form.Period3_Combo.SelectedIndex = 0
+                   form.Sort3_Combo.SelectedIndex = 0
+                   form.meigara_search_code3_Text.Text = code
+               End Sub)
+        Harness.Click(form.search3_Command)
+    End Sub
+
+    Private Shared Function GridRow(ByVal grid As AxMSFlexGridLib.AxMSFlexGrid, ByVal row As Integer, ByVal ParamArray cols() As Integer) As String()
+        Return Ui.Run(Function()
+                          grid.Row = row
+                          Return cols.Select(Function(c)
+                                                 grid.Col = c
+                                                 Return grid.Text
+                                             End Function).ToArray()
+                      End Function)
+    End Function
+
+    <Fact>
+    Public Sub UnknownCodeIsRefusedAndTheBoxEmptied()
+        Search("9999")
+        Assert.Contains("株てくおーと: 銘柄コードが不正です。", Ui.TakeDialogs())
+        Ui.Run(Sub()
+                   Assert.Equal("", form.meigara_search_code_Text.Text)
+                   Assert.Equal("", form.meigara_code.Text)
+               End Sub)
+    End Sub
+End Class
