@@ -34,6 +34,7 @@ Public Class Broker1Tests
     ''' <summary>Types a code on the 新規注文 tab, with 現物 (0) or 信用 (1), and clicks 検索.</summary>
     Private Sub Search(ByVal code As String, Optional ByVal deal As Integer = 0)
         Ui.Run(Sub()
+                   form.SSTab1.SelectedIndex = 0
                    form.Deal_Option(deal).Checked = True
                    form.meigara_search_code_Text.Text = code
                End Sub)
@@ -109,6 +110,7 @@ Public Class Broker1Tests
     ''' <summary>The 注文照会 tab's search: a Deal3 entry, all accounts, today, newest first, a code.</summary>
     Private Sub SearchOrders(ByVal deal As Integer, ByVal code As String)
         Ui.Run(Sub()
+                   form.SSTab1.SelectedIndex = 2
                    form.Deal3_Combo.SelectedIndex = deal
                    form.accountCd3_Combo.SelectedIndex = 2
                    form.Period3_Combo.SelectedIndex = 0
@@ -127,6 +129,88 @@ Public Class Broker1Tests
                                              End Function).ToArray()
                       End Function)
     End Function
+
+    ''' <summary>The 返済注文 tab's search: Deal2 option (0 現物売, 1 信用返, 2 現引渡) and account (0 一般, 1 特定).</summary>
+    Private Sub SearchHoldings(ByVal deal As Integer, ByVal account As Integer)
+        Ui.Run(Sub()
+                   form.SSTab1.SelectedIndex = 1
+                   form.Deal2_Option(deal).Checked = True
+                   form.accountCd2_Combo.SelectedIndex = account
+               End Sub)
+        Harness.Click(form.search2_Command)
+    End Sub
+
+    ''' <summary>A real left press on a grid row, in its first visible column.</summary>
+    Private Shared Sub ClickRow(ByVal grid As AxMSFlexGridLib.AxMSFlexGrid, ByVal row As Integer)
+        Dim y = Ui.Run(Function() Enumerable.Range(0, row).Sum(Function(r) grid.get_RowHeight(r)) \ 15 + 2)
+        Harness.MouseDown(grid, MouseButtons.Left, 2, y)
+    End Sub
+
+    <Fact>
+    Public Sub HoldingsListedAndWrittenToTheHoldingsFile()
+        SearchHoldings(0, 1)
+        Assert.Equal({"現物売り", "6501", "日立製作所", "300", "4050", "+75000"}, GridRow(form.MSFlexGrid2, 2, 1, 2, 3, 4, 6, 7))
+        Assert.StartsWith("https://localhost:", GridRow(form.MSFlexGrid2, 2, 0)(0))
+        Assert.Equal("", GridRow(form.MSFlexGrid2, 3, 2)(0))
+        Assert.Contains("6501", File.ReadAllText(Path.Combine(Harness.AppFolder, "特定口座_持ち株情報_現物_証券会社_1.txt")))
+    End Sub
+
+    <Fact>
+    Public Sub CashHoldingOpensThePanelAndItsSellIsPlaced()
+        SearchHoldings(0, 1)
+        ClickRow(form.MSFlexGrid2, 2)
+        Ui.Run(Sub()
+                   Assert.True(form.oder2_Command.Visible)
+                   Assert.Equal("6501", form.meigara_code2.Text)
+                   Assert.Equal("日立製作所", form.meigaramei2.Text)
+                   Assert.Equal("現物売り", form.tradeType2_Label.Text)
+                   Assert.Equal("300", form.orderValue2_Text.Text)
+                   Assert.Equal("4050", form.kakaku2_Text(3).Text)
+                   Assert.Equal("4060", form.kehaine2_Text(7).Text)
+                   Assert.Equal("200", form.kai2_Text(8).Text)
+                   Assert.Equal("300 株", form.stockValue2_Label.Text)
+                   form.orderValue2_Text.Text = "100"
+                   form.marketOrderKbn2_Option(0).Checked = True
+                   form.marketOrderPrice2_Text.Text = "4100"
+                   form.execCondCd2_Combo.SelectedIndex = 0
+               End Sub)
+        Ui.Reply(DialogResult.Yes)
+        Harness.Click(form.oder2_Command)
+        Assert.Contains(",返済注文,", LogText("SUCCESS"))
+        Assert.Contains("銘柄コード：6501", LogText("SUCCESS"))
+        ' The stand-in holds 100 of the 300 for the order.
+        SearchHoldings(0, 1)
+        Assert.Equal({"300", "100"}, GridRow(form.MSFlexGrid2, 2, 4, 5))
+    End Sub
+
+    <Fact>
+    Public Sub MarginRepayByDateRefreshAndOrder()
+        SearchHoldings(1, 0)
+        Assert.Equal({"返済（売埋）", "7203", "300"}, GridRow(form.MSFlexGrid2, 2, 1, 2, 4))
+        ClickRow(form.MSFlexGrid2, 2)
+        Ui.Run(Sub()
+                   Assert.Equal("返済（売埋）", form.tradeType2_Label.Text)
+                   Assert.Equal({"2026/11/20", "2026/12/01", "全建日"}, form.OderDay2_Combo.Items.Cast(Of Object).Select(Function(o) CStr(o)).ToArray())
+                   Assert.Equal("300", form.orderValue2_Text.Text)
+                   form.OderDay2_Combo.SelectedIndex = 1
+                   Assert.Equal("100", form.orderValue2_Text.Text)
+               End Sub)
+        Harness.Click(form.refresh2_Command)
+        Ui.Run(Sub()
+                   Assert.Equal(1, form.OderDay2_Combo.SelectedIndex)
+                   Assert.Equal("7203", form.meigara_code2.Text)
+                   form.OderDay2_Combo.SelectedIndex = 2
+                   form.OderDay2_Combo.SelectedIndex = 1
+                   Assert.Equal("100", form.orderValue2_Text.Text)
+                   form.marketOrderKbn2_Option(1).Checked = True
+                   form.execCondCd2_Combo.SelectedIndex = 0
+               End Sub)
+        Ui.Reply(DialogResult.Yes)
+        Harness.Click(form.oder2_Command)
+        Assert.Contains(",返済注文,", LogText("SUCCESS"))
+        SearchHoldings(1, 0)
+        Assert.Equal({"300", "100"}, GridRow(form.MSFlexGrid2, 2, 4, 5))
+    End Sub
 
     <Fact>
     Public Sub UnknownCodeIsRefusedAndTheBoxEmptied()
