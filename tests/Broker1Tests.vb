@@ -212,6 +212,63 @@ Public Class Broker1Tests
         Assert.Equal({"300", "100"}, GridRow(form.MSFlexGrid2, 2, 4, 5))
     End Sub
 
+    ''' <summary>A limit order from the 新規注文 tab: deal 0 現物 / 1 信用, side 0 買 / 1 売, account 0 一般 / 1 特定.</summary>
+    Private Sub PlaceOrder(ByVal code As String, ByVal deal As Integer, ByVal side As Integer, ByVal account As Integer, ByVal quantity As String, ByVal price As String)
+        Search(code, deal)
+        Ui.Run(Sub()
+                   form.tradeType_Option(side).Checked = True
+                   form.accountCd_Option(account).Checked = True
+                   form.orderValue_Text.Text = quantity
+                   form.marketOrderKbn_Option(0).Checked = True
+                   form.marketOrderPrice_Text.Text = price
+                   form.execCondCd_Combo.SelectedIndex = 0
+               End Sub)
+        Ui.Reply(DialogResult.Yes)
+        Harness.Click(form.oder_Command)
+    End Sub
+
+    <Fact>
+    Public Sub OrderListFollowsTheFilters()
+        PlaceOrder("6501", 1, 1, 1, "400", "4500")
+        SearchOrders(2, "6501")
+        Assert.Equal({"執行待", "6501", "日立製作所", "信新　売", "特定", "400", "4500"}, GridRow(form.MSFlexGrid1, 2, 2, 3, 4, 5, 6, 7, 8))
+        ' 一般 only: the order is in the 特定 account.
+        Ui.Run(Sub() form.accountCd3_Combo.SelectedIndex = 0)
+        Harness.Click(form.search3_Command)
+        Assert.Equal("", GridRow(form.MSFlexGrid1, 2, 3)(0))
+        ' 信用返済 only.
+        Ui.Run(Sub()
+                   form.accountCd3_Combo.SelectedIndex = 2
+                   form.Deal3_Combo.SelectedIndex = 3
+               End Sub)
+        Harness.Click(form.search3_Command)
+        Assert.NotEqual("400", GridRow(form.MSFlexGrid1, 2, 7)(0))
+    End Sub
+
+    <Fact>
+    Public Sub ClickOnAnOrderCancelsItAfterConfirmation()
+        PlaceOrder("6501", 0, 0, 0, "500", "3900")
+        SearchOrders(6, "6501")
+        Assert.Equal({"6501", "500", "3900"}, GridRow(form.MSFlexGrid1, 2, 3, 7, 8))
+        Ui.TakeDialogs()
+        Ui.Reply(DialogResult.Yes)
+        ClickRow(form.MSFlexGrid1, 2)
+        Assert.Contains(Ui.TakeDialogs(), Function(d) d.StartsWith("株てくおーと: 取り消しますか？"))
+        Assert.Contains(",取消注文,マルチシステム番号：000,取引種別：取消注文,銘柄コード：6501,銘柄名：日立製作所,取引：現物　買,口座：一般,注文数：500,注文値：3900,", LogText("SUCCESS"))
+        ' Gone from the stand-in and from the grid, which was searched again.
+        Assert.NotEqual("500", GridRow(form.MSFlexGrid1, 2, 7)(0))
+    End Sub
+
+    <Fact>
+    Public Sub ClickOnTheHeaderOrAnEmptyRowDoesNothing()
+        SearchOrders(6, "0000")
+        Ui.TakeDialogs()
+        ClickRow(form.MSFlexGrid1, 0)
+        ClickRow(form.MSFlexGrid1, 2)
+        Assert.Empty(Ui.TakeDialogs())
+        Assert.Equal("", LogText("SUCCESS") & LogText("ERROR"))
+    End Sub
+
     <Fact>
     Public Sub UnknownCodeIsRefusedAndTheBoxEmptied()
         Search("9999")
