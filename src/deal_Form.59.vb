@@ -10,7 +10,8 @@ Partial Friend Class deal_Form
     ''' <summary>
     ''' Logs in to the member site: the login page's form (loginform), the id and password posted to
     ''' its action, then the session (BV_SessionID, BV_EngineID) from the links of the page that
-    ''' follows, basedir and the site's date. A page without a session id is a refused login.
+    ''' follows, basedir, the site's date and the mobile site's ids for futures (Login1mobile). A
+    ''' page without a session id is a refused login.
     ''' </summary>
     Private Sub subLogin1()
         Dim strURI As String
@@ -37,6 +38,9 @@ Partial Friend Class deal_Form
 
         basedir = BrokerUrl(1)
         Call subGetDate(ObjWebResponse)
+        ' Futures are traded through the mobile site's pages, reached by the links of its menu.
+        Call subGetMobileID(ObjWebResponse)
+        Login1mobile = (Mobile1ID <> "")
         LoginSuccess = True
     End Sub
 
@@ -59,18 +63,46 @@ Partial Friend Class deal_Form
         Call GetoHttp(strURI, "Get_Logout1")
     End Sub
 
+    ''' <summary>A page of the mobile site's futures menu, with its session ids (subGetMobileID).</summary>
+    Private Function fncMobileUrl1(ByVal page As String) As String
+        fncMobileUrl1 = basedir & Mobile1ID & page & ";" & Mobile2ID & "?" & Mobile3ID
+    End Function
+
     ''' <summary>The session part of a member-site URL, as the site's own links carry it.</summary>
     Private Function fncBvSession1() As String
         fncBvSession1 = ";BV_SessionID=" & SessionID & ";BV_EngineID=" & EngineID
     End Function
 
     ''' <summary>
-    ''' Fetches the order-entry page of a stock (現物) or margin (信用) code and fills the tab. A
-    ''' page without the code's fields (an unknown code) clears the search box through meigaracode.
+    ''' Fetches the order-entry page of a stock (現物) or margin (信用) code and fills the tab; for
+    ''' futures the mobile site's order entry (期近 or 期先), its price page and its board. A page
+    ''' without the code's fields (an unknown code) clears the search box through meigaracode.
     ''' </summary>
     Private Sub subSearch11(ByRef meigaracode As String)
         Dim strURI As String
         Dim tmp As String
+        Dim orderPage As String
+        Dim kakakuPage As String
+
+        If Deal_Option(2).Checked = True Then
+            strURI = fncMobileUrl1("doSelectInit.do") & "&product_code=" & meigaracode & "&contract=" & IIf(Futures_Option(1).Checked, "1", "0")
+            Call GetoHttp(strURI, "Get_FtNewOrder1")
+            orderPage = ObjWebResponse
+            strURI = fncGetKakakuUrl(orderPage)
+            If oHttpStatus = False Or strURI = "" Then
+                If oHttpStatus = True And AutoDealMsgControl = False Then
+                    MsgBox("銘柄コードが不正です。", MsgBoxStyle.Exclamation, "株てくおーと")
+                End If
+                Call new_order_deal_init()
+                meigaracode = ""
+                Exit Sub
+            End If
+            Call GetoHttp(basedir & strURI, "Get_FtKakaku1")
+            kakakuPage = ObjWebResponse
+            Call GetoHttp(basedir & fncGetItaUrl(kakakuPage), "Get_FtIta1")
+            Call new_order_form_Changef(orderPage, meigaracode, kakakuPage, ObjWebResponse)
+            Exit Sub
+        End If
 
         If Deal_Option(1).Checked = True Then
             strURI = basedir & "/app/MgnNew.do" & fncBvSession1() & "?dscrCd=" & meigaracode
@@ -98,10 +130,25 @@ Partial Friend Class deal_Form
     ''' <summary>
     ''' Places the new order shown on the tab: the entry page's fields (1000 cash, 2000 margin) with
     ''' the tab's values posted to its action, then the confirm page's fields (1100, 2100) with the
-    ''' trading password; the result is logged.
+    ''' trading password; futures through the mobile entry and its confirm. The result is logged.
     ''' </summary>
     Private Sub subOder11()
         Dim pageid As Short
+        Dim contractId As Short
+
+        If Deal_Option(2).Checked = True Then
+            ' Futures: the entry's product and token with the contract month (期近 0, 期先 1).
+            contractId = IIf(Futures_Option(1).Checked, 1, 0)
+            sendparm = fncGetHiddenNamenValue(NewOrderFormResponseText, "product_code", 1) & "&" & fncGetHiddenNamenValue(NewOrderFormResponseText, "order_token", 1) & "&contract_month=" & fncGetContractMonthId(NewOrderFormResponseText, contractId)
+            Call subNewOderFormSendParmf()
+            Call PostoHttp(basedir & fncGetActionft(NewOrderFormResponseText, 1), sendparm, "Post_FtNewOrder1")
+            If fncFtConfirm1("Post_FtNewOrderConfirm1") = True Then
+                Call OutPrintSuccessInfomation("新規注文," & fncNewOderFormInfomationf(), "注文を受け付けました。")
+            Else
+                Call OutPrintErrInfomation("新規注文", "注文が受け付けられませんでした。")
+            End If
+            Exit Sub
+        End If
 
         If Deal_Option(1).Checked = True Then
             pageid = 2000
@@ -132,8 +179,25 @@ Partial Friend Class deal_Form
     End Sub
 
     ''' <summary>
-    ''' Lists the holdings of the chosen kind (現物売, 信用返, 現引渡) and account, and writes the
-    ''' 持ち株情報 files.
+    ''' The futures confirm page left in ObjWebResponse: its token and the trading password posted to
+    ''' its form's action. True when the site accepted.
+    ''' </summary>
+    Private Function fncFtConfirm1(ByVal statusid As String) As Boolean
+        Dim action As String
+
+        fncFtConfirm1 = False
+        action = fncGetActionft(ObjWebResponse, 1)
+        If oHttpStatus = False Or action = "" Then
+            Exit Function
+        End If
+        sendparm = fncGetHiddenNamenValue(ObjWebResponse, "order_token", 1) & "&password=" & System.Web.HttpUtility.UrlEncode(DealPassWord_Text(calvafencompanyid - 1).Text)
+        Call PostoHttp(basedir & action, sendparm, statusid)
+        fncFtConfirm1 = oHttpStatus = True And InStr(ObjWebResponse, "受け付けました") > 0
+    End Function
+
+    ''' <summary>
+    ''' Lists the holdings of the chosen kind (現物売, 信用返, 現引渡, 先物) and account, and writes
+    ''' the 持ち株情報 files.
     ''' </summary>
     Private Sub subSearch21()
         Dim strURI As String
@@ -144,6 +208,12 @@ Partial Friend Class deal_Form
         accountIndex = accountCd2_Combo.SelectedIndex
         Call position_order_deal_init()
         accountCd2_Combo.SelectedIndex = accountIndex
+
+        If Deal2_Option(3).Checked = True Then
+            Call GetoHttp(fncMobileUrl1("positionList.do"), "Get_FtPositionList1")
+            Call position_lst_form_Changef(ObjWebResponse, oHttpStatus)
+            Exit Sub
+        End If
 
         If Deal2_Option(0).Checked = True Then
             strURI = basedir & "/app/StkPositionList.do" & fncBvSession1() & "?accountCd=" & accountIndex
@@ -158,13 +228,33 @@ Partial Friend Class deal_Form
 
     ''' <summary>
     ''' Opens the repay panel for a holding's link: its page fills the panel (idx is the 建日
-    ''' selection to keep on a refresh, -1 at first).
+    ''' selection to keep on a refresh, -1 at first). Value is the quantity to repay.
     ''' </summary>
     Private Sub ShowPositionOrderForm(ByRef https As String, ByRef Value As String, ByVal idx As Short)
         Dim tmp As String
+        Dim orderPage As String
+        Dim kakakuPage As String
 
         PositionOrderhttps = https
         PositionOrderValue = Value
+
+        If Deal2_Option(3).Checked = True Then
+            ' A futures contract's repay page lists its 建玉; the quantity may be split over them
+            ' (fncGetRepaymentNo). Prices and board come from its price page.
+            Call GetoHttp(https, "Get_FtPositionOrder1")
+            orderPage = ObjWebResponse
+            tmp = fncGetKakakuUrl(orderPage)
+            If oHttpStatus = False Or tmp = "" Then
+                Exit Sub
+            End If
+            Call fncGetRepaymentNo(orderPage, Value)
+            Call GetoHttp(basedir & tmp, "Get_FtKakaku1")
+            kakakuPage = ObjWebResponse
+            Call GetoHttp(basedir & fncGetItaUrl(kakakuPage), "Get_FtIta1")
+            Call position_order_form_Changef(orderPage, Value, idx, kakakuPage, ObjWebResponse)
+            Call position_order_deal_visibletrue()
+            Exit Sub
+        End If
 
         Call GetoHttp(https, "Get_PositionOrder1")
         parm(1) = "dscrCd"
@@ -181,10 +271,28 @@ Partial Friend Class deal_Form
     ''' <summary>
     ''' Places the repay order on the panel: the repay page's fields (3000 現物売, 4000 信用返済,
     ''' 5000 現引, 6000 現渡) with the panel's values, then the confirm page's fields (x100) with the
-    ''' trading password; the result is logged.
+    ''' trading password; futures through the contract's repay page and its confirm. The result is
+    ''' logged.
     ''' </summary>
     Private Sub subOoder21()
         Dim pageid As Short
+        Dim quantity As String
+        Dim repaymentNo As Short
+
+        If Deal2_Option(3).Checked = True Then
+            ' Futures: the 建玉 that takes the quantity, by its position_key.
+            quantity = orderValue2_Text.Text
+            repaymentNo = fncGetRepaymentNo(PositionOrderFormResponseText, quantity)
+            sendparm = fncGetHiddenNamenValue(PositionOrderFormResponseText, "order_token", 1) & "&" & fncGetHiddenNamenValue(PositionOrderFormResponseText, "position_key", repaymentNo) & "&order_qty=" & quantity
+            Call subPositionOderFormSendParmf()
+            Call PostoHttp(basedir & fncGetActionft(PositionOrderFormResponseText, 1), sendparm, "Post_FtPositionOrder1")
+            If fncFtConfirm1("Post_FtPositionOrderConfirm1") = True Then
+                Call OutPrintSuccessInfomation("返済注文," & fncPositionOderFormInfomationf(), "注文を受け付けました。")
+            Else
+                Call OutPrintErrInfomation("返済注文", "注文が受け付けられませんでした。")
+            End If
+            Exit Sub
+        End If
 
         If Deal2_Option(0).Checked = True Then
             pageid = 3000
@@ -235,7 +343,28 @@ Partial Friend Class deal_Form
         Call req_lst_form_Change(ObjWebResponse)
     End Sub
 
+    ''' <summary>
+    ''' Lists the futures orders: each page of the list (following its "次の" link) is kept and
+    ''' parsed with the orders' detail pages.
+    ''' </summary>
     Private Sub subSearch31f()
+        Dim pages(100) As String
+        Dim number As Integer
+        Dim strURI As String
+
+        strURI = fncMobileUrl1("orderList.do")
+        number = 0
+        Do
+            Call GetoHttp(strURI, "Get_FtOrderList1_" & number)
+            number = number + 1
+            pages(number) = ObjWebResponse
+            strURI = fncGetFtNextRequestList(ObjWebResponse)
+            If strURI = "" Or number = 100 Then
+                Exit Do
+            End If
+            strURI = basedir & strURI
+        Loop
+        Call req_lst_form_Change1f(pages, number)
     End Sub
 End Class
 Partial Friend Class deal_Form
@@ -327,7 +456,31 @@ Partial Friend Class deal_Form
         Call subCancelOrder1(https, Infomation, 2200)
     End Sub
 
+    ''' <summary>
+    ''' Asks for confirmation, then cancels a futures order through the cancel form of its detail
+    ''' page and the confirm page.
+    ''' </summary>
     Private Sub ShowFtCancelForm(ByRef https As String, ByRef Infomation As String, ByRef AccountCd As String, ByRef TradeValue As String)
+        Dim action As String
+
+        If AutoDealMsgControl = False Then
+            If MsgBox("取り消しますか？" & vbCrLf & Infomation, MsgBoxStyle.YesNo Or MsgBoxStyle.Information Or MsgBoxStyle.DefaultButton2, "株てくおーと") <> MsgBoxResult.Yes Then
+                Exit Sub
+            End If
+        End If
+        Call GetoHttp(https, "Get_FtCancel1")
+        action = fncGetActionft(ObjWebResponse, 1)
+        If oHttpStatus = False Or action = "" Then
+            Call OutPrintErrInfomation("取消注文", "取消画面を表示できませんでした。")
+            Exit Sub
+        End If
+        sendparm = fncGetHiddenNamenValue(ObjWebResponse, "order_no", 1)
+        Call PostoHttp(basedir & action, sendparm, "Post_FtCancel1")
+        If fncFtConfirm1("Post_FtCancelConfirm1") = True Then
+            Call OutPrintSuccessInfomation("取消注文," & Infomation, "注文取り消しを受け付けました。")
+        Else
+            Call OutPrintErrInfomation("取消注文", "注文を取り消せませんでした。")
+        End If
     End Sub
 
     ''' <summary>

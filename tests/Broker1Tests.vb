@@ -270,6 +270,31 @@ Public Class Broker1Tests
     End Sub
 
     <Fact>
+    Public Sub FuturesSearchShowsTheContractAndItsOrderIsPlaced()
+        Search("1005", 2)
+        Dim month = Ui.Run(Function() form.meigaramei.Text)
+        Ui.Run(Sub()
+                   Assert.Matches("^日経２２５ミニ（(03|06|09|12)月）$", form.meigaramei.Text)
+                   Assert.Equal({"38000", "38200", "37900", "38100", "+100", "45000"}, Enumerable.Range(0, 6).Select(Function(i) form.kakaku_Text(i).Text).ToArray())
+                   Assert.Equal("38,105", form.kehaine_Text(7).Text)
+                   Assert.Equal("12", form.uri_Text(7).Text)
+                   Assert.Equal("38,100", form.kehaine_Text(8).Text)
+                   Assert.Equal("15", form.kai_Text(8).Text)
+                   Assert.Equal("10,000,000 円", form.yoryoku_Label.Text)
+                   Assert.Equal("34,300 円 ～　41,900 円", form.nehaba_Label.Text)
+                   form.tradeType_Option(0).Checked = True
+                   form.orderValue_Text.Text = "1"
+                   form.marketOrderKbn_Option(0).Checked = True
+                   form.marketOrderPrice_Text.Text = "38000"
+                   form.execCondCd_Combo.SelectedIndex = 0
+               End Sub)
+        Ui.Reply(DialogResult.Yes)
+        Harness.Click(form.oder_Command)
+        Assert.Contains(",新規注文,", LogText("SUCCESS"))
+        Assert.Equal("", LogText("ERROR"))
+    End Sub
+
+    <Fact>
     Public Sub UnknownCodeIsRefusedAndTheBoxEmptied()
         Search("9999")
         Assert.Contains("株てくおーと: 銘柄コードが不正です。", Ui.TakeDialogs())

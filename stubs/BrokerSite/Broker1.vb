@@ -4,7 +4,7 @@
 ' holdings lists, the repay pages, the order lists and the cancel pages). The session id and engine
 ' id ride in the links (";BV_SessionID=…;BV_EngineID=…") and in the forms' hidden fields. Links are
 ' paths below the broker's base URL; the scrapers drop the leading "a href=" and prefix basedir.
-Public Class Broker1
+Partial Public Class Broker1
     Inherits Broker
 
     Public Sub New(ByVal site As Site)
@@ -21,8 +21,10 @@ Public Class Broker1
         Dim parts = request.Path.Split(";"c)
         Dim route = parts(0)
         Dim bv = request.Form("BV_SessionID")
+        Dim mbId As String = Nothing
         For Each p In parts.Skip(1)
             If p.StartsWith("BV_SessionID=") Then bv = p.Substring(13)
+            If p.StartsWith("MB_SessionID=") Then mbId = p.Substring(13)
         Next
         Select Case route
             Case "/ITS/V_ACT_Login.html"
@@ -33,6 +35,7 @@ Public Class Broker1
                 Site.EndSession(request.Session)
                 Return Finish(Head("楽天証券 ログアウト"), "<p>ログアウトしました。ご利用ありがとうございました。</p>")
         End Select
+        If route.StartsWith("/mb/ft/") Then Return FuturesPage(request, route, mbId)
         If Not route.StartsWith("/app/") Then Return Nothing
         If request.Session Is Nothing OrElse Not request.Session.Values.ContainsKey("BV_SessionID") OrElse (bv IsNot Nothing AndAlso bv <> request.Session.Values("BV_SessionID")) Then
             Return ErrorPage("セッションが切断されました。お手数ですが再度ログインしてください。")
@@ -147,6 +150,7 @@ Public Class Broker1
         Dim s = request.StartSession(Site)
         s.Values("BV_SessionID") = "@@@@" & Site.Token(16)
         s.Values("BV_EngineID") = Site.Token(24)
+        s.Values("MB_SessionID") = Site.Token(20)
         Return HomePage(s)
     End Function
 
@@ -154,7 +158,11 @@ Public Class Broker1
         Return Finish(Head("楽天証券 総合口座 ホーム"),
             "<div class=""date""><span>" & Date.Now.ToString("yyyy/MM/dd HH:mm") & " 現在</span></div>",
             "<a href=""/app/home.do" & Bv(s) & """>ホーム</a>",
-            "<a href=""/app/MhLogout.do" & Bv(s) & """>ログアウト</a>")
+            "<a href=""/app/MhLogout.do" & Bv(s) & """>ログアウト</a>",
+            "<div>先物・オプション 注文</div>",
+            "<a href=""/mb/ft/doSelectInit.do" & Mb(s) & "?menu=ft"">新規注文</a><br>",
+            "<a href=""/mb/ft/positionList.do" & Mb(s) & "?menu=ft"">建玉一覧</a><br>",
+            "<a href=""/mb/ft/orderList.do" & Mb(s) & "?menu=ft"">注文照会</a><br>")
     End Function
 
     ''' <summary>Buying power in the layout of subGetYoryoku: the label in the 7th "&gt;" piece, the amount on the next line.</summary>
