@@ -295,6 +295,56 @@ Public Class Broker1Tests
     End Sub
 
     <Fact>
+    Public Sub FuturesRepayThenNothingLeftToRepay()
+        SearchHoldings(3, 0)
+        Assert.Equal({"返済（売埋）", "1005", "2", "0"}, GridRow(form.MSFlexGrid2, 2, 1, 2, 4, 5))
+        Ui.Reply("2")
+        ClickRow(form.MSFlexGrid2, 2)
+        Ui.Run(Sub()
+                   Assert.Equal("1005", form.meigara_code2.Text)
+                   Assert.Equal("返済（売埋）", form.tradeType2_Label.Text)
+                   Assert.Equal("2", form.orderValue2_Text.Text)
+                   Assert.Equal("38100", form.kakaku2_Text(3).Text)
+                   Assert.Equal("38,105", form.kehaine2_Text(7).Text)
+                   form.marketOrderKbn2_Option(1).Checked = True
+                   form.execCondCd2_Combo.SelectedIndex = 0
+               End Sub)
+        Ui.Reply(DialogResult.Yes)
+        Harness.Click(form.oder2_Command)
+        Assert.Contains(",返済注文,", LogText("SUCCESS"))
+        ' Both lots are now held by the order: a click says so.
+        SearchHoldings(3, 0)
+        Assert.Equal({"2", "2"}, GridRow(form.MSFlexGrid2, 2, 4, 5))
+        Ui.TakeDialogs()
+        ClickRow(form.MSFlexGrid2, 2)
+        Assert.Equal({"株てくおーと: 返済注文を依頼中です。"}, Ui.TakeDialogs())
+    End Sub
+
+    <Fact>
+    Public Sub FuturesOrderListedAndCancelled()
+        Search("1006", 2)
+        Ui.Run(Sub()
+                   form.tradeType_Option(1).Checked = True
+                   form.orderValue_Text.Text = "3"
+                   form.marketOrderKbn_Option(0).Checked = True
+                   form.marketOrderPrice_Text.Text = "38500"
+                   form.execCondCd_Combo.SelectedIndex = 0
+               End Sub)
+        Ui.Reply(DialogResult.Yes)
+        Harness.Click(form.oder_Command)
+        Harness.Click(form.search3_Command)
+        Dim row = GridRow(form.MSFlexGrid1, 2, 2, 3, 4, 5, 6, 7, 8)
+        Assert.Equal({"執行待", "1006", "先新:売", "先物", "3", "38500"}, {row(0), row(1), row(3), row(4), row(5), row(6)})
+        Assert.StartsWith("225先物(", row(2))
+        Ui.TakeDialogs()
+        Ui.Reply(DialogResult.Yes)
+        ClickRow(form.MSFlexGrid1, 2)
+        Assert.Contains(Ui.TakeDialogs(), Function(d) d.StartsWith("株てくおーと: 取り消しますか？"))
+        Assert.Contains(",取消注文,マルチシステム番号：000,取引種別：取消注文,銘柄コード：1006,", LogText("SUCCESS"))
+        Assert.NotEqual("38500", GridRow(form.MSFlexGrid1, 2, 8)(0))
+    End Sub
+
+    <Fact>
     Public Sub UnknownCodeIsRefusedAndTheBoxEmptied()
         Search("9999")
         Assert.Contains("株てくおーと: 銘柄コードが不正です。", Ui.TakeDialogs())
