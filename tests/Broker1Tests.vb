@@ -23,11 +23,10 @@ Public Class Broker1Tests
     End Function
 
     Private Shared Sub DeleteLogs()
-        For Each f In Directory.GetFiles(Harness.AppFolder, "AUTO_DEAL_*")
-            File.Delete(f)
-        Next
-        For Each f In Directory.GetFiles(Harness.AppFolder, "*持ち株情報*")
-            File.Delete(f)
+        For Each pattern In {"AUTO_DEAL_*_1_*", "AUTO_DEAL_SUCCESS_ALL_DATA.txt", "*持ち株情報*証券会社_1*"}
+            For Each f In Directory.GetFiles(Harness.AppFolder, pattern)
+                File.Delete(f)
+            Next
         Next
     End Sub
 
@@ -342,6 +341,27 @@ Public Class Broker1Tests
         Assert.Contains(Ui.TakeDialogs(), Function(d) d.StartsWith("株てくおーと: 取り消しますか？"))
         Assert.Contains(",取消注文,マルチシステム番号：000,取引種別：取消注文,銘柄コード：1006,", LogText("SUCCESS"))
         Assert.NotEqual("38500", GridRow(form.MSFlexGrid1, 2, 8)(0))
+    End Sub
+
+    <Fact>
+    Public Sub WrongTradingPasswordLogsTheOrderAsRefused()
+        Ui.Run(Sub() form.DealPassWord_Text(0).Text = "wrong")
+        PlaceOrder("7203", 0, 0, 0, "700", "2400")
+        Assert.Equal("", LogText("SUCCESS"))
+        Assert.Contains(",新規注文,注文が受け付けられませんでした。", LogText("ERROR"))
+        SearchOrders(6, "7203")
+        Assert.DoesNotContain("700", Enumerable.Range(2, 20).Select(Function(r) GridRow(form.MSFlexGrid1, r, 7)(0)))
+    End Sub
+
+    <Fact>
+    Public Sub CancelAnsweredNoLeavesTheOrder()
+        PlaceOrder("7203", 1, 0, 0, "600", "2450")
+        SearchOrders(7, "7203")
+        Assert.Equal({"600", "2450"}, GridRow(form.MSFlexGrid1, 2, 7, 8))
+        Ui.Reply(DialogResult.No)
+        ClickRow(form.MSFlexGrid1, 2)
+        Assert.DoesNotContain("取消注文", LogText("SUCCESS") & LogText("ERROR"))
+        Assert.Equal({"600", "2450"}, GridRow(form.MSFlexGrid1, 2, 7, 8))
     End Sub
 
     <Fact>
