@@ -80,7 +80,7 @@ Partial Friend Class deal_Form
         For i = 1 To TokenN
             splitText = splitText & Parts(i)
         Next
-        token(splitText, Chr(&H3000), Parts, TokenN)
+        token(splitText, ChrW(&H3000), Parts, TokenN)
         result_String = ""
         For i = 1 To TokenN
             result_String = result_String & Parts(i)

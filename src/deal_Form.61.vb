@@ -3,17 +3,170 @@ Option Explicit On
 Partial Friend Class deal_Form
     Inherits System.Windows.Forms.Form
 
+    '/**********************************************************************************
+    ' *  野村ネット証券 (company id 3). The trading pages are under BrokerUrl(3) & "/gw/"
+    ' *  (basedir); the scrapers join the pages' "/gw/..." links to basedir.
+    ' **********************************************************************************
+
+    ''' <summary>
+    ''' Logs in: the login page's form posted with the id and password. The page after a login
+    ''' is a frameset whose CT frame carries the session id (jgiwwwID) and the broker's date; a
+    ''' refused login returns the login page. The margin account's type (MgnAccountCd3) comes
+    ''' from the margin order page.
+    ''' </summary>
     Private Sub subLogin3()
+        GetoHttp(BrokerUrl(3) & "/login", "Get_ログイン画面")
+        If oHttpStatus = False Then
+            Exit Sub
+        End If
+        subGetAction3(ObjWebResponse)
+        sendparm = "loginId=" & System.Web.HttpUtility.UrlEncode(LoginId_Text(2).Text) & "&passwd=" & System.Web.HttpUtility.UrlEncode(LoginPassWord_Text(2).Text)
+        PostoHttp(BrokerUrl(3) & actionstring, sendparm, "Post_ログイン")
+        If oHttpStatus = False Then
+            Exit Sub
+        End If
+        subGetJgiwwwID(ObjWebResponse)
+        If jgiwwwID = "" Then
+            MsgBox("ログインできませんでした。" & vbCrLf & fncGetErrInfomation3(ObjWebResponse), MsgBoxStyle.Exclamation, "株てくおーと（野村ネット証券）")
+            Exit Sub
+        End If
+        subGetDate(ObjWebResponse)
+        basedir = BrokerUrl(3) & "/gw/"
+
+        GetoHttp(BrokerUrl(3) & "/gw/margin/new", "Get_信用口座区分")
+        MgnAccountCd3 = fncGetMgnAccountCd3(ObjWebResponse)
+        JoinvestFtLogin = False
+        LoginSuccess = True
     End Sub
 
+    ''' <summary>
+    ''' Logs out. With YoryokuMailSend the buying power (and the futures margin after a futures
+    ''' login) is mailed first. A session that is already gone still gets the logout page.
+    ''' </summary>
     Private Sub subLogout3()
+        Dim title As String
+        Dim data As String
+        Dim returncode As Integer
+        If YoryokuMailSend Then
+            StkYoryoku = ""
+            MrgYoryoku = ""
+            GetoHttp(BrokerUrl(3) & "/gw/account/power", "Get_余力")
+            subGetYoryoku3(ObjWebResponse)
+            data = "現物買付余力：" & StkYoryoku & " 円" & vbCrLf & "信用新規建余力：" & MrgYoryoku & " 円"
+            If JoinvestFtLogin Then
+                GetoHttp(BrokerUrl(3) & "/fopweb/order/new", "Get_先物余力")
+                data = data & vbCrLf & "先物余力：" & fncGetFtYoryoku3(ObjWebResponse) & " 円"
+            End If
+            title = "ログアウト情報（野村ネット証券）"
+            Call Contract_Mail_Send2(title, data, returncode)
+        End If
+        GetoHttp(BrokerUrl(3) & "/logout", "Get_ログアウト")
     End Sub
 
+    ''' <summary>
+    ''' 新規注文 検索: the code entry page of a cash (Deal_Option 0) or margin order posted with
+    ''' the code (the two-pass forms 20200/20210) gives the issue's order page, which fills the
+    ''' tab. Futures (Deal_Option 2) go to subSearch13f. An unknown code comes back without the
+    ''' issue's name: the message, and the search box emptied through meigaracode.
+    ''' </summary>
     Private Sub subSearch13(ByRef meigaracode As String)
+        Dim yoryoku As String
+        If Deal_Option(2).Checked = True Then
+            Call subSearch13f(meigaracode)
+            Exit Sub
+        End If
+        If Deal_Option(0).Checked = True Then
+            GetoHttp(BrokerUrl(3) & "/gw/stock/buy", "Get_現物注文画面")
+            sendparm = fncMakeSendParm(ObjWebResponse, NewOderRefreshId31)
+        Else
+            GetoHttp(BrokerUrl(3) & "/gw/margin/new", "Get_信用注文画面")
+            sendparm = fncMakeSendParm(ObjWebResponse, NewOderRefreshId32)
+        End If
+        If oHttpStatus = False Then
+            Exit Sub
+        End If
+        subGetAction3(ObjWebResponse)
+        sendparm = sendparm & "&stock_sec_code=" & System.Web.HttpUtility.UrlEncode(meigaracode)
+        PostoHttp(BrokerUrl(3) & actionstring, sendparm, "Post_注文銘柄表示")
+        If oHttpStatus = False Then
+            Exit Sub
+        End If
+        If fncGetDscrNm3(ObjWebResponse) = "" Then
+            If AutoDealMsgControl = False Then
+                MsgBox("銘柄コードが不正です。", MsgBoxStyle.Exclamation, "株てくおーと")
+            End If
+            new_order_deal_init()
+            meigaracode = ""
+            Exit Sub
+        End If
+        If Deal_Option(1).Checked = True Then
+            MgnAccountCd3 = fncGetMgnAccountCd3(ObjWebResponse)
+        End If
+        yoryoku = ""
+        yoryoku3(ObjWebResponse, yoryoku)
+        meigara_code.Text = meigaracode
+        new_order_form_Change3(ObjWebResponse, yoryoku)
     End Sub
 
+    ''' <summary>
+    ''' 新規注文 注文: the order page's form (1020 cash, 2020 margin) with the entered order
+    ''' (subNewOderFormSendParm3), then the confirm page's form (1120/2120) with the trading
+    ''' password; the result is logged.
+    ''' </summary>
     Private Sub subOder13()
+        Dim confirmId As Short
+        If Deal_Option(2).Checked = True Then
+            Call subOder13f()
+            Exit Sub
+        End If
+        If Deal_Option(0).Checked = True Then
+            sendparm = fncMakeSendParm(NewOrderFormResponseText, StkNewId3)
+            confirmId = StkConfirmId3
+        Else
+            sendparm = fncMakeSendParm(NewOrderFormResponseText, MgnNewId3)
+            confirmId = MgnNewConfirmId3
+        End If
+        Call subNewOderFormSendParm3(NewOrderFormResponseText)
+        subGetAction3(NewOrderFormResponseText)
+        PostoHttp(BrokerUrl(3) & actionstring, sendparm, "Post_新規注文確認")
+        If fncPostConfirm3(confirmId, "Post_新規注文発注") Then
+            OutPrintSuccessInfomation("新規注文," & fncNewOderFormInfomation(), "注文を受け付けました。")
+        Else
+            OutPrintErrInfomation("新規注文", fncGetErrInfomation3(ObjWebResponse))
+        End If
     End Sub
+
+    ''' <summary>
+    ''' Posts the confirm page in ObjWebResponse (its form of page id confirmId with the trading
+    ''' password) and tells whether the broker accepted it. A page without the form is the
+    ''' broker's error and is left in ObjWebResponse.
+    ''' </summary>
+    Private Function fncPostConfirm3(ByVal confirmId As Short, ByVal statusid As String) As Boolean
+        fncPostConfirm3 = False
+        If oHttpStatus = False Then
+            Exit Function
+        End If
+        subGetAction3(ObjWebResponse)
+        If actionstring = "" Then
+            Exit Function
+        End If
+        sendparm = fncMakeSendParm(ObjWebResponse, confirmId) & "&trade_pwd=" & System.Web.HttpUtility.UrlEncode(DealPassWord_Text(2).Text)
+        PostoHttp(BrokerUrl(3) & actionstring, sendparm, statusid)
+        If oHttpStatus = True And InStr(ObjWebResponse, "を受け付けました。") > 0 Then
+            fncPostConfirm3 = True
+        End If
+    End Function
+
+    ''' <summary>The broker's error text on a page (class "error"), or "" when there is none.</summary>
+    Private Function fncGetErrInfomation3(ByRef html As String) As String
+        Dim m As System.Text.RegularExpressions.Match
+        m = System.Text.RegularExpressions.Regex.Match(html, "class=""error"">(?<msg>.*?)<")
+        If m.Success Then
+            fncGetErrInfomation3 = m.Groups("msg").Value
+        Else
+            fncGetErrInfomation3 = ""
+        End If
+    End Function
 
     Private Sub subSearch23()
     End Sub
@@ -29,10 +182,75 @@ Partial Friend Class deal_Form
 
     Private Sub subSearch33f()
     End Sub
+
+    Private Sub subSearch13f(ByRef meigaracode As String)
+    End Sub
+
+    Private Sub subOder13f()
+    End Sub
 End Class
 Partial Friend Class deal_Form
+    ''' <summary>
+    ''' The order book of a page in text form, like subGetKehaine3s: after the "買気配数量" heading
+    ''' the numeric lines, up to 8 levels a side; the first half are asks (quantity, price) from
+    ''' the highest, the second half bids (price, quantity). Rows start at 1; the callers shift
+    ''' them so that the asks end above the middle.
+    ''' </summary>
     Private Sub subGetKehaine3(ByRef inputdata As String, ByRef uri() As String, ByRef kehaine() As String, ByRef kai() As String)
+        Dim wklist(10000) As String
+        Dim wklist2(1000) As String
+        Dim wkstr As String
+        Dim wkint As Integer
+        Dim wkmaxkaikeaisu As Integer
+        Dim kaikeaisucnt As Integer
+        Dim cnt As Integer
+        Dim maxcnt As Short
+        Dim wkrecount As Integer
+
+        wkstr = fncFromHtmlToText(inputdata)
+        token(wkstr, vbLf, wklist, maxcnt)
+        wkmaxkaikeaisu = 0
+        For cnt = 1 To maxcnt
+            wkstr = fncchardel(wklist(cnt), vbCr)
+            If Mid(wkstr, 1, 5) = "買気配数量" Then
+                For wkint = 1 To 32
+                    If IsNumeric(fncchardel(wklist(cnt + wkint), vbCr)) Then
+                        wkmaxkaikeaisu = wkmaxkaikeaisu + 1
+                        wklist2(wkmaxkaikeaisu) = fncchardel(wklist(cnt + wkint), vbCr)
+                    Else
+                        Exit For
+                    End If
+                Next
+                Exit For
+            End If
+        Next
+
+        For wkint = 1 To 16
+            uri(wkint) = ""
+            kehaine(wkint) = ""
+            kai(wkint) = ""
+        Next
+
+        wkrecount = 1
+        For kaikeaisucnt = 1 To wkmaxkaikeaisu
+            If kaikeaisucnt <= wkmaxkaikeaisu / 2 Then
+                If kaikeaisucnt Mod 2 = 1 Then
+                    uri(wkrecount) = wklist2(kaikeaisucnt)
+                Else
+                    kehaine(wkrecount) = wklist2(kaikeaisucnt)
+                    wkrecount = wkrecount + 1
+                End If
+            Else
+                If kaikeaisucnt Mod 2 = 1 Then
+                    kehaine(wkrecount) = wklist2(kaikeaisucnt)
+                Else
+                    kai(wkrecount) = wklist2(kaikeaisucnt)
+                    wkrecount = wkrecount + 1
+                End If
+            End If
+        Next
     End Sub
+
     Private Sub ShowStkMgnCancelForm3(ByRef https As String, ByRef Infomation As String, ByRef AccountCd As String, ByRef TradeValue As String)
     End Sub
 End Class
