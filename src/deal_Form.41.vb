@@ -179,7 +179,7 @@ Partial Friend Class deal_Form
 		
 		If marketOrderKbn2_Option(0).Checked = True Then
 			'Limit
-			sendparm = sendparm & "&in_sasinari_kbn=S&input_price=" & fncchardel(marketOrderPrice_Text.Text, ",")
+			sendparm = sendparm & "&in_sasinari_kbn=S&input_price=" & fncchardel(marketOrderPrice2_Text.Text, ",")
 		Else
 			'Market
 			sendparm = sendparm & "&in_sasinari_kbn=N"

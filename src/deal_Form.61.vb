@@ -168,13 +168,117 @@ Partial Friend Class deal_Form
         End If
     End Function
 
+    ''' <summary>
+    ''' 返済注文 検索: the holdings page of the chosen kind (Deal2_Option: 0 cash, 1 margin repay,
+    ''' 2 現引/現渡, 3 futures) parsed into Positionlist for the account in accountCd2_Combo, the
+    ''' 持ち株情報 files written and the grid shown.
+    ''' </summary>
     Private Sub subSearch23()
+        Dim filename As String
+        Dim filename1 As String
+        position_order_deal_enablefalse()
+        position_order_deal_visiblefalse()
+        If accountCd2_Combo.SelectedIndex = 0 Then
+            filename1 = "一般口座_"
+        Else
+            filename1 = "特定口座_"
+        End If
+        If Deal2_Option(0).Checked Then
+            GetoHttp(BrokerUrl(3) & "/gw/stock/position", "Get_現物保有一覧")
+            Positionlistcount = 0
+            If oHttpStatus Then
+                Positionlistcount = fncGetStkPositionlist3(ObjWebResponse)
+            End If
+            filename = apppath & filename1 & "持ち株情報_現物_証券会社_" & calvafencompanyid & ".txt"
+            position_lst_output(filename, "現物売り")
+        ElseIf Deal2_Option(1).Checked Or Deal2_Option(2).Checked Then
+            GetoHttp(BrokerUrl(3) & "/gw/margin/position", "Get_信用建玉一覧")
+            Positionlistcount = 0
+            If oHttpStatus Then
+                Positionlistcount = fncGetMgnPositionlist3(ObjWebResponse)
+            End If
+            filename = apppath & filename1 & "持ち株情報_信用買い_証券会社_" & calvafencompanyid & ".txt"
+            position_lst_output(filename, If(Deal2_Option(1).Checked, "返済（売埋）", "返済（現引）"))
+            filename = apppath & filename1 & "持ち株情報_信用売り_証券会社_" & calvafencompanyid & ".txt"
+            position_lst_output(filename, If(Deal2_Option(1).Checked, "返済（買埋）", "返済（現渡）"))
+        Else
+            Positionlistcount = 0
+            If fncFtLogin3() Then
+                GetoHttp(BrokerUrl(3) & "/fopweb/position/list", "Get_先物建玉一覧")
+                If oHttpStatus Then
+                    Positionlistcount = fncGetFtPositionlist3(ObjWebResponse)
+                End If
+            End If
+            filename = apppath & "先物口座_持ち株情報_先物買い_証券会社_" & calvafencompanyid & ".txt"
+            position_lst_output(filename, "返済（売埋）")
+            filename = apppath & "先物口座_持ち株情報_先物売り_証券会社_" & calvafencompanyid & ".txt"
+            position_lst_output(filename, "返済（買埋）")
+        End If
+        VScroll2.Maximum = Positionlistcount + VScroll2.LargeChange - 1
+        showposition(Positionlistcount)
     End Sub
 
+    ''' <summary>
+    ''' Opens the repay panel for a holding: its repay page (https, the grid's link) fills the
+    ''' panel, Value is the quantity and idx the 建日 chosen (-1 none). A page without the
+    ''' repay form means nothing can be repaid. Futures go to ShowPositionOrderForm3f.
+    ''' </summary>
     Private Sub ShowPositionOrderForm3(ByRef https As String, ByRef Value As String, ByVal idx As Short)
+        PositionOrderhttps = https
+        PositionOrderValue = Value
+        If Deal2_Option(3).Checked = True Then
+            Call ShowPositionOrderForm3f(https, Value, idx)
+            Exit Sub
+        End If
+        GetoHttp(https, "Get_返済注文画面")
+        If oHttpStatus = False Then
+            Exit Sub
+        End If
+        subGetAction3(ObjWebResponse)
+        If actionstring = "" Then
+            If AutoDealMsgControl = False Then
+                MsgBox("返済注文を依頼中です。", MsgBoxStyle.Exclamation, "株てくおーと")
+            End If
+            Exit Sub
+        End If
+        position_order_form_Change3(ObjWebResponse, Value, idx)
+        position_order_deal_visibletrue()
     End Sub
 
+    ''' <summary>
+    ''' 返済注文 注文: the repay page's form (3020 cash sell, 4020 margin repay, 5020 現引, 6020
+    ''' 現渡) with the entered order (subPositionOderFormSendParm3), then the confirm page
+    ''' (x120) with the trading password; the result is logged.
+    ''' </summary>
     Private Sub subOoder23()
+        Dim positionId As Short
+        Dim confirmId As Short
+        If Deal2_Option(3).Checked = True Then
+            Call subOoder23f()
+            Exit Sub
+        End If
+        If Deal2_Option(0).Checked = True Then
+            positionId = StkPositionId3
+            confirmId = StkPositionConfirmId3
+        ElseIf Deal2_Option(1).Checked = True Then
+            positionId = MgnRepayPositionId3
+            confirmId = MgnRepayPositionConfirmId3
+        ElseIf ReceiptDeliverytradeType = 3 Then
+            positionId = MgnReceiptPositionId3
+            confirmId = MgnReceiptPositionConfirmId3
+        Else
+            positionId = MgnDeliveryPositionId3
+            confirmId = MgnDeliveryPositionConfirmId3
+        End If
+        sendparm = fncMakeSendParm(PositionOrderFormResponseText, positionId)
+        Call subPositionOderFormSendParm3()
+        subGetAction3(PositionOrderFormResponseText)
+        PostoHttp(BrokerUrl(3) & actionstring, sendparm, "Post_返済注文確認")
+        If fncPostConfirm3(confirmId, "Post_返済注文発注") Then
+            OutPrintSuccessInfomation("返済注文," & fncPositionOderFormInfomation(), "注文を受け付けました。")
+        Else
+            OutPrintErrInfomation("返済注文", fncGetErrInfomation3(ObjWebResponse))
+        End If
     End Sub
 
     Private Sub subSearch33()
@@ -187,6 +291,16 @@ Partial Friend Class deal_Form
     End Sub
 
     Private Sub subOder13f()
+    End Sub
+
+    Private Function fncFtLogin3() As Boolean
+        fncFtLogin3 = False
+    End Function
+
+    Private Sub ShowPositionOrderForm3f(ByRef https As String, ByRef Value As String, ByVal idx As Short)
+    End Sub
+
+    Private Sub subOoder23f()
     End Sub
 End Class
 Partial Friend Class deal_Form

@@ -7,8 +7,10 @@ Public Class Broker3Tests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Harness.Close(form)
-        For Each file In Directory.GetFiles(Harness.AppFolder, "AUTO_DEAL_*")
-            IO.File.Delete(file)
+        For Each pattern In {"AUTO_DEAL_*", "*持ち株情報*"}
+            For Each file In Directory.GetFiles(Harness.AppFolder, pattern)
+                IO.File.Delete(file)
+            Next
         Next
     End Sub
 
@@ -113,5 +115,113 @@ Public Class Broker3Tests
         Assert.Empty(Logged())
         Dim errors = IO.File.ReadAllLines(IO.Path.Combine(Harness.AppFolder, "AUTO_DEAL_ERROR_3_" & Date.Now.ToString("yyyyMMdd") & ".txt"))
         Assert.EndsWith(",新規注文,取引暗証番号が正しくありません。", Assert.Single(errors))
+    End Sub
+
+    ''' <summary>The text of a grid cell.</summary>
+    Private Function Cell(ByVal grid As AxMSFlexGridLib.AxMSFlexGrid, ByVal row As Integer, ByVal col As Integer) As String
+        Return Ui.Run(Function()
+                          grid.Row = row
+                          grid.Col = col
+                          Return grid.Text
+                      End Function)
+    End Function
+
+    ''' <summary>A left mouse press in the middle of a grid cell.</summary>
+    Private Sub ClickCell(ByVal grid As AxMSFlexGridLib.AxMSFlexGrid, ByVal row As Integer, ByVal col As Integer)
+        Dim p = Ui.Run(Function() New Drawing.Point(
+            Enumerable.Range(0, col).Sum(Function(i) grid.get_ColWidth(i) \ 15) + grid.get_ColWidth(col) \ 30,
+            Enumerable.Range(0, row).Sum(Function(i) grid.get_RowHeight(i) \ 15) + grid.get_RowHeight(row) \ 30))
+        Harness.MouseDown(grid, MouseButtons.Left, p.X, p.Y)
+    End Sub
+
+    ''' <summary>Searches the 返済注文 tab: deal 0 cash, 1 margin repay, 2 現引/現渡, 3 futures; account 0 一般, 1 特定.</summary>
+    Private Sub SearchHoldings(ByVal deal As Integer, Optional ByVal account As Integer = 0)
+        Ui.Run(Sub()
+                   form.SSTab1.SelectedIndex = 1
+                   form.Deal2_Option(deal).Checked = True
+                   form.accountCd2_Combo.SelectedIndex = account
+               End Sub)
+        Harness.Click(form.search2_Command)
+    End Sub
+
+    ''' <summary>Enters a repay order on the open panel (price "" for a market order) and clicks 注文, answering Yes.</summary>
+    Private Sub Repay(ByVal quantity As String, ByVal price As String)
+        Ui.Run(Sub()
+                   form.orderValue2_Text.Text = quantity
+                   form.marketOrderKbn2_Option(If(price = "", 1, 0)).Checked = True
+                   form.marketOrderPrice2_Text.Text = price
+                   form.execCondCd2_Combo.SelectedIndex = 0
+               End Sub)
+        Ui.Reply(DialogResult.Yes)
+        Harness.Click(form.oder2_Command)
+    End Sub
+
+    <Fact>
+    Public Sub HoldingsSearchFillsTheGridAndFiles()
+        SearchHoldings(0, account:=1)
+        Assert.StartsWith(Sites.Url(3) & "/gw/stock/sell?id=", Cell(form.MSFlexGrid2, 2, 0))
+        Assert.Equal({"現物売り", "6501", "日立製作所", "300"}, Enumerable.Range(1, 4).Select(Function(c) Cell(form.MSFlexGrid2, 2, c)))
+        Assert.Equal("", Cell(form.MSFlexGrid2, 3, 0))
+        Dim lines = IO.File.ReadAllLines(IO.Path.Combine(Harness.AppFolder, "特定口座_持ち株情報_現物_証券会社_3.txt"))
+        Assert.StartsWith("6501,日立製作所,3800,300,", Assert.Single(lines))
+    End Sub
+
+    <Fact>
+    Public Sub CashHoldingClickOpensPanelAndLimitSellIsPlaced()
+        SearchHoldings(0, account:=1)
+        ClickCell(form.MSFlexGrid2, 2, 2)
+        Ui.Run(Sub()
+                   Assert.True(form.oder2_Command.Visible)
+                   Assert.Equal({"6501", "日立製作所", "300", "4050"}, {form.meigara_code2.Text, form.meigaramei2.Text, form.orderValue2_Text.Text, form.kakaku2_Text(3).Text})
+                   Assert.Equal({"300", "4060", ""}, {form.uri2_Text(7).Text, form.kehaine2_Text(7).Text, form.kai2_Text(7).Text})
+                   Assert.Equal("3,350 円 ～　4,750 円", form.nehaba2_Label.Text)
+               End Sub)
+        Repay("100", "4100")
+        Assert.EndsWith(",注文を受け付けました。", Assert.Single(Logged()))
+        SearchHoldings(0, account:=1)
+        Assert.Equal({"300", "100"}, {Cell(form.MSFlexGrid2, 2, 4), Cell(form.MSFlexGrid2, 2, 5)})
+    End Sub
+
+    <Fact>
+    Public Sub MarginRepayByOpenDateAfterRefresh()
+        SearchHoldings(1)
+        Assert.Equal({"返済（売埋）", "7203", "200"}, {Cell(form.MSFlexGrid2, 2, 1), Cell(form.MSFlexGrid2, 2, 2), Cell(form.MSFlexGrid2, 2, 4)})
+        ClickCell(form.MSFlexGrid2, 2, 2)
+        Ui.Run(Sub()
+                   Assert.Equal({"2026/11/20", "2026/12/01", "全建日"}, form.OderDay2_Combo.Items.Cast(Of Object).Select(Function(o) CStr(o)))
+                   Assert.Equal("200", form.orderValue2_Text.Text)
+                   form.OderDay2_Combo.SelectedIndex = 0
+                   Assert.Equal("200", form.orderValue2_Text.Text)
+                   form.OderDay2_Combo.SelectedIndex = 2
+                   Assert.Equal("300", form.orderValue2_Text.Text)
+                   form.OderDay2_Combo.SelectedIndex = 1
+                   Assert.Equal("100", form.orderValue2_Text.Text)
+                   Assert.Equal("返済（売埋）", form.tradeType2_Label.Text)
+               End Sub)
+        Dim original = IO.File.ReadAllText(Sites.DataFile)
+        Try
+            IO.File.WriteAllText(Sites.DataFile, original.Replace(vbTab & "2520" & vbTab & "-10" & vbTab, vbTab & "2530" & vbTab & "0" & vbTab))
+            Harness.Click(form.refresh2_Command)
+            Ui.Run(Sub() Assert.Equal({"2530", "1"}, {form.kakaku2_Text(3).Text, CStr(form.OderDay2_Combo.SelectedIndex)}))
+        Finally
+            IO.File.WriteAllText(Sites.DataFile, original)
+        End Try
+        Repay("100", "")
+        Assert.EndsWith(",注文を受け付けました。", Assert.Single(Logged()))
+        SearchHoldings(1)
+        Assert.Equal({"100", "0"}, {Cell(form.MSFlexGrid2, 3, 4), Cell(form.MSFlexGrid2, 2, 5)})
+        Assert.Equal("100", Cell(form.MSFlexGrid2, 3, 5))
+    End Sub
+
+    <Fact>
+    Public Sub HoldingWithNothingLeftToRepayShowsTheMessage()
+        SearchHoldings(0)
+        ClickCell(form.MSFlexGrid2, 2, 2)
+        Repay("100", "")
+        SearchHoldings(0)
+        Ui.TakeDialogs()
+        ClickCell(form.MSFlexGrid2, 2, 2)
+        Assert.Equal({"株てくおーと: 返済注文を依頼中です。"}, Ui.TakeDialogs())
+        Ui.Run(Sub() Assert.False(form.oder2_Command.Visible))
     End Sub
 End Class
