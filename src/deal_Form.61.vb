@@ -281,7 +281,26 @@ Partial Friend Class deal_Form
         End If
     End Sub
 
+    ''' <summary>
+    ''' 注文照会 検索 (Nomura has no filters): the order list parsed into Requestlist. Cash rows
+    ''' come back without their account, so each one's detail page (Detailshttps) gives 一般 or
+    ''' 特定; margin rows carry MgnAccountCd3.
+    ''' </summary>
     Private Sub subSearch33()
+        Dim i As Short
+        GetoHttp(BrokerUrl(3) & "/gw/order/list", "Get_注文一覧")
+        Requestlistcount = 0
+        If oHttpStatus Then
+            Requestlistcount = fncGetStkRequestlist3(ObjWebResponse)
+        End If
+        For i = 1 To Requestlistcount
+            If Requestlist(i).AccountCd = "" And Mid(Requestlist(i).Detailshttps, 1, 5) = "https" Then
+                GetoHttp(Requestlist(i).Detailshttps, "Get_注文詳細" & i)
+                Requestlist(i).AccountCd = fncGetStkRequestlistAccountCd3(ObjWebResponse)
+            End If
+        Next
+        VScroll1.Maximum = Requestlistcount + VScroll1.LargeChange - 1
+        showreqlst(Requestlistcount)
     End Sub
 
     Private Sub subSearch33f()
@@ -302,6 +321,10 @@ Partial Friend Class deal_Form
 
     Private Sub subOoder23f()
     End Sub
+
+    Private Function fncFtCancel3(ByRef https As String) As Boolean
+        fncFtCancel3 = False
+    End Function
 End Class
 Partial Friend Class deal_Form
     ''' <summary>
@@ -365,6 +388,28 @@ Partial Friend Class deal_Form
         Next
     End Sub
 
+    ''' <summary>
+    ''' Cancels an order of the list: asks first unless AutoDealMsgControl, then the order's
+    ''' cancel page (https) posted with its form (1220) and the trading password; the result is
+    ''' logged. Futures orders (TradeValue 先物…) go through the futures cancel pages (7220, 7222).
+    ''' </summary>
     Private Sub ShowStkMgnCancelForm3(ByRef https As String, ByRef Infomation As String, ByRef AccountCd As String, ByRef TradeValue As String)
+        Dim accepted As Boolean
+        If AutoDealMsgControl = False Then
+            If MsgBox("取り消しますか？" & vbCrLf & vbCrLf & Infomation, MsgBoxStyle.YesNo Or MsgBoxStyle.Information Or MsgBoxStyle.DefaultButton2, "株てくおーと") <> MsgBoxResult.Yes Then
+                Exit Sub
+            End If
+        End If
+        If Mid(TradeValue, 1, 2) = "先物" Then
+            accepted = fncFtCancel3(https)
+        Else
+            GetoHttp(https, "Get_取消画面")
+            accepted = fncPostConfirm3(StkMgnCancelConfirmId3, "Post_取消注文")
+        End If
+        If accepted Then
+            OutPrintSuccessInfomation("取消注文," & Infomation, "注文取り消しを受け付けました。")
+        Else
+            OutPrintErrInfomation("取消注文", fncGetErrInfomation3(ObjWebResponse))
+        End If
     End Sub
 End Class

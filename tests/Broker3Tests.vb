@@ -224,4 +224,42 @@ Public Class Broker3Tests
         Assert.Equal({"株てくおーと: 返済注文を依頼中です。"}, Ui.TakeDialogs())
         Ui.Run(Sub() Assert.False(form.oder2_Command.Visible))
     End Sub
+
+    ''' <summary>Searches the 注文照会・取消 tab and returns the grid row (2-21) of an order by code, quantity and price, or -1.</summary>
+    Private Function SearchOrders(ByVal code As String, ByVal quantity As String, ByVal price As String) As Integer
+        Ui.Run(Sub() form.SSTab1.SelectedIndex = 2)
+        Harness.Click(form.search3_Command)
+        For row = 2 To 21
+            If Cell(form.MSFlexGrid1, row, 3) = code AndAlso Cell(form.MSFlexGrid1, row, 7) = quantity AndAlso Cell(form.MSFlexGrid1, row, 8) = price Then Return row
+        Next
+        Return -1
+    End Function
+
+    <Fact>
+    Public Sub OrderListShowsThePlacedOrderWithItsAccount()
+        Search("6501")
+        Ui.Run(Sub() form.accountCd_Option(1).Checked = True)
+        Order(True, "300", "3990")
+        Dim row = SearchOrders("6501", "300", "3,990")
+        Assert.NotEqual(-1, row)
+        Assert.StartsWith(Sites.Url(3) & "/gw/order/cancel?id=", Cell(form.MSFlexGrid1, row, 0))
+        Assert.Equal({"執行待", "6501", "日立製作所", "現物:買", "特定"}, Enumerable.Range(2, 5).Select(Function(c) Cell(form.MSFlexGrid1, row, c)))
+    End Sub
+
+    <Fact>
+    Public Sub ClickOnAnOrderCancelsItAfterConfirmation()
+        Search("6501")
+        Order(True, "100", "3980")
+        Dim row = SearchOrders("6501", "100", "3,980")
+        Ui.TakeDialogs()
+        ClickCell(form.MSFlexGrid1, 0, 3)
+        ClickCell(form.MSFlexGrid1, 21, 3)
+        Assert.Empty(Ui.TakeDialogs())
+        Ui.Reply(DialogResult.Yes)
+        ClickCell(form.MSFlexGrid1, row, 3)
+        Assert.StartsWith("株てくおーと: 取り消しますか？", Assert.Single(Ui.TakeDialogs()))
+        Assert.EndsWith(",注文取り消しを受け付けました。", Logged().Last())
+        Assert.Contains(",取消注文,", Logged().Last())
+        Assert.Equal(-1, SearchOrders("6501", "100", "3,980"))
+    End Sub
 End Class

@@ -265,10 +265,10 @@ Partial Public Class Broker3
         End Try
     End Function
 
-    ''' <summary>A confirm step's checks: the page it came from, its random key and the trading password; Nothing when they pass.</summary>
-    Private Function CheckConfirm(ByVal request As SiteRequest, ByVal pageId As String) As String
+    ''' <summary>A confirm step's checks: the page it came from, its random key (unless not keyed) and the trading password; Nothing when they pass.</summary>
+    Private Function CheckConfirm(ByVal request As SiteRequest, ByVal pageId As String, Optional ByVal keyed As Boolean = True) As String
         Dim key As String = Nothing
-        If request.Value("_PageID") <> pageId OrElse Not request.Session.Values.TryGetValue("confirm", key) OrElse request.Value("random_key") <> key Then
+        If request.Value("_PageID") <> pageId OrElse Not request.Session.Values.TryGetValue("confirm", key) OrElse (keyed AndAlso request.Value("random_key") <> key) Then
             Return ErrorPage("画面の遷移が正しくありません。")
         End If
         If Not Site.CheckDealPassword(request.Value("trade_pwd")) Then Return ErrorPage("取引暗証番号が正しくありません。")
