@@ -303,27 +303,131 @@ Partial Friend Class deal_Form
         showreqlst(Requestlistcount)
     End Sub
 
-    Private Sub subSearch33f()
-    End Sub
-
-    Private Sub subSearch13f(ByRef meigaracode As String)
-    End Sub
-
-    Private Sub subOder13f()
-    End Sub
-
+    ''' <summary>
+    ''' The futures site's own login (Joinvest futures): the bridge page's terminal fields (7020)
+    ''' posted to the futures site, once a session; tells whether the futures site is logged in.
+    ''' </summary>
     Private Function fncFtLogin3() As Boolean
-        fncFtLogin3 = False
+        If JoinvestFtLogin = False Then
+            GetoHttp(BrokerUrl(3) & "/gw/fop/login", "Get_先物ログイン画面")
+            If oHttpStatus Then
+                subGetAction3(ObjWebResponse)
+                sendparm = fncMakeSendParm(ObjWebResponse, FtLoginId3)
+                PostoHttp(BrokerUrl(3) & actionstring, sendparm, "Post_先物ログイン")
+                If oHttpStatus And fncGetErrInfomation3(ObjWebResponse) = "" Then
+                    JoinvestFtLogin = True
+                End If
+            End If
+        End If
+        fncFtLogin3 = JoinvestFtLogin
     End Function
 
+    ''' <summary>
+    ''' 新規注文 検索 of a futures code (1005 mini, 1006): the futures order page, its margin
+    ''' (余力), then new_order_form_Change3f, which fetches the contract's market data.
+    ''' </summary>
+    Private Sub subSearch13f(ByRef meigaracode As String)
+        Dim yoryoku As String
+        If fncFtLogin3() = False Then
+            Exit Sub
+        End If
+        GetoHttp(BrokerUrl(3) & "/fopweb/order/new", "Get_先物注文画面")
+        If oHttpStatus = False Then
+            Exit Sub
+        End If
+        yoryoku = fncGetFtYoryoku3(ObjWebResponse)
+        new_order_form_Change3f(ObjWebResponse, meigaracode, yoryoku)
+    End Sub
+
+    ''' <summary>The futures order: the order page's form (7022) with the order (3f, or 3f2 for a stop order), then the confirm page (7120).</summary>
+    Private Sub subOder13f()
+        sendparm = fncMakeSendParm(NewOrderFormResponseText, FtNewId3)
+        If fncCounterbid() Then
+            Call subNewOderFormSendParm3f2(NewOrderFormResponseText)
+        Else
+            Call subNewOderFormSendParm3f(NewOrderFormResponseText)
+        End If
+        subGetAction3(NewOrderFormResponseText)
+        PostoHttp(BrokerUrl(3) & actionstring, sendparm, "Post_先物新規注文確認")
+        If fncPostConfirm3(FtNewConfirmId3, "Post_先物新規注文発注") Then
+            OutPrintSuccessInfomation("新規注文," & fncNewOderFormInfomationf(), "注文を受け付けました。")
+        Else
+            OutPrintErrInfomation("新規注文", fncGetErrInfomation3(ObjWebResponse))
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' The repay panel of a futures position: https is "https" and the position's contract key,
+    ''' posted with the positions page's form (8020) to get its repay page.
+    ''' </summary>
     Private Sub ShowPositionOrderForm3f(ByRef https As String, ByRef Value As String, ByVal idx As Short)
+        If fncFtLogin3() = False Then
+            Exit Sub
+        End If
+        GetoHttp(BrokerUrl(3) & "/fopweb/position/list", "Get_先物建玉一覧")
+        If oHttpStatus = False Then
+            Exit Sub
+        End If
+        subGetAction3(ObjWebResponse)
+        sendparm = fncMakeSendParm(ObjWebResponse, FtRepayPositionId3) & "&targetContractKey=" & System.Web.HttpUtility.UrlEncode(Mid(https, 6))
+        PostoHttp(BrokerUrl(3) & actionstring, sendparm, "Post_先物返済注文画面")
+        If oHttpStatus = False Then
+            Exit Sub
+        End If
+        subGetAction3(ObjWebResponse)
+        If actionstring = "" Then
+            If AutoDealMsgControl = False Then
+                MsgBox("返済注文を依頼中です。", MsgBoxStyle.Exclamation, "株てくおーと")
+            End If
+            Exit Sub
+        End If
+        position_order_form_Change3f(ObjWebResponse, Value, idx)
+        position_order_deal_visibletrue()
     End Sub
 
+    ''' <summary>The futures repay: the repay page's form (8020) with the order (3f), then the confirm page (8120).</summary>
     Private Sub subOoder23f()
+        sendparm = fncMakeSendParm(PositionOrderFormResponseText, FtRepayPositionId3)
+        Call subPositionOderFormSendParm3f()
+        subGetAction3(PositionOrderFormResponseText)
+        PostoHttp(BrokerUrl(3) & actionstring, sendparm, "Post_先物返済注文確認")
+        If fncPostConfirm3(FtRepayPositionConfirmId3, "Post_先物返済注文発注") Then
+            OutPrintSuccessInfomation("返済注文," & fncPositionOderFormInfomationf(), "注文を受け付けました。")
+        Else
+            OutPrintErrInfomation("返済注文", fncGetErrInfomation3(ObjWebResponse))
+        End If
     End Sub
 
+    ''' <summary>注文照会 of futures (Ft_Check): the futures order list parsed into Requestlist.</summary>
+    Private Sub subSearch33f()
+        Requestlistcount = 0
+        If fncFtLogin3() Then
+            GetoHttp(BrokerUrl(3) & "/fopweb/order/list", "Get_先物注文一覧")
+            If oHttpStatus Then
+                Requestlistcount = fncGetFtRequestlist3(ObjWebResponse)
+            End If
+        End If
+        VScroll1.Maximum = Requestlistcount + VScroll1.LargeChange - 1
+        showreqlst(Requestlistcount)
+    End Sub
+
+    ''' <summary>
+    ''' Cancels a futures order: https is "https" and the order number; the order list's form
+    ''' (7220) with the number gives the cancel page, posted (7222) with the trading password.
+    ''' </summary>
     Private Function fncFtCancel3(ByRef https As String) As Boolean
         fncFtCancel3 = False
+        If fncFtLogin3() = False Then
+            Exit Function
+        End If
+        GetoHttp(BrokerUrl(3) & "/fopweb/order/list", "Get_先物注文一覧")
+        If oHttpStatus = False Then
+            Exit Function
+        End If
+        subGetAction3(ObjWebResponse)
+        sendparm = fncMakeSendParm(ObjWebResponse, FtCancel3) & "&orderIds=" & System.Web.HttpUtility.UrlEncode(Mid(https, 6))
+        PostoHttp(BrokerUrl(3) & actionstring, sendparm, "Post_先物取消画面")
+        fncFtCancel3 = fncPostConfirm3(FtCancelConfirmId3, "Post_先物取消注文")
     End Function
 End Class
 Partial Friend Class deal_Form

@@ -262,4 +262,47 @@ Public Class Broker3Tests
         Assert.Contains(",取消注文,", Logged().Last())
         Assert.Equal(-1, SearchOrders("6501", "100", "3,980"))
     End Sub
+
+    <Fact>
+    Public Sub FuturesSearchShowsTheContractsMarketData()
+        Search("1005", deal:=2)
+        Ui.Run(Sub()
+                   Assert.Matches("^日経２２５ミニ（(03|06|09|12)月）$", form.meigaramei.Text)
+                   Assert.Equal({"38000", "38200", "37900", "38100", "100", "45000"}, Enumerable.Range(0, 6).Select(Function(i) form.kakaku_Text(i).Text))
+                   Assert.Equal({"38105", "38100"}, {form.kehaine_Text(7).Text, form.kehaine_Text(8).Text})
+                   Assert.Equal("10,000,000 円", form.yoryoku_Label.Text)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub FuturesOrderIsListedAndCancelled()
+        Search("1005", deal:=2)
+        Order(False, "3", "38300")
+        Assert.Contains(",新規注文,", Assert.Single(Logged()))
+        Ui.Run(Sub() form.Ft_Check.Checked = True)
+        Dim row = SearchOrders("1005", "3", "38,300")
+        Assert.NotEqual(-1, row)
+        Assert.Equal({"注文中", "先新:売", "先物"}, {Cell(form.MSFlexGrid1, row, 2), Cell(form.MSFlexGrid1, row, 5), Cell(form.MSFlexGrid1, row, 6)})
+        Ui.TakeDialogs()
+        Ui.Reply(DialogResult.Yes)
+        ClickCell(form.MSFlexGrid1, row, 3)
+        Assert.StartsWith("株てくおーと: 取り消しますか？", Assert.Single(Ui.TakeDialogs()))
+        Assert.EndsWith(",注文取り消しを受け付けました。", Logged().Last())
+        Assert.Equal(-1, SearchOrders("1005", "3", "38,300"))
+    End Sub
+
+    <Fact>
+    Public Sub FuturesPositionRepayIsPlaced()
+        SearchHoldings(3)
+        Assert.Equal({"返済（売埋）", "1005", "2"}, {Cell(form.MSFlexGrid2, 2, 1), Cell(form.MSFlexGrid2, 2, 2), Cell(form.MSFlexGrid2, 2, 4)})
+        ClickCell(form.MSFlexGrid2, 2, 2)
+        Ui.Run(Sub()
+                   Assert.True(form.oder2_Command.Visible)
+                   Assert.Equal({"1005", "2", "38100", "100"}, {form.meigara_code2.Text, form.orderValue2_Text.Text, form.kakaku2_Text(3).Text, form.kakaku2_Text(4).Text})
+               End Sub)
+        Repay("1", "38200")
+        Assert.EndsWith(",注文を受け付けました。", Assert.Single(Logged()))
+        SearchHoldings(3)
+        Assert.Equal("1", Cell(form.MSFlexGrid2, 2, 5))
+    End Sub
 End Class

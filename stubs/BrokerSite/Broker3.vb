@@ -28,11 +28,12 @@ Partial Public Class Broker3
                 Site.EndSession(request.Session)
                 Return Html("ログアウト", "<p>ログアウトしました。</p>")
             Case "/fopwebpresen/json/MarketData.do"
-                Return If(request.Session Is Nothing, "", MarketData(request.Value("productCode")))
+                Return If(request.Session Is Nothing, "{}", MarketData(request.Value("productCode")))
         End Select
         If request.Session Is Nothing Then
             Return Html("セッション切断", "<p class=""error"">セッションが切断されました。再度ログインしてください。</p>")
         End If
+        If request.Path = "/gw/fop/login" OrElse request.Path.StartsWith("/fopweb/") Then Return FuturesPage(request)
         Select Case request.Path
             Case "/gw/stock/buy"
                 Return EntryPage(False, "")
