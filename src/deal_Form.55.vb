@@ -811,9 +811,9 @@ Partial Friend Class deal_Form
         Dim ref_t As Double = ntp.Ufp64Data(16)
         Dim rootdelay As Double = ntp.Sfp32Data(4)
         Dim rootdisp As Double = ntp.Ufp32Data(8)
-        Dim precision As Integer = ntp.ByteData(3)
+        Dim precision As Integer = (CInt(ntp.ByteData(3)) Xor 128) - 128
         sb.AppendFormat("・最新データの取得時刻 : {0}＠", MyTimeString(ref_t))
-        sb.AppendFormat("・このサーバーの誤差は {0:F3}士{1:F3}秒です＠", rootdelay, rootdisp)
+        sb.AppendFormat("・このサーバーの誤差は {0:F3}±{1:F3}秒です＠", rootdelay, rootdisp)
         sb.AppendFormat("・このサーバーの精度は {0:F10}秒（2の{1}乗秒）です。＠", Math.Pow(2.0, precision), precision)
         sb.AppendFormat("※システム時計の補正処理は終了しました。＠")
 
