@@ -349,6 +349,9 @@ Partial Friend Class deal_Form
             If NewDdeTickersymbol = "" Then
             Else
                 Try
+                    ' No item is advised under the name "", so these throw; the inner Try lets
+                    ' Disconnect below run, which ends the advise loops.
+                    Try
                     NewDdeClient.StopAdvise("", 60000)
                     NewDdeClient.StopAdvise("", 60000)
                     NewDdeClient.StopAdvise("", 60000)
@@ -387,11 +390,13 @@ Partial Friend Class deal_Form
                     NewDdeClient.StopAdvise("", 60000)
                     NewDdeClient.StopAdvise("", 60000)
                     NewDdeClient.StopAdvise("", 60000)
+                    Catch ex As Exception
+                    End Try
                     NewDdeClient.Disconnect()
 
                     If SecondBrandDde = True Then
                         If fxddeserverid = 0 Then
-                            NewDdeClient2.StopAdvise("", 60000)
+                            NewDdeClient2.StopAdvise("買気配値", 60000)
                         ElseIf fxddeserverid = 1 Then
                             If DollDde = True Then
                                 NewDdeClient2.StopAdvise(fxsimbleusd, 60000)
@@ -399,7 +404,7 @@ Partial Friend Class deal_Form
                                 NewDdeClient2.StopAdvise(fxsimbledj30m, 60000)
                             End If
                         Else
-                            NewDdeClient2.StopAdvise("", 60000)
+                            NewDdeClient2.StopAdvise("買気配値", 60000)
                         End If
                         NewDdeClient2.Disconnect()
                     Else
@@ -454,6 +459,9 @@ Partial Friend Class deal_Form
 
             Else
                 Try
+                    ' No item is advised under the name "", so these throw; the inner Try lets
+                    ' Disconnect below run, which ends the advise loops.
+                    Try
                     PositionDdeClient.StopAdvise("", 60000)
                     PositionDdeClient.StopAdvise("", 60000)
                     PositionDdeClient.StopAdvise("", 60000)
@@ -492,11 +500,13 @@ Partial Friend Class deal_Form
                     PositionDdeClient.StopAdvise("", 60000)
                     PositionDdeClient.StopAdvise("", 60000)
                     PositionDdeClient.StopAdvise("", 60000)
+                    Catch ex As Exception
+                    End Try
                     PositionDdeClient.Disconnect()
 
                     If SecondBrandDde2 = True Then
                         If fxddeserverid = 0 Then
-                            PositionDdeClient2.StopAdvise("", 60000)
+                            PositionDdeClient2.StopAdvise("買気配値", 60000)
                         ElseIf fxddeserverid = 1 Then
                             If DollDde2 = True Then
                                 PositionDdeClient2.StopAdvise(fxsimbleusd, 60000)
@@ -504,7 +514,7 @@ Partial Friend Class deal_Form
                                 PositionDdeClient2.StopAdvise(fxsimbledj30m, 60000)
                             End If
                         Else
-                            PositionDdeClient2.StopAdvise("", 60000)
+                            PositionDdeClient2.StopAdvise("買気配値", 60000)
                         End If
                         PositionDdeClient2.Disconnect()
                     Else
