@@ -576,11 +576,13 @@ Partial Friend Class deal_Form
                 'メールの送信
                 smtp.Timeout = 100000
                 ' The SMTP timeout is 100 seconds, and the pooled connection is closed after 5
-                ' seconds idle.
-                smtp.ServicePoint.MaxIdleTime = 5000
+                ' seconds idle. Mono's SmtpClient has no ServicePoint (NotImplementedException).
+                Try : smtp.ServicePoint.MaxIdleTime = 5000 : Catch ex As NotImplementedException : End Try
 
                 smtp.Send(mes)
                 mes.Dispose()
+                ' werror held the subject's price or cancel detail; a sent mail is no error.
+                werror = ""
 
 
             Catch ex As Exception
@@ -685,7 +687,7 @@ Partial Friend Class deal_Form
 
                 'メールの送信
                 smtp.Timeout = 100000
-                smtp.ServicePoint.MaxIdleTime = 5000
+                Try : smtp.ServicePoint.MaxIdleTime = 5000 : Catch ex As NotImplementedException : End Try
 
                 smtp.Send(mes)
                 mes.Dispose()
