@@ -7,6 +7,7 @@ Public Class Broker1
     End Sub
 
     Public Overrides Function Page(ByVal request As SiteRequest) As String
+        If request.Path.StartsWith("/oms/") Then Return ReportPage(request)
         Return Nothing
     End Function
 End Class
