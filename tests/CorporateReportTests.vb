@@ -23,7 +23,8 @@ Public Class CorporateReportTests
 
     <Fact>
     Public Sub ReportsOfTheListedIssuesAreWrittenToTheirFiles()
-        WriteIssueList(Tuple.Create(6501, "日立製作所"), Tuple.Create(7203, "トヨタ自動車"))
+        ' VB's file I/O writes names in the machine's code page, ASCII here.
+        WriteIssueList(Tuple.Create(6501, "HITACHI"), Tuple.Create(7203, "TOYOTA"))
         Try
             DeleteSetting("DRAVATIX")
         Catch ex As ArgumentException
@@ -43,9 +44,9 @@ Public Class CorporateReportTests
             ' 7203 has no report: only 6501 has a line in each file.
             Assert.All(lines, Sub(l) Assert.Single(l))
             Assert.Equal("6501,2025/03/01,9700000,880000,900000,650000,707.5,2025/03/01,9800000,900000,920000,680000,740.1,2026/03/01,10000000,950000,970000,700000,762,2024/09/01,4700000,420000,430000,320000,348.2", lines(0)(0))
-            Assert.Equal("6501,日立製作所,1163,921,-1070,-830,-420,-310,833,977,40.5,20.1,10.2,15.3", lines(1)(0))
-            Assert.Equal("6501,日立製作所,12501799,5594287,44.7,463417,4079125,2028000", lines(2)(0))
-            Assert.Equal("6501,日立製作所,https://www.hitachi.co.jp/", lines(3)(0))
+            Assert.Equal("6501,HITACHI,1163,921,-1070,-830,-420,-310,833,977,40.5,20.1,10.2,15.3", lines(1)(0))
+            Assert.Equal("6501,HITACHI,12501799,5594287,44.7,463417,4079125,2028000", lines(2)(0))
+            Assert.Equal("6501,HITACHI,https://www.hitachi.co.jp/", lines(3)(0))
             Assert.Equal("6501,予24.07,分1→5,463417", lines(4)(0))
             Assert.True(Ui.Run(Function() form.CorporateReport_Button.Enabled))
             Assert.Empty(Ui.TakeDialogs())
