@@ -18,6 +18,7 @@ Partial Public Class Broker1
     End Property
 
     Public Overrides Function Page(ByVal request As SiteRequest) As String
+        If request.Path.StartsWith("/oms/") Then Return ReportPage(request)
         Dim parts = request.Path.Split(";"c)
         Dim route = parts(0)
         Dim bv = request.Form("BV_SessionID")
