@@ -342,30 +342,30 @@ Partial Class deal_Form
                             If calvafencompanyid = 1 Then
                                 '楽天証券
 
-                                sSubject = "株てくてくの簡易シミュレーション" & fncGetSystemName(autodealdata.MultisystemId) & "が " & Format(Now(), "yyyy/MM/dd HH:mm:ss") & " に終了しました。（楽天証券：" & My.Computer.Name & "）"
+                                sSubject = "株てくてくの簡易シミュレーション" & fncGetSystemName(autodealdata.MultisystemId Mod 1000) & "が " & Format(Now(), "yyyy/MM/dd HH:mm:ss") & " に終了しました。（楽天証券：" & My.Computer.Name & "）"
 
                             ElseIf calvafencompanyid = 2 Then
                                 '株まつい
 
-                                sSubject = "株てくてくの簡易シミュレーション" & fncGetSystemName(autodealdata.MultisystemId) & "が " & Format(Now(), "yyyy/MM/dd HH:mm:ss") & " に終了しました。（松井証券：" & My.Computer.Name & "）"
+                                sSubject = "株てくてくの簡易シミュレーション" & fncGetSystemName(autodealdata.MultisystemId Mod 1000) & "が " & Format(Now(), "yyyy/MM/dd HH:mm:ss") & " に終了しました。（松井証券：" & My.Computer.Name & "）"
 
                             ElseIf calvafencompanyid = 3 Then
                                 '株のの
 
-                                sSubject = "株てくてくの簡易シミュレーション" & fncGetSystemName(autodealdata.MultisystemId) & "が " & Format(Now(), "yyyy/MM/dd HH:mm:ss") & " に終了しました。（野村ネット証券：" & My.Computer.Name & "）"
+                                sSubject = "株てくてくの簡易シミュレーション" & fncGetSystemName(autodealdata.MultisystemId Mod 1000) & "が " & Format(Now(), "yyyy/MM/dd HH:mm:ss") & " に終了しました。（野村ネット証券：" & My.Computer.Name & "）"
 
                             ElseIf calvafencompanyid = 4 Then
                                 '株ぶ
-                                sSubject = "株てくてくの簡易シミュレーション" & fncGetSystemName(autodealdata.MultisystemId) & "が " & Format(Now(), "yyyy/MM/dd HH:mm:ss") & " に終了しました。（カブドットコム証券：" & My.Computer.Name & "）"
+                                sSubject = "株てくてくの簡易シミュレーション" & fncGetSystemName(autodealdata.MultisystemId Mod 1000) & "が " & Format(Now(), "yyyy/MM/dd HH:mm:ss") & " に終了しました。（カブドットコム証券：" & My.Computer.Name & "）"
 
                             Else
-                                sSubject = "株てくてくの簡易シミュレーション" & fncGetSystemName(autodealdata.MultisystemId) & "が " & Format(Now(), "yyyy/MM/dd HH:mm:ss") & " に終了しました。（ＸＸＸ証券：" & My.Computer.Name & "）"
+                                sSubject = "株てくてくの簡易シミュレーション" & fncGetSystemName(autodealdata.MultisystemId Mod 1000) & "が " & Format(Now(), "yyyy/MM/dd HH:mm:ss") & " に終了しました。（ＸＸＸ証券：" & My.Computer.Name & "）"
 
                             End If
 
                             ' The start time is the TickDateTime the message carries, and the
-                            ' elapsed time runs from it to now. fncGetSystemName receives the
-                            ' packed MultisystemId here.
+                            ' elapsed time runs from it to now. The name is looked up by the
+                            ' system id, the low three digits of the packed MultisystemId.
                             nowdatetime = System.DateTime.FromOADate(autodealdata.TickDateTime)
                             span = (Now() - nowdatetime)
 

@@ -160,4 +160,43 @@ Public Class AutoTradeTests
         grid.Col = col
         Return grid.Text
     End Function
+
+    ' ---- notices (MsgId 10-13) to the mail server's stand-in ----
+
+    <Theory>
+    <InlineData(10, "株てくてくの簡易シミュレーション（寄付買い引け売り[007]）が ", "簡易シミュレーション開始日時：")>
+    <InlineData(11, "返済注文条件通知ファイル（ ANALYSIS_PAYMENT_INFORMATION_007.txt ）：松井証券[", "6501,日立製作所,利確 4100,損切 4000")>
+    <InlineData(12, "日経先物、日経先物ミニで１０回以上ＤＤＥリトライしています。（松井証券：", "株てくてくを再起動する必要があります。")>
+    <InlineData(13, "リアルタイム株価情報の取得処理が ", "に完了しました。")>
+    Public Sub NoticeSignalIsMailed(ByVal msgId As Integer, ByVal subject As String, ByVal body As String)
+        Logs.Put("リアルタイム自動売買システム.txt", "リアルタイム自動売買システム.txt")
+        Logs.Put("ANALYSIS_PAYMENT_INFORMATION_007.txt", "ANALYSIS_PAYMENT_INFORMATION_007.txt")
+        Dim form = Session.LoggedIn(2)
+        Try
+            ' The mail settings as typed on the 設定 tab.
+            Ui.Run(Sub()
+                       form.Mail_Server_TextBox.Text = "localhost"
+                       form.Mail_Port_TextBox.Text = CStr(MailSink.Port())
+                       form.Mail_Send_TextBox.Text = MailSink.Sender
+                       form.Mail_Receive_TextBox.Text = MailSink.Receiver
+                   End Sub)
+            MailSink.TakeMessages()
+            ' 5007: analysis 5, system 7.
+            Signals.Send("MsgId=" & msgId, "MultisystemId=5007", "TickDateTime=" & Now.AddMinutes(-30).ToString("yyyy/MM/dd HH:mm:ss"))
+            Dim mails As New List(Of String)
+            Assert.True(Ui.WaitFor(Function()
+                                       mails.AddRange(MailSink.TakeMessages())
+                                       Return mails.Count > 0 AndAlso form.Timer1.Enabled
+                                   End Function, 20000))
+            Assert.Contains(subject, MailSink.Header(mails.Single(), "Subject"))
+            Assert.Contains(body, MailText(mails.Single()))
+        Finally
+            Harness.Close(form)
+        End Try
+    End Sub
+
+    ''' <summary>A mail's text: the body as SmtpClient sends it here, base64 of UTF-8.</summary>
+    Private Shared Function MailText(ByVal mail As String) As String
+        Return Text.Encoding.UTF8.GetString(Convert.FromBase64String(mail.Substring(mail.IndexOf(vbCrLf & vbCrLf) + 4).Replace(vbCrLf, "")))
+    End Function
 End Class

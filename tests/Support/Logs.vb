@@ -17,13 +17,13 @@ Module Logs
 
     ''' <summary>Deletes what the jobs leave in the program's folder: logs, holdings, evaluation files and folders.</summary>
     Public Sub Clean()
-        For Each pattern In {"AUTO_DEAL_*", "*持ち株情報*", "evaluation_day.txt", "スイング売買データ.txt", "リアルタイム自動売買システム.txt", "Calvafen_ModuleTrace_*"}
+        For Each pattern In {"AUTO_DEAL_*", "*持ち株情報*", "evaluation_day.txt", "スイング売買データ.txt", "リアルタイム自動売買システム.txt", "ANALYSIS_PAYMENT_INFORMATION_*", "Calvafen_ModuleTrace_*"}
             For Each f In Directory.GetFiles(AppFolder, pattern)
                 File.Delete(f)
             Next
         Next
-        For Each folder In {"Evaluation", "EvaluationOldData", "old"}
-            If Directory.Exists(Path.Combine(AppFolder, folder)) Then Directory.Delete(Path.Combine(AppFolder, folder), True)
+        For Each subfolder In {"Evaluation", "EvaluationOldData", "old"}
+            If Directory.Exists(Path.Combine(AppFolder, subfolder)) Then Directory.Delete(Path.Combine(AppFolder, subfolder), True)
         Next
     End Sub
 End Module
