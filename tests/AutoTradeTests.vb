@@ -8,16 +8,14 @@ Public Class AutoTradeTests
         Logs.Clean()
     End Sub
 
-    ''' <summary>Waits (Timer1 polls once a second; each logged order pauses 3 s) until the signal is done and a file in the program's folder holds a line that contains the text.</summary>
+    ''' <summary>The line of a file in the program's folder that contains the text, once the signal is done.</summary>
     Private Function WaitForLine(ByVal form As deal_Form, ByVal name As String, ByVal text As String) As String
         Dim found As String = Nothing
-        Ui.WaitFor(Function()
-                       Dim file = Path.Combine(AppFolder, name)
-                       If IO.File.Exists(file) Then found = IO.File.ReadAllLines(file).FirstOrDefault(Function(l) l.Contains(text))
-                       ' Timer1 is off while a signal is processed (its order path lets other work run).
-                       Return found IsNot Nothing AndAlso form.Timer1.Enabled
-                   End Function, 30000)
-        Assert.NotNull(found)
+        Signals.WaitUntilDone(form, Function()
+                                        Dim file = Path.Combine(AppFolder, name)
+                                        If IO.File.Exists(file) Then found = IO.File.ReadAllLines(file).FirstOrDefault(Function(l) l.Contains(text))
+                                        Return found IsNot Nothing
+                                    End Function)
         Return found
     End Function
 
@@ -26,7 +24,7 @@ Public Class AutoTradeTests
         Dim form = Signals.TickDataLoggedIn()
         Try
             Signals.Send("MsgId=1", "DscrCd=7203", "DealType=3", "OrderValue=2", "OrderPriceId=9", "TickPrice=2520", "AccountCd=1")
-            Assert.True(Ui.WaitFor(Function() form.meigara_code.Text = "7203", 10000))
+            Signals.WaitUntilDone(form, Function() form.meigara_code.Text = "7203")
             Ui.Run(Sub()
                        Assert.Equal(0, form.SSTab1.SelectedIndex)
                        Assert.True(form.Deal_Option(1).Checked)
@@ -86,80 +84,6 @@ Public Class AutoTradeTests
             Harness.Close(form)
         End Try
     End Sub
-
-    ' ---- live orders (MsgId 2) at 松井証券 (company id 2) ----
-
-    <Fact>
-    Public Sub LiveSignalsPlaceAnOrderThenCancelIt()
-        Dim form = LiveLoggedIn()
-        Try
-            Dim placed As Predicate(Of String()) = Function(r) r(3) = "7203" AndAlso r(5) = "現物:買" AndAlso r(6) = "一般" AndAlso r(7) = "300" AndAlso r(8) = "2,520"
-            Signals.Send("MsgId=2", "DscrCd=7203", "DealType=0", "OrderValue=3")
-            Assert.Contains(",取引種別：現物買い,価格：2520,株数：300,", WaitForLine(form, "AUTO_DEAL_SUCCESS_2_" & Ymd & ".txt", ",新規注文,"))
-            Assert.Contains(Orders(form), placed)
-
-            Signals.Send("MsgId=2", "DscrCd=7203", "OderType=2", "DealType=0")
-            Assert.Contains("銘柄コード：7203", WaitForLine(form, "AUTO_DEAL_SUCCESS_2_" & Ymd & ".txt", ",取消注文,"))
-            Assert.DoesNotContain(Orders(form), placed)
-        Finally
-            Harness.Close(form)
-        End Try
-    End Sub
-
-    <Fact>
-    Public Sub LiveSignalRepaysAHolding()
-        Dim form = LiveLoggedIn()
-        Try
-            ' The 現物 holding of 6501 in 特定 (300 shares): 100 of it sold.
-            Signals.Send("MsgId=2", "DscrCd=6501", "OderType=1", "DealType=1", "OrderValue=1", "AccountCd=1")
-            Assert.Contains(",取引種別：現物売り,", WaitForLine(form, "AUTO_DEAL_SUCCESS_2_" & Ymd & ".txt", ",返済注文,"))
-            Assert.Contains(Orders(form), Function(r) r(3) = "6501" AndAlso r(5) = "現物:売" AndAlso r(6) = "特定" AndAlso r(7) = "100")
-        Finally
-            ' A cancel signal takes the repay order back, so the holding is as it was.
-            Signals.Send("MsgId=2", "DscrCd=6501", "OderType=2", "DealType=1", "AccountCd=1")
-            WaitForLine(form, "AUTO_DEAL_SUCCESS_2_" & Ymd & ".txt", ",取消注文,")
-            Harness.Close(form)
-        End Try
-    End Sub
-
-    <Fact>
-    Public Sub SignalWithoutAPassIsCutToATest()
-        ' The licence check at login finds no licence here, so no pass is left.
-        Dim form = Session.LoggedIn(2)
-        Try
-            Signals.Send("MsgId=2", "DscrCd=6501", "DealType=0", "OrderValue=1")
-            Assert.True(Ui.WaitFor(Function() form.meigara_code.Text = "6501" AndAlso form.Timer1.Enabled, 10000))
-            Assert.Equal(1, Harness.Field(form, "autodealdata").MsgId)
-            Ui.Run(Sub() Assert.Equal("100", form.orderValue_Text.Text))
-            Assert.DoesNotContain(Orders(form), Function(r) r(3) = "6501" AndAlso r(5) = "現物:買" AndAlso r(7) = "100")
-            Assert.Empty(Directory.GetFiles(AppFolder, "AUTO_DEAL_SUCCESS_*"))
-        Finally
-            Harness.Close(form)
-        End Try
-    End Sub
-
-    ''' <summary>Logged in at broker 2 with the auto-trade licence passed (the check at login finds none here).</summary>
-    Private Shared Function LiveLoggedIn() As deal_Form
-        Dim form = Session.LoggedIn(2)
-        Harness.PassLicence(form)
-        Return form
-    End Function
-
-    ''' <summary>The rows (cells 0-8) of the order list after 検索 over every status.</summary>
-    Private Shared Function Orders(ByVal form As deal_Form) As List(Of String())
-        Ui.Run(Sub()
-                   form.Status3_Combo.SelectedIndex = 0
-                   form.meigara_search_code3_Text.Text = ""
-               End Sub)
-        Harness.Click(form.search3_Command)
-        Return Ui.Run(Function() Enumerable.Range(2, form.MSFlexGrid1.Rows - 2).Select(Function(r) Enumerable.Range(0, 9).Select(Function(c) Cell(form.MSFlexGrid1, r, c)).ToArray()).ToList())
-    End Function
-
-    Private Shared Function Cell(ByVal grid As AxMSFlexGridLib.AxMSFlexGrid, ByVal row As Integer, ByVal col As Integer) As String
-        grid.Row = row
-        grid.Col = col
-        Return grid.Text
-    End Function
 
     ' ---- notices (MsgId 10-13) to the mail server's stand-in ----
 

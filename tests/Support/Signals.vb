@@ -35,6 +35,15 @@ Module Signals
         Assert.Equal(0, Run("send", fields))
     End Sub
 
+    ''' <summary>
+    ''' Waits (Timer1 polls once a second; each logged order pauses 3 s) until the condition holds
+    ''' and the form has finished the signal: Timer1 is off while one is processed, and its order
+    ''' path lets other work run meanwhile.
+    ''' </summary>
+    Public Sub WaitUntilDone(ByVal form As deal_Form, ByVal condition As Func(Of Boolean))
+        Assert.True(Ui.WaitFor(Function() condition() AndAlso form.Timer1.Enabled, 30000))
+    End Sub
+
     Private Function Run(ByVal command As String, ByVal ParamArray args() As String) As Integer
         Dim info As New ProcessStartInfo("mono", Quote(Path.Combine(AppFolder, "SignalSender.exe")) & " " & command & " " & String.Join(" ", args.Select(AddressOf Quote))) With {.UseShellExecute = False}
         Using p = Process.Start(info)

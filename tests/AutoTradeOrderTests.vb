@@ -1,0 +1,63 @@
+''' <summary>Issue 7: live order signals (MsgId 2) placed, repaid and cancelled through the trading tabs at the brokers' stand-in.</summary>
+Public Class AutoTradeOrderTests
+    Inherits TradingTest
+
+    ''' <summary>
+    ''' Logged in as the analysis program's user: the auto-trade licence and the analysis password
+    ''' passed (the checks find neither here), so units come from the analysis program's table.
+    ''' </summary>
+    Private Sub LogInLicensed(ByVal id As Integer)
+        LogIn(id)
+        Harness.PassLicence(form)
+        Ui.Run(Sub() Harness.SetField(form, "analysispasscheck", True))
+    End Sub
+
+    Private Function Done(ByVal kind As String) As String
+        Signals.WaitUntilDone(form, Function() Logged().Any(Function(l) l.Contains("," & kind & ",")))
+        Return Logged().Last(Function(l) l.Contains("," & kind & ","))
+    End Function
+
+    ' Not broker 1 yet: its order list gives the status 執行待ち, and a cancel signal looks for
+    ' 執行待 (deal_Form.10.vb:175), so it cancels nothing there.
+    <Theory, InlineData(2), InlineData(3), InlineData(4)>
+    Public Sub SignalsPlaceAnOrderThenCancelIt(ByVal id As Integer)
+        LogInLicensed(id)
+        Signals.Send("MsgId=2", "DscrCd=7203", "DealType=0", "OrderValue=3")
+        Assert.Contains(",取引種別：現物買い,価格：2520,株数：300,", Done("新規注文"))
+        Orders()
+        Assert.NotEqual(-1, OrderRow(3, "7203", 5, Deal("現物", "買"), 7, "300", 8, Yen(2520)))
+
+        Signals.Send("MsgId=2", "DscrCd=7203", "OderType=2", "DealType=0")
+        Assert.Contains("銘柄コード：7203", Done("取消注文"))
+        Orders()
+        Assert.Equal(-1, OrderRow(3, "7203", 5, Deal("現物", "買"), 7, "300"))
+    End Sub
+
+    <Theory, InlineData(2), InlineData(3), InlineData(4)>
+    Public Sub SignalRepaysAHoldingThenCancelsIt(ByVal id As Integer)
+        LogInLicensed(id)
+        ' The 現物 holding of 6501 in 特定 (300 shares): 100 of it sold.
+        Signals.Send("MsgId=2", "DscrCd=6501", "OderType=1", "DealType=1", "OrderValue=1", "AccountCd=1")
+        Assert.Contains(",取引種別：現物売り,", Done("返済注文"))
+        Orders()
+        Assert.NotEqual(-1, OrderRow(3, "6501", 5, Deal("現物", "売"), 7, "100"))
+
+        Signals.Send("MsgId=2", "DscrCd=6501", "OderType=2", "DealType=1", "AccountCd=1")
+        Done("取消注文")
+        Orders()
+        Assert.Equal(-1, OrderRow(3, "6501", 5, Deal("現物", "売"), 7, "100"))
+    End Sub
+
+    <Fact>
+    Public Sub SignalWithoutAPassIsCutToATest()
+        ' The licence check at login finds no licence here, so no pass is left.
+        LogIn(2)
+        Signals.Send("MsgId=2", "DscrCd=6501", "DealType=0", "OrderValue=1")
+        Signals.WaitUntilDone(form, Function() form.meigara_code.Text = "6501")
+        Assert.Equal(1, Harness.Field(form, "autodealdata").MsgId)
+        Assert.Equal("100", Text(form.orderValue_Text))
+        Orders()
+        Assert.Equal(-1, OrderRow(3, "6501", 5, Deal("現物", "買"), 7, "100"))
+        Assert.Empty(Logged())
+    End Sub
+End Class
