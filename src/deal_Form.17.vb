@@ -65,7 +65,7 @@ Partial Friend Class deal_Form
                         'テーブル売買状態部分まで検索------------------------------------------
                         token(str1(i + 2), ">", str2, J)
                         token(str2(2), "<", str5, a)
-                        Requestlist(returncount).status = str5(1)
+                        Requestlist(returncount).status = Mid(str5(1), 1, 3)
                     Case 3
                         'テーブル銘柄部分まで検索------------------------------------------
                         token(str1(i + 2), ">", str2, J)

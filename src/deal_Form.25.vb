@@ -312,7 +312,7 @@ Partial Friend Class deal_Form
                     Case 2
                         token(cells(gyo1 + 1), ">", detailcells, rec3)
                         token(detailcells(3), "<", detailcells2, rec4)
-                        Requestlist(rec).status = detailcells2(1)
+                        Requestlist(rec).status = Mid(detailcells2(1), 1, 3)
                     Case 3
                         token(cells(gyo1 + 2), ">", detailcells, rec3)
                         token(detailcells(1), "<", detailcells2, rec4)

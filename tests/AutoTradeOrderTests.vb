@@ -17,9 +17,7 @@ Public Class AutoTradeOrderTests
         Return Logged().Last(Function(l) l.Contains("," & kind & ","))
     End Function
 
-    ' Not broker 1 yet: its order list gives the status 執行待ち, and a cancel signal looks for
-    ' 執行待 (deal_Form.10.vb:175), so it cancels nothing there.
-    <Theory, InlineData(2), InlineData(3), InlineData(4)>
+    <Theory, InlineData(1), InlineData(2), InlineData(3), InlineData(4)>
     Public Sub SignalsPlaceAnOrderThenCancelIt(ByVal id As Integer)
         LogInLicensed(id)
         Signals.Send("MsgId=2", "DscrCd=7203", "DealType=0", "OrderValue=3")
@@ -33,7 +31,7 @@ Public Class AutoTradeOrderTests
         Assert.Equal(-1, OrderRow(3, "7203", 5, Deal("現物", "買"), 7, "300"))
     End Sub
 
-    <Theory, InlineData(2), InlineData(3), InlineData(4)>
+    <Theory, InlineData(1), InlineData(2), InlineData(3), InlineData(4)>
     Public Sub SignalRepaysAHoldingThenCancelsIt(ByVal id As Integer)
         LogInLicensed(id)
         ' The 現物 holding of 6501 in 特定 (300 shares): 100 of it sold.
