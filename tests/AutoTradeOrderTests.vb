@@ -20,42 +20,42 @@ Public Class AutoTradeOrderTests
     <Theory, InlineData(1), InlineData(2), InlineData(3), InlineData(4)>
     Public Sub SignalsPlaceAnOrderThenCancelIt(ByVal id As Integer)
         LogInLicensed(id)
-        Signals.Send("MsgId=2", "DscrCd=7203", "DealType=0", "OrderValue=3")
-        Assert.Contains(",取引種別：現物買い,価格：2520,株数：300,", Done("新規注文"))
+        Signals.Send("MsgId=2", "DscrCd=9432", "DealType=0", "OrderValue=3")
+        Assert.Contains(",取引種別：現物買い,価格：151,株数：300,", Done("新規注文"))
         Orders()
-        Assert.NotEqual(-1, OrderRow(3, "7203", 5, Deal("現物", "買"), 7, "300", 8, Yen(2520)))
+        Assert.NotEqual(-1, OrderRow(3, "9432", 5, Deal("現物", "買"), 7, "300", 8, Yen(151)))
 
-        Signals.Send("MsgId=2", "DscrCd=7203", "OderType=2", "DealType=0")
-        Assert.Contains("銘柄コード：7203", Done("取消注文"))
+        Signals.Send("MsgId=2", "DscrCd=9432", "OderType=2", "DealType=0")
+        Assert.Contains("銘柄コード：9432", Done("取消注文"))
         Orders()
-        Assert.Equal(-1, OrderRow(3, "7203", 5, Deal("現物", "買"), 7, "300"))
+        Assert.Equal(-1, OrderRow(3, "9432", 5, Deal("現物", "買"), 7, "300"))
     End Sub
 
     <Theory, InlineData(1), InlineData(2), InlineData(3), InlineData(4)>
     Public Sub SignalRepaysAHoldingThenCancelsIt(ByVal id As Integer)
         LogInLicensed(id)
-        ' The 現物 holding of 6501 in 特定 (300 shares): 100 of it sold.
-        Signals.Send("MsgId=2", "DscrCd=6501", "OderType=1", "DealType=1", "OrderValue=1", "AccountCd=1")
+        ' The 現物 holding of 9432 in 特定 (300 shares): 100 of it sold.
+        Signals.Send("MsgId=2", "DscrCd=9432", "OderType=1", "DealType=1", "OrderValue=1", "AccountCd=1")
         Assert.Contains(",取引種別：現物売り,", Done("返済注文"))
         Orders()
-        Assert.NotEqual(-1, OrderRow(3, "6501", 5, Deal("現物", "売"), 7, "100"))
+        Assert.NotEqual(-1, OrderRow(3, "9432", 5, Deal("現物", "売"), 7, "100"))
 
-        Signals.Send("MsgId=2", "DscrCd=6501", "OderType=2", "DealType=1", "AccountCd=1")
+        Signals.Send("MsgId=2", "DscrCd=9432", "OderType=2", "DealType=1", "AccountCd=1")
         Done("取消注文")
         Orders()
-        Assert.Equal(-1, OrderRow(3, "6501", 5, Deal("現物", "売"), 7, "100"))
+        Assert.Equal(-1, OrderRow(3, "9432", 5, Deal("現物", "売"), 7, "100"))
     End Sub
 
     <Fact>
     Public Sub SignalWithoutAPassIsCutToATest()
         ' The licence check at login finds no licence here, so no pass is left.
         LogIn(2)
-        Signals.Send("MsgId=2", "DscrCd=6501", "DealType=0", "OrderValue=1")
-        Signals.WaitUntilDone(form, Function() form.meigara_code.Text = "6501")
+        Signals.Send("MsgId=2", "DscrCd=9432", "DealType=0", "OrderValue=1")
+        Signals.WaitUntilDone(form, Function() form.meigara_code.Text = "9432")
         Assert.Equal(1, Harness.Field(form, "autodealdata").MsgId)
         Assert.Equal("100", Text(form.orderValue_Text))
         Orders()
-        Assert.Equal(-1, OrderRow(3, "6501", 5, Deal("現物", "買"), 7, "100"))
+        Assert.Equal(-1, OrderRow(3, "9432", 5, Deal("現物", "買"), 7, "100"))
         Assert.Empty(Logged())
     End Sub
 End Class

@@ -10,9 +10,11 @@ Public Class RepayTests
         Dim page = {"", "/app/StkSell.do", "/position/repay?kind=0", "/gw/stock/sell?id=", "/Members/Trade/KabuSell/SK01101.asp?"}(companyId)
         Assert.StartsWith(Sites.Url(companyId) & page, Cell(form.MSFlexGrid2, 2, 0))
         Assert.Equal({"現物売り", "6501", "日立製作所", "300", "4050", If(companyId = 1, "+75000", "75000")}, Cells(form.MSFlexGrid2, 2, 1, 2, 3, 4, 6, 7))
-        Assert.Equal("", Cell(form.MSFlexGrid2, 3, 0))
+        Assert.Equal({"9432", "300"}, Cells(form.MSFlexGrid2, 3, 2, 4))
+        Assert.Equal("", Cell(form.MSFlexGrid2, 4, 0))
         Dim lines = File.ReadAllLines(Path.Combine(Harness.AppFolder, "特定口座_持ち株情報_現物_証券会社_" & companyId & ".txt"))
-        Assert.StartsWith("6501,日立製作所,3800,300,", Assert.Single(lines))
+        Assert.Equal(2, lines.Length)
+        Assert.StartsWith("6501,日立製作所,3800,300,", lines(0))
     End Sub
 
     <Theory, InlineData(1), InlineData(2), InlineData(3), InlineData(4)>

@@ -10,7 +10,7 @@ Module Signals
     Public Sub PointProgramAtKtec()
         If Not File.Exists(KtecFolder & "ktec.sys") Then
             Directory.CreateDirectory(KtecFolder)
-            Assert.Equal(0, Run("ktec", KtecFolder, "6501:HITACHI:100", "7203:TOYOTA:100"))
+            Assert.Equal(0, Run("ktec", KtecFolder, "6501:HITACHI:100", "7203:TOYOTA:100", "9432:NTT:100"))
         End If
         SaveSetting("DRAVATIX", "Addin", "DravatixSystemDir", KtecFolder)
     End Sub

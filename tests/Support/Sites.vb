@@ -71,11 +71,30 @@ Public Module Sites
         Directory.CreateDirectory(folder)
         Dim pem = Path.Combine(folder, Port & ".pem")
         Dim key = Path.Combine(folder, Port & ".key")
-        Run("openssl", "req -x509 -newkey rsa:2048 -nodes -days 3650 -subj /CN=localhost -addext subjectAltName=DNS:localhost -keyout " & Quote(key) & " -out " & Quote(pem))
+        Dim pvk = Path.Combine(folder, Port & ".pvk")
+        Do
+            Run("openssl", "req -x509 -newkey rsa:2048 -nodes -days 3650 -subj /CN=localhost -addext subjectAltName=DNS:localhost -keyout " & Quote(key) & " -out " & Quote(pem))
+            Run("openssl", "rsa -in " & Quote(key) & " -outform PVK -pvk-none -out " & Quote(pvk))
+        Loop Until FullLengthKey(pvk)
         Run("openssl", "x509 -in " & Quote(pem) & " -outform der -out " & Quote(cer))
-        Run("openssl", "rsa -in " & Quote(key) & " -outform PVK -pvk-none -out " & Quote(Path.Combine(folder, Port & ".pvk")))
         Run("cert-sync", "--user " & Quote(pem))
     End Sub
+
+    ''' <summary>
+    ''' Mono's HttpListener fails every handshake with a key whose private numbers have a leading zero
+    ''' byte, so such a key is made again. The PVK file holds the RSA numbers little-endian after
+    ''' its 24-byte header, an 8-byte blob header and a 12-byte RSAPUBKEY (bit length at byte 36).
+    ''' </summary>
+    Private Function FullLengthKey(ByVal pvk As String) As Boolean
+        Dim bytes = File.ReadAllBytes(pvk)
+        Dim bits = BitConverter.ToInt32(bytes, 36)
+        Dim position = 44
+        For Each size In {bits \ 8, bits \ 16, bits \ 16, bits \ 16, bits \ 16, bits \ 16, bits \ 8}
+            position += size
+            If bytes(position - 1) = 0 Then Return False
+        Next
+        Return True
+    End Function
 
     Private Sub Run(ByVal program As String, ByVal arguments As String)
         Using p = Process.Start(New ProcessStartInfo(program, arguments) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
