@@ -56,7 +56,7 @@ Partial Friend Class deal_Form
             strURI = basedir & "/app/Yoryoku.do" & fncBvSession1()
             Call GetoHttp(strURI, "Get_Yoryoku1")
             Call subGetYoryoku(ObjWebResponse)
-            Call Contract_Mail_Send2("ログアウト情報（楽天証券）", "現物買付余力：" & StkYoryoku & " 円" & vbNewLine & "信用新規建余力：" & MrgYoryoku & " 円", ReturnCode)
+            Call Contract_Mail_Send2("ログアウト情報（楽天証券： " & My.Computer.Name & "）", "現物買付余力：" & StkYoryoku & " 円" & vbNewLine & "信用新規建余力：" & MrgYoryoku & " 円", ReturnCode)
         End If
 
         strURI = basedir & "/app/MhLogout.do" & fncBvSession1()

@@ -57,7 +57,7 @@ Partial Friend Class deal_Form
                 GetoHttp(BrokerUrl(3) & "/fopweb/order/new", "Get_先物余力")
                 data = data & vbCrLf & "先物余力：" & fncGetFtYoryoku3(ObjWebResponse) & " 円"
             End If
-            title = "ログアウト情報（野村ネット証券）"
+            title = "ログアウト情報（野村ネット証券： " & My.Computer.Name & "）"
             Call Contract_Mail_Send2(title, data, returncode)
         End If
         GetoHttp(BrokerUrl(3) & "/logout", "Get_ログアウト")

@@ -113,14 +113,9 @@ Public Class AutoTradeTests
                                        Return mails.Count > 0 AndAlso form.Timer1.Enabled
                                    End Function, 20000))
             Assert.Contains(subject, MailSink.Header(mails.Single(), "Subject"))
-            Assert.Contains(body, MailText(mails.Single()))
+            Assert.Contains(body, MailSink.Body(mails.Single()))
         Finally
             Harness.Close(form)
         End Try
     End Sub
-
-    ''' <summary>A mail's text: the body as SmtpClient sends it here, base64 of UTF-8.</summary>
-    Private Shared Function MailText(ByVal mail As String) As String
-        Return Text.Encoding.UTF8.GetString(Convert.FromBase64String(mail.Substring(mail.IndexOf(vbCrLf & vbCrLf) + 4).Replace(vbCrLf, "")))
-    End Function
 End Class

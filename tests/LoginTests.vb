@@ -39,4 +39,31 @@ Public Class LoginTests
             Harness.Close(form)
         End Try
     End Sub
+
+    <Theory, InlineData(1, "楽天証券"), InlineData(2, "松井証券"), InlineData(3, "野村ネット証券"), InlineData(4, "カブドットコム証券")>
+    Public Sub AdministratorsLogoutMailsTheBuyingPower(ByVal companyId As Integer, ByVal broker As String)
+        MailSink.TakeMessages()
+        Dim form = Session.Open(companyId)
+        Try
+            Harness.PassAdministrator(form)
+            Ui.Run(Sub()
+                       form.Mail_Server_TextBox.Text = "localhost"
+                       form.Mail_Port_TextBox.Text = CStr(MailSink.Port())
+                       form.Mail_Send_TextBox.Text = MailSink.Sender
+                       form.Mail_Receive_TextBox.Text = MailSink.Receiver
+                   End Sub)
+            Harness.Click(form.login_Command)
+            ' Ctrl+Shift+right-click on ログアウト, answered Yes: the report is mailed, then the logout.
+            Harness.HoldKeys(Keys.Control Or Keys.Shift)
+            Ui.Reply(MsgBoxResult.Yes)
+            Harness.MouseDown(form.logout_Command, MouseButtons.Right)
+            Harness.HoldKeys(Keys.None)
+            Assert.False(CBool(Harness.Field(form, "LoginSuccess")))
+            Dim mail = MailSink.TakeMessages().Single()
+            Assert.Equal("ログアウト情報（" & broker & "： " & My.Computer.Name & "）", MailSink.Header(mail, "Subject"))
+            Assert.Matches("：[0-9,]+ ?円", MailSink.Body(mail))
+        Finally
+            Harness.Close(form)
+        End Try
+    End Sub
 End Class

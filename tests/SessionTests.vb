@@ -75,4 +75,31 @@ Public Class SessionTests
             Harness.Close(form)
         End Try
     End Sub
+
+    <Fact>
+    Public Sub TimerSearchesThePositionsOnceAnHourToKeepTheSessionAlive()
+        Dim form = Session.LoggedIn(2)
+        Try
+            ' Clear of a minute's end, so that the tick falls in the minute set as randomtime.
+            If Now.Second > 50 Then Threading.Thread.Sleep((61 - Now.Second) * 1000)
+            Ui.Run(Sub()
+                       form.Timer1.Enabled = False
+                       form.accountCd2_Combo.SelectedIndex = 1
+                       SetField(form, "randomtime", Now.Minute)
+                       SetField(form, "autologoutcntrollasttime", Now.AddMinutes(-60))
+                   End Sub)
+            Harness.Invoke(form, "Timer1_Tick", form.Timer1, EventArgs.Empty)
+            Assert.StartsWith(Sites.Url(2), Ui.Run(Function()
+                                                      form.MSFlexGrid2.Row = 2
+                                                      form.MSFlexGrid2.Col = 0
+                                                      Return form.MSFlexGrid2.Text
+                                                  End Function))
+            ' The next tick in the same minute doesn't search again.
+            Ui.Run(Sub() form.MSFlexGrid2.Text = "")
+            Harness.Invoke(form, "Timer1_Tick", form.Timer1, EventArgs.Empty)
+            Assert.Equal("", Ui.Run(Function() form.MSFlexGrid2.Text))
+        Finally
+            Harness.Close(form)
+        End Try
+    End Sub
 End Class

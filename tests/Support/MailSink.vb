@@ -47,6 +47,11 @@ Module MailSink
         Return messages
     End Function
 
+    ''' <summary>A mail's text: the body as SmtpClient sends it here, base64 of UTF-8.</summary>
+    Public Function Body(ByVal mail As String) As String
+        Return Text.Encoding.UTF8.GetString(Convert.FromBase64String(mail.Substring(mail.IndexOf(vbCrLf & vbCrLf) + 4).Replace(vbCrLf, "")))
+    End Function
+
     ''' <summary>A header's value with its encoded words (=?charset?B?...?=) decoded.</summary>
     Public Function Header(ByVal message As String, ByVal name As String) As String
         Dim line = message.Split({vbCrLf}, StringSplitOptions.None).First(Function(l) l.StartsWith(name & ": ", StringComparison.OrdinalIgnoreCase))
