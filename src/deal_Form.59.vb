@@ -130,18 +130,42 @@ Partial Friend Class deal_Form
     ''' <summary>
     ''' Places the new order shown on the tab: the entry page's fields (1000 cash, 2000 margin) with
     ''' the tab's values posted to its action, then the confirm page's fields (1100, 2100) with the
-    ''' trading password; futures through the mobile entry and its confirm. The result is logged.
+    ''' trading password; futures through the mobile entry (or its stop or W-limit entry) and its
+    ''' confirm. The result is logged.
     ''' </summary>
     Private Sub subOder11()
         Dim pageid As Short
         Dim contractId As Short
+        Dim orderPage As String
+        Dim action As String
 
         If Deal_Option(2).Checked = True Then
-            ' Futures: the entry's product and token with the contract month (期近 0, 期先 1).
+            ' Futures: a stop order (fncCounterbid) and a W-limit order have their own entry pages,
+            ' linked from the entry's menu of order kinds; each is built by its own builder.
+            orderPage = NewOrderFormResponseText
+            If fncCounterbid() = True Then
+                Call GetoHttp(basedir & fncCounterbidPageUrlft(NewOrderFormResponseText), "Get_FtCounterbid1")
+                orderPage = ObjWebResponse
+            ElseIf WLimitOption <> 0 Then
+                Call GetoHttp(basedir & fncWbidPageUrlft(NewOrderFormResponseText), "Get_FtWbid1")
+                orderPage = ObjWebResponse
+            End If
+            action = fncGetActionft(orderPage, 1)
+            If action = "" Then
+                Call OutPrintErrInfomation("新規注文", "注文画面を表示できませんでした。")
+                Exit Sub
+            End If
+            ' The entry's product and token with the contract month (期近 0, 期先 1).
             contractId = IIf(Futures_Option(1).Checked, 1, 0)
-            sendparm = fncGetHiddenNamenValue(NewOrderFormResponseText, "product_code", 1) & "&" & fncGetHiddenNamenValue(NewOrderFormResponseText, "order_token", 1) & "&contract_month=" & fncGetContractMonthId(NewOrderFormResponseText, contractId)
-            Call subNewOderFormSendParmf()
-            Call PostoHttp(basedir & fncGetActionft(NewOrderFormResponseText, 1), sendparm, "Post_FtNewOrder1")
+            sendparm = fncGetHiddenNamenValue(orderPage, "product_code", 1) & "&" & fncGetHiddenNamenValue(orderPage, "order_token", 1) & "&contract_month=" & fncGetContractMonthId(orderPage, contractId)
+            If fncCounterbid() = True Then
+                Call subNewOderFormSendParmf2()
+            ElseIf WLimitOption <> 0 Then
+                Call subNewOderFormSendParmfw()
+            Else
+                Call subNewOderFormSendParmf()
+            End If
+            Call PostoHttp(basedir & action, sendparm, "Post_FtNewOrder1")
             If fncFtConfirm1("Post_FtNewOrderConfirm1") = True Then
                 Call OutPrintSuccessInfomation("新規注文," & fncNewOderFormInfomationf(), "注文を受け付けました。")
             Else
@@ -271,8 +295,8 @@ Partial Friend Class deal_Form
     ''' <summary>
     ''' Places the repay order on the panel: the repay page's fields (3000 現物売, 4000 信用返済,
     ''' 5000 現引, 6000 現渡) with the panel's values, then the confirm page's fields (x100) with the
-    ''' trading password; futures through the contract's repay page and its confirm. The result is
-    ''' logged.
+    ''' trading password; futures through the contract's repay page (a W-limit with its stop) and its
+    ''' confirm. The result is logged.
     ''' </summary>
     Private Sub subOoder21()
         Dim pageid As Short
@@ -284,7 +308,11 @@ Partial Friend Class deal_Form
             quantity = orderValue2_Text.Text
             repaymentNo = fncGetRepaymentNo(PositionOrderFormResponseText, quantity)
             sendparm = fncGetHiddenNamenValue(PositionOrderFormResponseText, "order_token", 1) & "&" & fncGetHiddenNamenValue(PositionOrderFormResponseText, "position_key", repaymentNo) & "&order_qty=" & quantity
-            Call subPositionOderFormSendParmf()
+            If WLimitOption <> 0 Then
+                Call subPositionOderFormSendParmfw()
+            Else
+                Call subPositionOderFormSendParmf()
+            End If
             Call PostoHttp(basedir & fncGetActionft(PositionOrderFormResponseText, 1), sendparm, "Post_FtPositionOrder1")
             If fncFtConfirm1("Post_FtPositionOrderConfirm1") = True Then
                 Call OutPrintSuccessInfomation("返済注文," & fncPositionOderFormInfomationf(), "注文を受け付けました。")
@@ -458,7 +486,7 @@ Partial Friend Class deal_Form
 
     ''' <summary>
     ''' Asks for confirmation, then cancels a futures order through the cancel form of its detail
-    ''' page and the confirm page.
+    ''' page, keyed as its 注文区分 says, and the confirm page.
     ''' </summary>
     Private Sub ShowFtCancelForm(ByRef https As String, ByRef Infomation As String, ByRef AccountCd As String, ByRef TradeValue As String)
         Dim action As String
@@ -474,7 +502,15 @@ Partial Friend Class deal_Form
             Call OutPrintErrInfomation("取消注文", "取消画面を表示できませんでした。")
             Exit Sub
         End If
-        sendparm = fncGetHiddenNamenValue(ObjWebResponse, "order_no", 1)
+        ' A stop order (逆指値注文) waits in the site's pool under its pool number; a W-limit order
+        ' (逆指値付通常注文) is the order with its stop in the pool, so both numbers go.
+        If fncCounterbidCancelPageft(ObjWebResponse) = True Then
+            sendparm = fncGetHiddenNamenValue(ObjWebResponse, "pool_order_no", 1)
+        ElseIf fncWbidCancelPageft(ObjWebResponse) = True Then
+            sendparm = fncGetHiddenNamenValue(ObjWebResponse, "order_no", 1) & "&" & fncGetHiddenNamenValue(ObjWebResponse, "pool_order_no", 1)
+        Else
+            sendparm = fncGetHiddenNamenValue(ObjWebResponse, "order_no", 1)
+        End If
         Call PostoHttp(basedir & action, sendparm, "Post_FtCancel1")
         If fncFtConfirm1("Post_FtCancelConfirm1") = True Then
             Call OutPrintSuccessInfomation("取消注文," & Infomation, "注文取り消しを受け付けました。")

@@ -101,6 +101,41 @@ Public Class NewOrderTests
     End Sub
 
     <Fact>
+    Public Sub RakutenFuturesStopOrderIsPlaced()
+        LogIn(1)
+        Search("1005", deal:=2)
+        PickPriceKind(form._marketOrderKbn_Option_0, DialogResult.Yes)
+        Assert.Equal("逆指値", Text(form._marketOrderKbn_Option_0))
+        ' A buy stop above the last price (38100), a market order once it is reached.
+        Order(True, "1", "38500")
+        Assert.Equal({"株てくおーと: 逆指値の指定をしますか？", "株てくおーと: 新規注文を発注しますか？"}, Ui.TakeDialogs())
+        Assert.Contains(",新規注文,マルチシステム番号：000,取引種別：先物買い,価格：38500,枚数：1,", Assert.Single(Logged()))
+        Orders(futures:=True)
+        Dim row = OrderRow(3, "1005", 5, "先新:買", 7, "1", 8, "成行")
+        Assert.Equal("待機中", Cell(form.MSFlexGrid1, row, 2))
+        Assert.Contains("逆指値条件:38500円以上で成行<br>", Page(Cell(form.MSFlexGrid1, row, 0)))
+    End Sub
+
+    <Fact>
+    Public Sub RakutenFuturesWLimitOrderIsPlaced()
+        LogIn(1)
+        Search("1006", deal:=2)
+        ' Not a stop; a W-limit; no market order after the target.
+        PickPriceKind(form._marketOrderKbn_Option_0, DialogResult.No, DialogResult.Yes, DialogResult.No)
+        Assert.Equal("Ｗ指値", Text(form._marketOrderKbn_Option_0))
+        ' A buy limit below the last price, replaced by a buy at 38500 once the price reaches it.
+        Ui.Run(Sub() form.wmarketOrderPrice_Text.Text = "38500")
+        Order(True, "2", "37900")
+        Assert.Contains(",新規注文,マルチシステム番号：000,取引種別：先物買い,価格：37900,枚数：2,", Assert.Single(Logged()))
+        Orders(futures:=True)
+        Dim row = OrderRow(3, "1006", 5, "先新:買", 7, "2", 8, "37900")
+        Assert.Equal("執行待", Cell(form.MSFlexGrid1, row, 2))
+        Dim detail = Page(Cell(form.MSFlexGrid1, row, 0))
+        Assert.Contains("注文区分:逆指値付通常注文<br>", detail)
+        Assert.Contains("逆指値条件:38500円以上で38500円<br>", detail)
+    End Sub
+
+    <Fact>
     Public Sub KabuComExpiredSessionShowsTheSiteMessage()
         LogIn(4)
         Harness.Invoke(form, "subLogout4")

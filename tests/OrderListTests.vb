@@ -84,6 +84,30 @@ Public Class OrderListTests
         Assert.Equal(-1, OrderRow(3, "1006", 7, "3"))
     End Sub
 
+    ''' <summary>A futures stop order (逆指値注文), or a W-limit order (逆指値付通常注文), cancelled by the keys its kind takes.</summary>
+    <Theory, InlineData(False), InlineData(True)>
+    Public Sub RakutenFuturesStopOrWLimitOrderIsCancelled(ByVal wLimit As Boolean)
+        LogIn(1)
+        Search("1005", deal:=2)
+        Dim lots = If(wLimit, "5", "4")
+        If wLimit Then
+            PickPriceKind(form._marketOrderKbn_Option_0, DialogResult.No, DialogResult.Yes, DialogResult.No)
+            Ui.Run(Sub() form.wmarketOrderPrice_Text.Text = "37500")
+            Order(False, lots, "38700")
+        Else
+            PickPriceKind(form._marketOrderKbn_Option_0, DialogResult.Yes)
+            Order(False, lots, "37500")
+        End If
+        Orders(futures:=True)
+        Dim row = OrderRow(3, "1005", 5, "先新:売", 7, lots)
+        Assert.Equal(If(wLimit, "執行待", "待機中"), Cell(form.MSFlexGrid1, row, 2))
+        Ui.TakeDialogs()
+        Ui.Reply(DialogResult.Yes)
+        ClickRow(form.MSFlexGrid1, row)
+        Assert.EndsWith(",注文取り消しを受け付けました。", Logged().Last())
+        Assert.Equal(-1, OrderRow(3, "1005", 5, "先新:売", 7, lots))
+    End Sub
+
     <Fact>
     Public Sub RakutenCancelAnsweredNoLeavesTheOrder()
         LogIn(1)

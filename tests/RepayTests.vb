@@ -123,6 +123,24 @@ Public Class RepayTests
     End Sub
 
     <Fact>
+    Public Sub RakutenFuturesWLimitRepayIsPlaced()
+        LogIn(1)
+        Holdings(3, 0)
+        Assert.Equal({"返済（買埋）", "1006", "1"}, Cells(form.MSFlexGrid2, 3, 1, 2, 4))
+        Ui.Reply("1")
+        ClickRow(form.MSFlexGrid2, 3)
+        PickPriceKind(form._marketOrderKbn2_Option_0, DialogResult.Yes, DialogResult.No)
+        Assert.Equal("Ｗ指値", Text(form._marketOrderKbn2_Option_0))
+        ' Bought back at 37800, or at 38600 once the price rises to it.
+        Ui.Run(Sub() form.wmarketOrderPrice2_Text.Text = "38600")
+        Repay(Nothing, "37800")
+        Assert.Contains(",返済注文,マルチシステム番号：000,取引種別：返済（買埋）,価格：37800,枚数：1,", Assert.Single(Logged()))
+        Orders(futures:=True)
+        Dim row = OrderRow(3, "1006", 5, "先返:買", 7, "1", 8, "37800")
+        Assert.Contains("逆指値条件:38600円以上で38600円<br>", Page(Cell(form.MSFlexGrid1, row, 0)))
+    End Sub
+
+    <Fact>
     Public Sub KabuComClickOnAScrolledHoldingOpensThatHolding()
         LogIn(4)
         Holdings(0, 0)

@@ -79,6 +79,23 @@ Public MustInherit Class TradingTest
         Harness.Click(form.oder_Command)
     End Sub
 
+    ''' <summary>
+    ''' The price kind picked as a user picks it: Ctrl+Shift and a right press on a tab's 指し値 button,
+    ''' its questions (逆指値? Ｗ指値? 成行 after the target?) answered in turn.
+    ''' </summary>
+    Protected Sub PickPriceKind(ByVal button As Control, ByVal ParamArray answers() As Object)
+        Harness.HoldKeys(Keys.Control Or Keys.Shift)
+        Ui.Reply(answers)
+        Harness.MouseDown(button, MouseButtons.Right)
+        Harness.HoldKeys(Keys.None)
+    End Sub
+
+    ''' <summary>A page of the stand-in fetched in the program's session (an order's detail, by its link in the list).</summary>
+    Protected Function Page(ByVal url As String) As String
+        Harness.Invoke(form, "GetoHttp", url, "Test")
+        Return CStr(Logs.Shared("ObjWebResponse"))
+    End Function
+
     ''' <summary>返済注文 tab: deal 0 現物売, 1 信用返, 2 現引渡, 3 先物; account 0 一般, 1 特定.</summary>
     Protected Sub Holdings(ByVal deal As Integer, ByVal account As Integer)
         Ui.Run(Sub()
