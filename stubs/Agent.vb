@@ -37,7 +37,6 @@ Namespace AgentObjects
         Private ReadOnly caption As New Label()
 
         Public Sub New(ByVal name As String)
-            Me.Name = name
             window.FormBorderStyle = FormBorderStyle.FixedToolWindow
             window.StartPosition = FormStartPosition.Manual
             window.ShowInTaskbar = False
@@ -48,7 +47,6 @@ Namespace AgentObjects
             window.Controls.Add(caption)
         End Sub
 
-        Public ReadOnly Property Name As String
         Public Property Animation As String = ""
         Public Property LastSpoken As String = ""
 
@@ -68,12 +66,6 @@ Namespace AgentObjects
             Set(ByVal value As Integer)
                 window.Top = value
             End Set
-        End Property
-
-        Public ReadOnly Property Visible As Boolean
-            Get
-                Return window.Visible
-            End Get
         End Property
 
         Public Sub Show()

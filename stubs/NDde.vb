@@ -10,14 +10,12 @@ Namespace NDde.Client
     Public Class DdeAdviseEventArgs
         Inherits EventArgs
 
-        Public Sub New(ByVal item As String, ByVal format As Integer, ByVal data As Byte())
+        Public Sub New(ByVal item As String, ByVal data As Byte())
             Me.Item = item
-            Me.Format = format
             Me.Data = data
         End Sub
 
         Public ReadOnly Property Item As String
-        Public ReadOnly Property Format As Integer
         Public ReadOnly Property Data As Byte()
     End Class
 
@@ -37,15 +35,15 @@ Namespace NDde.Client
         End Sub
 
         Public Sub New(ByVal service As String, ByVal topic As String, ByVal synchronizingObject As ISynchronizeInvoke)
-            Me.Service = service
+            Me.service = service
             Me.Topic = topic
             synchronizer = synchronizingObject
         End Sub
 
-        Public ReadOnly Property Service As String
+        Private ReadOnly service As String
         Public ReadOnly Property Topic As String
 
-        Public Shared ReadOnly Property DataFile As String
+        Private Shared ReadOnly Property DataFile As String
             Get
                 Dim path = Environment.GetEnvironmentVariable("CALVAFEN_DDE_DATA")
                 If String.IsNullOrEmpty(path) Then path = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "dde.txt")
@@ -147,7 +145,7 @@ Namespace NDde.Client
                     Dim value As String = Nothing
                     If items.TryGetValue(item, value) AndAlso value <> advised(item) Then
                         advised(item) = value
-                        changes.Add(New DdeAdviseEventArgs(item, 1, CfText(value)))
+                        changes.Add(New DdeAdviseEventArgs(item, CfText(value)))
                     End If
                 Next
             End SyncLock

@@ -22,13 +22,6 @@ Namespace Global.Microsoft.VisualBasic.Compatibility.VB6
             Joined(ctl)
         End Sub
 
-        Public Function GetIndex(ByVal ctl As T) As Short
-            For Each pair In members
-                If pair.Value Is ctl Then Return pair.Key
-            Next
-            Return -1
-        End Function
-
         Default Public ReadOnly Property Item(ByVal index As Short) As T
             Get
                 Return members(index)
