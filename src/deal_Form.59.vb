@@ -182,25 +182,36 @@ Partial Friend Class deal_Form
 
         sendparm = fncMakeSendParm(NewOrderFormResponseText, pageid)
         Call subNewOderFormSendParm()
-        Call subGetAction(NewOrderFormResponseText)
-        Call PostoHttp(basedir & actionstring, sendparm, "Post_NewOrder1")
+        If fncPostConfirm1(NewOrderFormResponseText, pageid, "新規注文", "NewOrder") Then
+            Call OutPrintSuccessInfomation("新規注文," & fncNewOderFormInfomation(), "注文を受け付けました。")
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Posts sendparm to the order form's action, then its confirm page (page id + 100) with the
+    ''' trading password. True when the site accepted the order; otherwise the reason is logged
+    ''' under kind (新規注文 or 返済注文).
+    ''' </summary>
+    Private Function fncPostConfirm1(ByRef formhtml As String, ByVal pageid As Short, ByVal kind As String, ByVal statusid As String) As Boolean
+        fncPostConfirm1 = False
+        Call subGetAction(formhtml)
+        Call PostoHttp(basedir & actionstring, sendparm, "Post_" & statusid & "1")
 
         Call subGetAction(ObjWebResponse)
         If oHttpStatus = False Or actionstring = "" Then
-            Call OutPrintErrInfomation("新規注文", "注文の確認画面を表示できませんでした。")
-            Exit Sub
+            Call OutPrintErrInfomation(kind, "注文の確認画面を表示できませんでした。")
+            Exit Function
         End If
 
-        pageid = pageid + 100
-        sendparm = fncMakeSendParm(ObjWebResponse, pageid) & "&password=" & System.Web.HttpUtility.UrlEncode(DealPassWord_Text(calvafencompanyid - 1).Text)
-        Call PostoHttp(basedir & actionstring, sendparm, "Post_NewOrderConfirm1")
+        sendparm = fncMakeSendParm(ObjWebResponse, pageid + 100) & "&password=" & System.Web.HttpUtility.UrlEncode(DealPassWord_Text(calvafencompanyid - 1).Text)
+        Call PostoHttp(basedir & actionstring, sendparm, "Post_" & statusid & "Confirm1")
 
         If oHttpStatus = True And InStr(ObjWebResponse, "ご注文を受け付けました") > 0 Then
-            Call OutPrintSuccessInfomation("新規注文," & fncNewOderFormInfomation(), "注文を受け付けました。")
+            fncPostConfirm1 = True
         Else
-            Call OutPrintErrInfomation("新規注文", "注文が受け付けられませんでした。")
+            Call OutPrintErrInfomation(kind, "注文が受け付けられませんでした。")
         End If
-    End Sub
+    End Function
 
     ''' <summary>
     ''' The futures confirm page left in ObjWebResponse: its token and the trading password posted to
@@ -334,23 +345,8 @@ Partial Friend Class deal_Form
 
         sendparm = fncMakeSendParm(PositionOrderFormResponseText, pageid)
         Call subPositionOderFormSendParm()
-        Call subGetAction(PositionOrderFormResponseText)
-        Call PostoHttp(basedir & actionstring, sendparm, "Post_PositionOrder1")
-
-        Call subGetAction(ObjWebResponse)
-        If oHttpStatus = False Or actionstring = "" Then
-            Call OutPrintErrInfomation("返済注文", "注文の確認画面を表示できませんでした。")
-            Exit Sub
-        End If
-
-        pageid = pageid + 100
-        sendparm = fncMakeSendParm(ObjWebResponse, pageid) & "&password=" & System.Web.HttpUtility.UrlEncode(DealPassWord_Text(calvafencompanyid - 1).Text)
-        Call PostoHttp(basedir & actionstring, sendparm, "Post_PositionOrderConfirm1")
-
-        If oHttpStatus = True And InStr(ObjWebResponse, "ご注文を受け付けました") > 0 Then
+        If fncPostConfirm1(PositionOrderFormResponseText, pageid, "返済注文", "PositionOrder") Then
             Call OutPrintSuccessInfomation("返済注文," & fncPositionOderFormInfomation(), "注文を受け付けました。")
-        Else
-            Call OutPrintErrInfomation("返済注文", "注文が受け付けられませんでした。")
         End If
     End Sub
 
