@@ -61,32 +61,38 @@ Public Class RepayTests
                    Assert.Equal({code, If(shortSale, "日立製作所", "トヨタ自動車"), If(shortSale, "返済（買埋）", "返済（売埋）"), listed}, {form.meigara_code2.Text, form.meigaramei2.Text, form.tradeType2_Label.Text, form.orderValue2_Text.Text})
                    Assert.Equal({Yen(price, True), Yen(price + If(shortSale, 10, 1), True)}, {form.kakaku2_Text(3).Text, form.kehaine2_Text(7).Text})
                    Assert.Equal(dates, form.OderDay2_Combo.Items.Cast(Of Object).Select(Function(o) CStr(o)))
-                   ' Each date gives its quantity; the case repays 2026/12/01 (Matsui: its one date).
+                   ' Each date gives its quantity; the case repays 100 of 2026/11/20's 200 at Rakuten and
+                   ' Nomura, part of one date (Matsui: its one date).
                    form.OderDay2_Combo.SelectedIndex = -1
                    For i = 0 To dates.Length - 1
                        form.OderDay2_Combo.SelectedIndex = i
                        Assert.Equal(quantities(i), form.orderValue2_Text.Text)
                    Next
-                   If dates.Length > 0 Then form.OderDay2_Combo.SelectedIndex = If(shortSale, 0, 1)
+                   If dates.Length > 0 Then form.OderDay2_Combo.SelectedIndex = 0
                End Sub)
         WithQuote(code, price + 10, 0, Sub() Harness.Click(form.refresh2_Command))
         Ui.Run(Sub()
                    Assert.Equal({code, Yen(price + 10, True)}, {form.meigara_code2.Text, form.kakaku2_Text(3).Text})
-                   Assert.Equal(If(dates.Length = 0, -1, If(shortSale, 0, 1)), form.OderDay2_Combo.SelectedIndex)
+                   Assert.Equal(If(dates.Length = 0, -1, 0), form.OderDay2_Combo.SelectedIndex)
                End Sub)
         Dim repaid = If(companyId = 4, "200", "100")
         Repay(repaid, "")
         Assert.Contains(",返済注文,", Assert.Single(Logged()))
         Assert.EndsWith(",注文を受け付けました。", Logged()(0))
-        ' The stand-in holds the quantity for the order (Nomura: on 2026/12/01's row).
+        ' The stand-in lists the typed quantity and holds it (Nomura: on 2026/11/20's row).
+        Orders(margin:=True)
+        Assert.NotEqual(-1, OrderRow(3, code, 7, repaid))
         Holdings(1, If(shortSale, 1, 0))
-        Dim row = If(companyId = 3, 3, 2)
-        Assert.Equal({If(companyId = 3, "100", listed), repaid}, Cells(form.MSFlexGrid2, row, 4, 5))
-        If companyId = 3 Then Assert.Equal("0", Cell(form.MSFlexGrid2, 2, 5))
-        ' Nothing left of that holding: a click says so (Rakuten checks only futures holdings).
-        If companyId = 1 Then Return
+        Assert.Equal({listed, repaid}, Cells(form.MSFlexGrid2, 2, 4, 5))
+        If companyId = 3 Then Assert.Equal("0", Cell(form.MSFlexGrid2, 3, 5))
         Ui.TakeDialogs()
-        ClickRow(form.MSFlexGrid2, row)
+        ClickRow(form.MSFlexGrid2, 2)
+        ' Rakuten and Nomura keep the rest of 2026/11/20 free; elsewhere a click says nothing is left.
+        If companyId = 1 OrElse companyId = 3 Then
+            Ui.Run(Sub() form.OderDay2_Combo.SelectedIndex = 0)
+            Assert.Equal("100", Text(form.orderValue2_Text))
+            Return
+        End If
         Assert.Equal({"株てくおーと: 返済注文を依頼中です。"}, Ui.TakeDialogs())
         Assert.False(Ui.Run(Function() form.oder2_Command.Visible))
     End Sub
@@ -138,6 +144,18 @@ Public Class RepayTests
         Orders(futures:=True)
         Dim row = OrderRow(3, "1006", 5, "先返:買", 7, "1", 8, "37800")
         Assert.Contains("逆指値条件:38600円以上で38600円<br>", Page(Cell(form.MSFlexGrid1, row, 0)))
+    End Sub
+
+    <Fact>
+    Public Sub MatsuiRepayWithoutAQuantityIsRefused()
+        LogIn(2)
+        Holdings(0, 1)
+        ClickRow(form.MSFlexGrid2, 2)
+        Ui.TakeDialogs()
+        Repay("", "4100")
+        Assert.Equal({"株てくおーと: 返済注文を発注しますか？"}, Ui.TakeDialogs())
+        Assert.Empty(Logged())
+        Assert.EndsWith(",返済注文,数量が正しくありません。", Assert.Single(Logged("ERROR")))
     End Sub
 
     <Fact>

@@ -270,15 +270,25 @@ Partial Public Class Broker1
         Dim margin = kind <> "/app/StkNew" AndAlso kind <> "/app/StkSell"
         Dim pending As New List(Of String)
         If kind = "/app/MgnRepay" OrElse kind = "/app/MgnReceipt" Then
-            ' The chosen dates of the holding: chkRepay/chkOrder i with marginNo i and its quantity.
+            ' The chosen dates of the holding: chkRepay/chkOrder i with marginNo i and its quantity. A
+            ' repay takes repayTotalValue from the chosen dates in turn, none beyond a date's free quantity.
             Dim count = CInt(Val(request.Value(If(kind = "/app/MgnRepay", "repayCnt", If(request.Value("receiptCnt") <> "", "receiptCnt", "deliveryCnt")))))
+            Dim total = CLng(Val(request.Value("repayTotalValue").Replace(",", "")))
             For i = 0 To count - 1
                 If request.Value("chkRepay" & i) = "on" OrElse request.Value("chkOrder" & i) = "on" Then
-                    Dim qty = If(kind = "/app/MgnRepay", request.Value("repayValue" & i), request.Value("quotOrderValue" & i))
+                    Dim qty = request.Value("quotOrderValue" & i)
+                    If kind = "/app/MgnRepay" Then
+                        Dim h = Account.FindHolding(CInt(Val(request.Value("marginNo" & i))))
+                        Dim taken = Math.Min(total, If(h Is Nothing, 0, h.Free))
+                        total -= taken
+                        If taken = 0 Then Continue For
+                        qty = CStr(taken)
+                    End If
                     pending.Add(request.Value("marginNo" & i) & ":" & qty)
                 End If
             Next
             If pending.Count = 0 Then Return ErrorPage("返済する建玉が選択されていません。")
+            If total > 0 Then Return ErrorPage("返済可能数量を超えています。")
         End If
         s.Values("pending") = String.Join(",", pending)
         Dim values As New Dictionary(Of String, String) From {

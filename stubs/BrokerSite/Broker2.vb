@@ -177,7 +177,11 @@ Public Class Broker2
         Else
             Dim holding = RepayHolding(f)
             If holding Is Nothing Then Return Html("返済注文確認", ErrorStart & "返済する建玉がありません。</FONT>")
-            summary = holding.Code & "　" & holding.Kind & "　" & RepayQuantity(f) & "株"
+            Try
+                summary = holding.Code & "　" & holding.Kind & "　" & RepayQuantity(f) & "株"
+            Catch ex As ArgumentException
+                Return Html("返済注文確認", ErrorStart & ex.Message & "</FONT>")
+            End Try
             names = {"dscrCD", "spAccKbn", "subGuarantyKbn", "conditionKbn", "refundKbn", "marketCD", "methodKbn", "optionType", "putCallKbn", "contractYear", "contractMonth", "exercisePrice", "secTypeKbn"}
         End If
         request.Session.Values("pending") = request.Path & "|" & ToQuery(f)

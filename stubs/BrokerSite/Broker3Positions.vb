@@ -184,12 +184,15 @@ Partial Public Class Broker3
             lines.Add(Hidden("quantity_total", CStr(total)))
             For i = 0 To keys.Length - 1
                 Dim rowHolding = Account.FindHolding(CInt(keys(i)))
-                ' No tmp_quantity at all means every 建玉 (全建日), up to the total.
-                Dim q = If(quantities.Length = 0, Math.Min(total, If(rowHolding Is Nothing, 0, rowHolding.Free)), Quantity(If(i < quantities.Length, quantities(i), "")))
-                If quantities.Length = 0 Then total -= q
+                ' The total is taken from the chosen 建玉 in turn (no tmp_quantity at all: every 建玉,
+                ' 全建日), none beyond a 建玉's free quantity.
+                Dim chosen = quantities.Length = 0 OrElse Quantity(If(i < quantities.Length, quantities(i), "")) > 0
+                Dim q = If(chosen, Math.Min(total, If(rowHolding Is Nothing, 0, rowHolding.Free)), 0)
+                total -= q
                 lines.Add(Hidden("tmp_open_contract_key", keys(i)))
                 lines.Add(Hidden("tmp_quantity", CStr(q)))
             Next
+            If total > 0 Then Return ErrorPage("返済可能数量を超えています。")
         End If
         lines.Add(Hidden("random_key", request.Session.Values("confirm")))
         lines.Add("<p>取引暗証番号 <input type=""password"" name=""trade_pwd""></p>")
