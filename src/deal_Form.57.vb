@@ -500,7 +500,7 @@ Partial Friend Class deal_Form
 
         ' The login page is loaded and given its full wait before the form fields are looked up by
         ' id.
-        strURI = BrokerUrl(1) & "/ITS/V_ACT_Login.html"
+        strURI = "https://www.rakuten-sec.co.jp/ITS/V_ACT_Login.html"
         WaitCount = 100
         Call SubNavigate(strURI, WaitCount)
 

@@ -98,8 +98,6 @@ Partial Friend Class deal_Form
         Ft_Check.Enabled = False
         CorporateReport_Button.Enabled = False
     End Sub
-End Class
-Partial Friend Class deal_Form
     ''' <summary>
     ''' A left click on an order with a cancel link (column 0 starts with "https") opens the
     ''' broker's cancel screen for it, which asks for confirmation (the grid's row 2 is

@@ -85,7 +85,11 @@ Partial Friend Class deal_Form
         Dim kakakuPage As String
 
         If Deal_Option(2).Checked = True Then
-            strURI = fncMobileUrl1("doSelectInit.do") & "&product_code=" & meigaracode & "&contract=" & IIf(Futures_Option(1).Checked, "1", "0")
+            If Futures_Option(1).Checked = True Then
+                strURI = fncMobileUrl1("doSelectInit.do") & "&product_code=" & meigaracode & "&contract=1"
+            Else
+                strURI = fncMobileUrl1("doSelectInit.do") & "&product_code=" & meigaracode & "&contract=0"
+            End If
             Call GetoHttp(strURI, "Get_FtNewOrder1")
             orderPage = ObjWebResponse
             strURI = fncGetKakakuUrl(orderPage)
@@ -156,7 +160,11 @@ Partial Friend Class deal_Form
                 Exit Sub
             End If
             ' The entry's product and token with the contract month (期近 0, 期先 1).
-            contractId = IIf(Futures_Option(1).Checked, 1, 0)
+            If Futures_Option(1).Checked = True Then
+                contractId = 1
+            Else
+                contractId = 0
+            End If
             sendparm = fncGetHiddenNamenValue(orderPage, "product_code", 1) & "&" & fncGetHiddenNamenValue(orderPage, "order_token", 1) & "&contract_month=" & fncGetContractMonthId(orderPage, contractId)
             If fncCounterbid() = True Then
                 Call subNewOderFormSendParmf2()
@@ -390,8 +398,6 @@ Partial Friend Class deal_Form
         Loop
         Call req_lst_form_Change1f(pages, number)
     End Sub
-End Class
-Partial Friend Class deal_Form
     ''' <summary>Searches the shown code again (a four-digit code only).</summary>
     Private Sub subRefresh11()
         refresh_Command.Enabled = False

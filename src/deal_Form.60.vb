@@ -248,8 +248,6 @@ Partial Friend Class deal_Form
         End If
         Return ""
     End Function
-End Class
-Partial Friend Class deal_Form
     ''' <summary>Searches the shown code again, as subRefresh13/14 do.</summary>
     Private Sub subRefresh12()
         refresh_Command.Enabled = False

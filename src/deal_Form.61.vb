@@ -429,8 +429,6 @@ Partial Friend Class deal_Form
         PostoHttp(BrokerUrl(3) & actionstring, sendparm, "Post_先物取消画面")
         fncFtCancel3 = fncPostConfirm3(FtCancelConfirmId3, "Post_先物取消注文")
     End Function
-End Class
-Partial Friend Class deal_Form
     ''' <summary>
     ''' The order book of a page in text form, like subGetKehaine3s: after the "買気配数量" heading
     ''' the numeric lines, up to 8 levels a side; the first half are asks (quantity, price) from

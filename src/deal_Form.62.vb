@@ -408,8 +408,6 @@ Partial Friend Class deal_Form
         VScroll1.Maximum = Requestlistcount + VScroll1.LargeChange - 1
         Call showreqlst(Requestlistcount)
     End Sub
-End Class
-Partial Friend Class deal_Form
     ''' <summary>
     ''' The order book rows of a stock page (ita_uri, ita_ne, ita_kai cells), at most 16, into
     ''' indexes 1 to 16: the asks first (quantity in uri), then the bids (quantity in kai). Rows
