@@ -428,9 +428,9 @@ Module Module1
         For i = 0 To last
             If (bytCode(i) = &H1B) Then
                 If (Not (i > UBound(bytCode) - 2)) Then
-                    ' With fixFlag set, an ESC byte followed by 0x28 or 0x24, with at least two
-                    ' bytes after the ESC, returns JUDGEFIX at once.
-                    If (bytCode(i + 1) = &H28) And (bytCode(i + 1) <= &H42) Then
+                    ' With fixFlag set, an ESC byte followed by 0x28 or 0x24 and a known final
+                    ' byte, with at least two bytes after the ESC, returns JUDGEFIX at once.
+                    If (bytCode(i + 1) = &H28) And (bytCode(i + 2) = &H42) Then
                         mode = JISMODE.asci
                         lword += 3 * Multi_ByteWeight
                         i += 2
@@ -438,8 +438,7 @@ Module Module1
                         Else
                             Return JUDGEFIX
                         End If
-                    End If
-                    If (bytCode(i + 1) = &H28) And (bytCode(i + 1) <= &H4A) Then
+                    ElseIf (bytCode(i + 1) = &H28) And (bytCode(i + 2) = &H4A) Then
                         mode = JISMODE.roma
                         lword += 3 * Multi_ByteWeight
                         i += 2
@@ -447,8 +446,7 @@ Module Module1
                         Else
                             Return JUDGEFIX
                         End If
-                    End If
-                    If (bytCode(i + 1) = &H28) And (bytCode(i + 1) <= &H49) Then
+                    ElseIf (bytCode(i + 1) = &H28) And (bytCode(i + 2) = &H49) Then
                         mode = JISMODE.kana
                         lword += 3 * Multi_ByteWeight
                         i += 2
@@ -456,8 +454,7 @@ Module Module1
                         Else
                             Return JUDGEFIX
                         End If
-                    End If
-                    If (bytCode(i + 1) = &H24) And (bytCode(i + 1) <= &H40) Then
+                    ElseIf (bytCode(i + 1) = &H24) And (bytCode(i + 2) = &H40) Then
                         mode = JISMODE.kanO
                         lword += 3 * Multi_ByteWeight
                         i += 2
@@ -465,8 +462,7 @@ Module Module1
                         Else
                             Return JUDGEFIX
                         End If
-                    End If
-                    If (bytCode(i + 1) = &H24) And (bytCode(i + 1) <= &H42) Then
+                    ElseIf (bytCode(i + 1) = &H24) And (bytCode(i + 2) = &H42) Then
                         mode = JISMODE.kanN
                         lword += 3 * Multi_ByteWeight
                         i += 2
@@ -474,8 +470,7 @@ Module Module1
                         Else
                             Return JUDGEFIX
                         End If
-                    End If
-                    If (bytCode(i + 1) = &H24) And (bytCode(i + 1) <= &H44) Then
+                    ElseIf (bytCode(i + 1) = &H24) And (bytCode(i + 2) = &H44) Then
                         mode = JISMODE.kanH
                         lword += 3 * Multi_ByteWeight
                         i += 2
@@ -505,7 +500,7 @@ Module Module1
                         End If
                     Case JISMODE.kanO, JISMODE.kanN, JISMODE.kanH
                         If (i <= UBound(bytCode) - 1) Then
-                            If (bytCode(i) >= &H21 And bytCode(i) <= &H7E) And (bytCode(i - 1) >= &H21 And bytCode(i - 1) <= &H7E) Then
+                            If (bytCode(i) >= &H21 And bytCode(i) <= &H7E) And (bytCode(i + 1) >= &H21 And bytCode(i + 1) <= &H7E) Then
                                 '漢字
                                 lword += 2 * Multi_ByteWeight
                                 i += 1
