@@ -36,9 +36,8 @@ Friend Class analysisday_Form
 
         ' Steps one day at a time over OLE Automation date numbers, with both ends included.
         For appointday = st.ToOADate To fn.ToOADate
-            ' Sunday is detected by the culture's day name, so only a Japanese day name is ever
-            ' skipped.
-            If Date.FromOADate(appointday).ToString("dddd") = "日曜日" Then
+            ' Sunday is detected by the day of the week, so it is skipped under any culture.
+            If Date.FromOADate(appointday).DayOfWeek = DayOfWeek.Sunday Then
             Else
                 PrintLine(filenum, Date.FromOADate(appointday).ToString("yyyy/MM/dd"))
             End If
