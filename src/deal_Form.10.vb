@@ -27,8 +27,10 @@ Partial Friend Class deal_Form
         ' Characters 1 to 2 of tradeType give the category and character 4 gives the side (買 or
         ' 売). If tradeType is shorter than 4 characters, Mid returns "" for the side, and the Else
         ' branch is used.
-        If Mid(Requestlist(id).tradeType, 1, 2) = "現物" Then
+        If Mid(Requestlist(id).tradeType, 1, 2) = "現物" And Mid(Requestlist(id).tradeType, 4, 1) = "買" Then
             DealName = "現物買い"
+        ElseIf Mid(Requestlist(id).tradeType, 1, 2) = "現物" And Mid(Requestlist(id).tradeType, 4, 1) = "売" Then
+            DealName = "現物売り"
         ElseIf Mid(Requestlist(id).tradeType, 1, 2) = "信新" And Mid(Requestlist(id).tradeType, 4, 1) = "買" Then
             DealName = "信用新規買い"
         ElseIf Mid(Requestlist(id).tradeType, 1, 2) = "信新" And Mid(Requestlist(id).tradeType, 4, 1) = "売" Then
