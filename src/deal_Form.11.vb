@@ -240,15 +240,15 @@ Partial Friend Class deal_Form
         token(inputdata, vbLf, strLines, lineCount)
         ActionHtmlNumber = lineCount
         For i = 1 To lineCount
-            ' The greedy .* before the quoted group makes url the last quoted value on the line
-            ' that is still followed by method.
-            formMatch = Regex.Match(strLines(i), "form.*action.*""(?<url>.*?)"".*method", RegexOptions.IgnoreCase)
+            ' The lazy .*? before the quoted group makes url the first quoted value after action,
+            ' on a line where method follows it.
+            formMatch = Regex.Match(strLines(i), "form.*?action.*?""(?<url>.*?)"".*method", RegexOptions.IgnoreCase)
             If formMatch.Success Then
                 actionstring = formMatch.Result("${url}")
                 Exit For
             End If
             ' This pattern covers tags where method comes before action.
-            formMatch = Regex.Match(strLines(i), "form method.*action.*""(?<url>.*?)""", RegexOptions.IgnoreCase)
+            formMatch = Regex.Match(strLines(i), "form method.*?action.*?""(?<url>.*?)""", RegexOptions.IgnoreCase)
             If formMatch.Success Then
                 actionstring = formMatch.Result("${url}")
                 Exit For
