@@ -184,8 +184,10 @@ Partial Friend Class deal_Form
             ' If the price call leaves the defaults unchanged, the range reads "- pt ～ - pt" or "-
             ' 円 ～ - 円".
             nehaba_Label.Text = wksyubetu6 & " pt ～　" & wkmin_nedan & " pt"
+            Label1(10).Text = "Ｐ"
         Else
             nehaba_Label.Text = wksyubetu6 & " 円 ～　" & wkmin_nedan & " 円"
+            Label1(10).Text = "円"
 
         End If
 
