@@ -631,12 +631,12 @@ Partial Friend Class deal_Form
             filename1 = "先物口座_"
             If Success Then
                 If fncCheckPositionlist(inputdata) Then
-                    ' The margin and futures branches share PositionMgnListText. The fallback
-                    ' therefore reparses whichever of them was last accepted.
-                    PositionMgnListText = inputdata
+                    ' The futures branch keeps its own last accepted text in PositionFtListText.
+                    ' The fallback therefore reparses the last accepted futures page.
+                    PositionFtListText = inputdata
                     Positionlistcount = fncGetFtPositionlist2(inputdata)
                 Else
-                    Positionlistcount = fncGetFtPositionlist2(PositionMgnListText)
+                    Positionlistcount = fncGetFtPositionlist2(PositionFtListText)
                 End If
             Else
                 Positionlistcount = 0

@@ -198,6 +198,7 @@ Partial Friend Class deal_Form
     Private NewOrderFormResponseText As String
     Private PositionStkListText As String
     Private PositionMgnListText As String
+    Private PositionFtListText As String
     Private account0_stk_mgn0 As Boolean
     Private account1_stk_mgn0 As Boolean
     Private account0_stk_mgn1 As Boolean
