@@ -33,6 +33,7 @@ Partial Friend Class deal_Form
 		' The log is opened in Append mode before the list is read and stays open until the end.
 		' Every written holding adds one line to it.
 		FileOpen(data_output, output_filename_ton, OpenMode.Append, OpenAccess.Write, OpenShare.Shared)
+		Try
 		' When the list file does not exist yet, nothing is carried over and every holding gets
 		' the default time and today's date.
 		If Dir(filename) <> "" Then
@@ -315,8 +316,10 @@ Partial Friend Class deal_Form
 				End If
 			End If
 		Next 
-		FileClose(own_senr)
+		Finally
+		If own_senr <> 0 Then FileClose(own_senr)
 		FileClose(data_output)
+		End Try
 	End Sub
 	
 	''' <summary>
