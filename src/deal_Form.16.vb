@@ -41,6 +41,7 @@ Partial Friend Class deal_Form
         If Dir(filename) <> "" Then
             iFileNumber = FreeFile()
             FileOpen(iFileNumber, filename, OpenMode.Input, OpenAccess.Read, OpenShare.Shared)
+            Try
 
             Do Until EOF(iFileNumber)
                 line = LineInput(iFileNumber)
@@ -71,16 +72,15 @@ Partial Friend Class deal_Form
                             ' On the first matching row only, column 4 is reduced by OrderValue
                             ' times orderprice and the row is dropped when the result is zero or
                             ' less. For example, 1000 - 2*300 = 400 is kept, while 1000 - 2*600 =
-                            ' -200 removes the row. CShort throws OverflowException when column 4
-                            ' lies outside -32768 to 32767, and it rounds a fractional value.
-                            If Multisystemsimulation = False And CShort(items(4)) - (autodealdata.OrderValue * orderprice) <= 0 Then
+                            ' -200 removes the row. CInt rounds a fractional value in column 4.
+                            If Multisystemsimulation = False And CInt(items(4)) - (autodealdata.OrderValue * orderprice) <= 0 Then
                             Else
                                 Positionlistcountdummy = Positionlistcountdummy + 1
                                 Positionlistdummy(Positionlistcountdummy) = items(1)
                                 date_Renamedlistdummy(Positionlistcountdummy) = items(2)
                                 timelistdummy(Positionlistcountdummy) = items(3)
-                                If CShort(items(4)) - (autodealdata.OrderValue * orderprice) > 0 Then
-                                    meigaracodelistdummy(Positionlistcountdummy) = CShort(items(4)) - (autodealdata.OrderValue * orderprice)
+                                If CInt(items(4)) - (autodealdata.OrderValue * orderprice) > 0 Then
+                                    meigaracodelistdummy(Positionlistcountdummy) = CInt(items(4)) - (autodealdata.OrderValue * orderprice)
                                 Else
                                     meigaracodelistdummy(Positionlistcountdummy) = items(4)
                                 End If
@@ -108,7 +108,9 @@ Partial Friend Class deal_Form
                 Else
                 End If
             Loop
+            Finally
             FileClose(iFileNumber)
+            End Try
         Else
         End If
 
