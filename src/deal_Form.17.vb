@@ -31,7 +31,7 @@ Partial Friend Class deal_Form
         Dim str4(1000) As String
         Dim returncount As Short = 1
         ' This starts the list over. One spare slot is always kept beyond the finished rows.
-        ReDim Preserve Requestlist(returncount)
+        ReDim Requestlist(returncount)
 
         Dim num As Short = 0
         Dim B As Short
@@ -367,6 +367,10 @@ Partial Friend Class deal_Form
             ' this call leaves in ObjWebResponse.
             GetoHttp(strURI, "Get_先物注文訂正・取り消し詳細表示")
             '詳細画面を読み込み、日時、数量、単価を取得
+            orderdate = ""
+            ordertime = ""
+            ordervalue = ""
+            orderprice = ""
             subGetFtDetailRequest1(ObjWebResponse, orderdate, ordertime, ordervalue, orderprice)
             Requestlist(num).date_Renamed = orderdate
             Requestlist(num).time = ordertime
