@@ -313,7 +313,7 @@ Partial Friend Class deal_Form
 
                     Positionlist(buf).Profit = xSource(1)
 
-                    If IsNumeric(getprice_Buf) And IsNumeric(Positionlist(buf).positionValue) And IsNumeric(Positionlist(buf).Profit) Then
+                    If IsNumeric(getprice_Buf) And IsNumeric(Positionlist(buf).positionValue) And IsNumeric(Positionlist(buf).Profit) AndAlso Val(Positionlist(buf).positionValue) <> 0 Then
 
                         Positionlist(buf).Profitrate = fncFourdownFiveup((Positionlist(buf).Profit / (getprice_Buf * Positionlist(buf).positionValue) * 100), 2) & "  "
 
@@ -381,9 +381,8 @@ Partial Friend Class deal_Form
         Dim t4 As Short
 
         buf = 1
-        ' Preserve keeps the existing elements 0 and 1, unlike the cash parsers, which start from
-        ' a cleared array.
-        ReDim Preserve Positionlist(buf)
+        ' Starts from a cleared array, as the cash parsers do.
+        ReDim Positionlist(buf)
         k = 0
 
         Call token(inputdata, ControlChars.Lf, Source, t1)
