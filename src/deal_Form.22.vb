@@ -237,9 +237,10 @@ Partial Friend Class deal_Form
                         End If
 
                         If IsNumeric(tmpValue) And IsNumeric(Positionlist(fncGetFtPositionlist2).positionValue) And IsNumeric(Positionlist(fncGetFtPositionlist2).Profit) Then
-                            ' Rate = profit / (price × quantity × 1000) × 100, rounded to 2
-                            ' places. Example: 50000 / (20000 × 1 × 1000) × 100 = 0.25.
-                            Positionlist(fncGetFtPositionlist2).Profitrate = fncFourdownFiveup((Positionlist(fncGetFtPositionlist2).Profit / (tmpValue * Positionlist(fncGetFtPositionlist2).positionValue * 1000)) * 100, 2)
+                            ' Rate = profit / (price × quantity × multiplier) × 100, rounded to 2
+                            ' places, with ×1000 for the large contract and ×100 for the mini.
+                            ' Example: 50000 / (20000 × 1 × 1000) × 100 = 0.25.
+                            Positionlist(fncGetFtPositionlist2).Profitrate = fncFourdownFiveup((Positionlist(fncGetFtPositionlist2).Profit / (tmpValue * Positionlist(fncGetFtPositionlist2).positionValue * If(Positionlist(fncGetFtPositionlist2).meigaracode = "1006", 1000, 100))) * 100, 2)
                         Else
                             ' If the price, quantity or profit is not numeric, the rate is 0
                             ' instead of the division being tried.
