@@ -664,6 +664,7 @@ Partial Friend Class deal_Form
                             ' An order day that is not a date stops collecting until the header is
                             ' seen again.
                             orderyearF = False
+                            cnt2 = 0
 
                         End If
 
@@ -757,7 +758,7 @@ Partial Friend Class deal_Form
         Dim orderyearF As Boolean
 
         cnt = 1
-        ReDim Preserve Positionrepay(cnt)
+        ReDim Positionrepay(cnt)
 
         cnt2 = 0
         orderyearF = False
@@ -870,7 +871,7 @@ Partial Friend Class deal_Form
         Dim orderyearF As Boolean
 
         cnt = 1
-        ReDim Preserve Positionrepay(cnt)
+        ReDim Positionrepay(cnt)
 
         cnt2 = 0
         orderyearF = False
