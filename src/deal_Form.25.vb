@@ -66,7 +66,7 @@ Partial Friend Class deal_Form
 		
 		rec = 1
 		
-		ReDim Preserve Positionrepay(rec)
+		ReDim Positionrepay(rec)
 		Dim i2 As Short
 		i2 = 0
 		
@@ -180,7 +180,7 @@ Partial Friend Class deal_Form
 		
 		rec = 1
 		
-		' Unlike fncGetMgnPositionrepay3 this clears all earlier entries, so a field whose cell is
+		' Like fncGetMgnPositionrepay3 this clears all earlier entries, so a field whose cell is
 		' not a date stays empty.
 		ReDim Positionrepay(rec)
 		Dim i2 As Short
@@ -282,7 +282,7 @@ Partial Friend Class deal_Form
 
         rec = 1
 
-        ReDim Preserve Requestlist(rec)
+        ReDim Requestlist(rec)
         i = 0
 
         token(inputdata, vbLf, cells, rec2)
