@@ -183,7 +183,7 @@ Partial Friend Class deal_Form
 			ElseIf Mid(temp3(2), 1, 4) = "値幅上限" Then
 				token(temp(i + 1), ">", temp3, temp3num)
 				token(temp3(2), "<", temp4, temp4num)
-				kabukahigh = fncchardel(temp4(1), "円")
+				kabukahigh = fncchardel(fncchardel(fncchardel(temp4(1), "円"), "p"), "t")
 			ElseIf Mid(temp3(2), 1, 4) = "値幅下限" Then
 				token(temp(i + 1), ">", temp3, temp3num)
 				token(temp3(2), "<", temp4, temp4num)
