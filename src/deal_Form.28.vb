@@ -88,7 +88,7 @@ Partial Friend Class deal_Form
                     '"待機表示"
                 End If
 
-            ElseIf Mid(satoemp2(2), 1, 3) = "前日<" And owarine = "" Then
+            ElseIf Mid(satoemp2(2), 1, 3) = "前日<" And owarine <> "" Then
                 token(satoemp(count + 1), ">", satoemp3, Num2)
                 token(satoemp3(2), "<", satoemp4, sposition)
                 zenjitsuhi = satoemp4(1)
