@@ -264,6 +264,7 @@ Partial Friend Class deal_Form
                 If Len(g(1)) = 3 Then
                     tsum = tsum + 1
                     If tsum > 10 Then
+                        tsum = 10
                         Exit For
                     End If
 
