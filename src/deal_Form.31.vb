@@ -701,7 +701,7 @@ Partial Friend Class deal_Form
             ' spaces can still pass IsDate.
             GNFtHt4_rsyymm_check = fncchardel(fncchardel(fncchardel(fncchardel(GNFtHt4_res.Groups("yyyymm").Value, vbCr), vbLf), vbTab), " ")
             If MonthlyContractMonth Then
-                cccc = True
+                cccc = IsDate(GNFtHt4_rsyymm_check)
             Else
                 If IsDate(GNFtHt4_rsyymm_check) Then
                     ' Without MonthlyContractMonth, only months divisible by three are counted;
