@@ -66,6 +66,7 @@ Partial Friend Class deal_Form
             outNo = FreeFile()
             ' Output mode truncates, so the carry-over file is rebuilt from scratch each run.
             FileOpen(outNo, SystemEvaluationdata1, OpenMode.Output, OpenAccess.Write)
+            Try
 
             LOScount = 0
             inNo = FreeFile()
@@ -73,7 +74,8 @@ Partial Friend Class deal_Form
             Do Until EOF(inNo)
                 newdata = LineInput(inNo)
                 LOScount = LOScount + 1
-                ' Lines are stored from index 1, and LOScol holds at most 1000 of them.
+                ' Lines are stored from index 1, and LOScol grows when it is full.
+                If LOScount > UBound(LOScol) Then ReDim Preserve LOScol(LOScount * 2)
                 LOScol(LOScount) = newdata
             Loop
 
@@ -113,8 +115,10 @@ Partial Friend Class deal_Form
                 End If
             Next
 
+            Finally
             FileClose(inNo)
             FileClose(outNo)
+            End Try
             ' An empty carry-over file is removed so the next run skips the merge step.
             Dim file1 As New IO.FileInfo(SystemEvaluationdata1)
             Dim length1 = file1.Length
