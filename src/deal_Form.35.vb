@@ -106,6 +106,7 @@ Partial Friend Class deal_Form
         ' The file was deleted above, so appending starts a new file and the header becomes its
         ' first line.
         FileOpen(SystemEvaluationSubFileNumber, SystemEvaluationSubFileName, OpenMode.Append, OpenAccess.Write)    ' ファイルをオープンする(追加書き込み)。
+        Try
         Disp = "新規注文日,返済注文日,銘柄コード,売買タイプ,新規注文価格,返済注文価格,売買数量,損益,マルチシステム番号,新規分析番号,返済分析番号,システム名,システム概要"
 
         PrintLine(SystemEvaluationSubFileNumber, Disp)    ' ファイルに書き込む。
@@ -342,7 +343,10 @@ Partial Friend Class deal_Form
                     ' multiplying it by Value gives this trade's money result for the standard
                     ' deviation. This depends on the column order in the header and on the date
                     ' columns containing no comma. TradesCount is incremented before use, so slots
-                    ' 1 to 5000 are filled and slot 0 is never used.
+                    ' from 1 are filled, the array grows as needed, and slot 0 is never used.
+                    If TradesCount > UBound(WinTradeDayCount) Then
+                        ReDim Preserve WinTradeDayCount(UBound(WinTradeDayCount) * 2)
+                    End If
                     WinTradeDayCount(TradesCount) = TokenAutoSellOrder(8) * EvaluationNew(EvaluationCodeLoop).Value(LoopCount)
 
                 Else
@@ -525,6 +529,9 @@ Partial Friend Class deal_Form
                     token(Disp, ",", TokenAutoSellOrder, TokenAutoSellOrderCount)
                     ' Same as the long side: column 8 times quantity. Here the column holds entry
                     ' minus repayment.
+                    If TradesCount > UBound(WinTradeDayCount) Then
+                        ReDim Preserve WinTradeDayCount(UBound(WinTradeDayCount) * 2)
+                    End If
                     WinTradeDayCount(TradesCount) = TokenAutoSellOrder(8) * EvaluationNew(EvaluationCodeLoop).Value(LoopCount)
                 End If
             Next
@@ -596,7 +603,7 @@ Partial Friend Class deal_Form
 
             ' The end date and flat period are printed only when the last maximum drawdown was
             ' followed by a new peak.
-            If StartMaxSisanDate = "1900/01/01" Then
+            If StartMaxSisanDate = "1900/01/01" And MaxDrawDown <> 0 Then
                 Disp = "最大ドローダウン終了日：" & Format(SaveMaxSisanDate.AddDays(MaxFlatDay), "yyyy年MM月dd日")
                 PrintLine(SystemEvaluationFileNumber, Disp)    ' ファイルに書き込む。
                 Disp = "最大フラット期間（最大ドローダウン開始から最高益を更新するまでにかかった期間）：" & CStr(MaxFlatDay) & "日"
@@ -704,6 +711,10 @@ Partial Friend Class deal_Form
             FileClose(SystemEvaluationFileNumber)    ' ファイルをクローズする。
         Else
         End If
+        Catch
+            FileClose(SystemEvaluationSubFileNumber)    ' ファイルをクローズする。
+            Throw
+        End Try
         ' The history file must be closed before the period analysis below reads it.
         FileClose(SystemEvaluationSubFileNumber)    ' ファイルをクローズする。
 
