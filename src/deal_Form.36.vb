@@ -45,9 +45,11 @@ Partial Friend Class deal_Form
             Outfile = writetext
             fh = FreeFile()
             FileOpen(fh, readtext, OpenMode.Input, OpenAccess.Read)
+            Try
             Do Until EOF(fh)
                 linetext = LineInput(fh)
                 stSeparate = ","
+                System.Array.Clear(data, 0, data.Length)
                 token(linetext, stSeparate, data, datacount)
                 ' Rows whose 7th, 8th and 9th fields are not all numeric, such as a header, are
                 ' skipped in both passes.
@@ -67,8 +69,9 @@ Partial Friend Class deal_Form
                 Else
                 End If
             Loop
-
+            Finally
             FileClose(fh)
+            End Try
             ' Unused slots still hold 9999, so after sorting they fall to the end and slots 0 to
             ' SystemEvaluationIndividualCount - 1 hold the distinct system numbers in ascending
             ' order, as long as every real system number is below 9999.
@@ -85,6 +88,7 @@ Partial Friend Class deal_Form
             Do Until EOF(fh)
                 linetext = LineInput(fh)
                 stSeparate = ","
+                System.Array.Clear(data, 0, data.Length)
                 token(linetext, stSeparate, data, datacount)
                 If IsNumeric(data(7)) And IsNumeric(data(8)) And IsNumeric(data(9)) Then
 
@@ -195,12 +199,12 @@ Partial Friend Class deal_Form
         PostErrReturn = ""
         ' Consecutive calls with the same statusid are counted. The 11th such call in a row and
         ' every later one returns here without a request or error report. At the 101st,
-        ' Application.Exit is called, but it returns, so that call still goes on to send the
-        ' request.
+        ' Application.Exit is called and the call returns without sending the request.
         If statusid = BeforeStatusid Then
             SameBeforeStatusidCount = SameBeforeStatusidCount + 1
             If SameBeforeStatusidCount >= 100 Then
                 Application.Exit()
+                Exit Sub
             ElseIf SameBeforeStatusidCount >= 10 Then
                 Exit Sub
             End If
@@ -231,6 +235,7 @@ Partial Friend Class deal_Form
             Module1.ObjWebResponse = sr.ReadToEnd
             objWin.Close()
         Catch ex As System.Net.WebException
+            If ex.Response IsNot Nothing Then ex.Response.Close()
             PostErrReturn = "  GetPostカウント:" & Format(GetPostoHttpCount, "0000000") & vbNewLine & _
                             "  strURI:" & strURI & vbNewLine & _
                             "  WebExcp:Message - " & ex.Message & vbNewLine & _
@@ -254,6 +259,8 @@ Partial Friend Class deal_Form
                             "  Excp:Source - " & ex.Source & vbNewLine & _
                             "  Excp:StackTrace - " & ex.StackTrace & vbNewLine & _
                             "  Excp:TargetSite - " & ex.TargetSite.ToString()
+        Finally
+            If objWin IsNot Nothing Then objWin.Close()
         End Try
 
         BeforeStatusid = statusid
@@ -587,8 +594,8 @@ Partial Friend Class deal_Form
         m = System.Text.RegularExpressions.Regex.Match(text_Renamed, "type=(.*)", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
         If m.Success Then
             str2 = m.Result("$1")
-            ' wd(2) is the text between the first and second separator after the key; wd is not
-            ' cleared between the three calls.
+            ' wd(2) is the text between the first and second separator after the key; it is
+            ' emptied before the name and value calls, so an unquoted value gives "".
             token(str2, separate, wd, cnt)
             retern(number) = "type=" + separate + wd(2) + separate
             number = number + 1
@@ -598,6 +605,7 @@ Partial Friend Class deal_Form
         m = System.Text.RegularExpressions.Regex.Match(text_Renamed, ".*name=(.*)", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
         If m.Success Then
             str2 = m.Result("$1")
+            wd(2) = ""
             token(str2, separate, wd, cnt)
             retern(number) = "name=" + separate + wd(2) + separate
             number = number + 1
@@ -607,6 +615,7 @@ Partial Friend Class deal_Form
         m = System.Text.RegularExpressions.Regex.Match(text_Renamed, ".*value=(.*)", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
         If m.Success Then
             str2 = m.Result("$1")
+            wd(2) = ""
             token(str2, separate, wd, cnt)
             retern(number) = "value=" + separate + wd(2) + separate
             number = number + 1
