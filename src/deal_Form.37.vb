@@ -38,6 +38,7 @@ System.Net.SecurityProtocolType.Tls12
             SameBeforeStatusidCount = SameBeforeStatusidCount + 1
             If SameBeforeStatusidCount >= 100 Then
                 Application.Exit()
+                Exit Sub
             ElseIf SameBeforeStatusidCount >= 10 Then
                 Exit Sub
             End If
@@ -46,7 +47,7 @@ System.Net.SecurityProtocolType.Tls12
         End If
 
         Dim oHttpRequest As HttpWebRequest
-        Dim oHttpResponse As HttpWebResponse
+        Dim oHttpResponse As HttpWebResponse = Nothing
         Dim charset As String
         Dim myResponseStream As Stream
         Dim StreamReader As StreamReader
@@ -80,9 +81,10 @@ System.Net.SecurityProtocolType.Tls12
             ' response.
             oHttpRequest.CookieContainer = Cookie
 
-            Dim postData As Stream = oHttpRequest.GetRequestStream()
-            postData.Write(bytPostData, 0, bytPostData.Length)
-            postData.Close()
+            Using postData As Stream = oHttpRequest.GetRequestStream()
+                postData.Write(bytPostData, 0, bytPostData.Length)
+                postData.Close()
+            End Using
 
             ' Counted after the body is written and before the response is read. It appears in
             ' error texts and saved file names.
@@ -110,6 +112,7 @@ System.Net.SecurityProtocolType.Tls12
                      "  WebExcp:Source - " + ex.Source + vbCrLf + _
                      "  WebExcp:StackTrace - " + ex.StackTrace + vbCrLf + _
                      "  WebExcp:TargetSite - " + ex.TargetSite.ToString
+            If ex.Response IsNot Nothing Then ex.Response.Close()
         Catch ex As System.UriFormatException
             wError = "  GetPostカウント:" + Format$(GetPostoHttpCount, "0000000") + vbCrLf + _
                      "  strURI:" + strURI + vbCrLf + _
@@ -128,6 +131,8 @@ System.Net.SecurityProtocolType.Tls12
                      "  Excp:Source - " + ex.Source + vbCrLf + _
                      "  Excp:StackTrace - " + ex.StackTrace + vbCrLf + _
                      "  Excp:TargetSite - " + ex.TargetSite.ToString
+        Finally
+            If oHttpResponse IsNot Nothing Then oHttpResponse.Close()
         End Try
 
         ' Only reached by calls that got past the repeat guard; a skipped call returns before
