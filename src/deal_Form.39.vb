@@ -266,8 +266,10 @@ Partial Friend Class deal_Form
         Else
             If Login4mobile Then '携帯版サイト
                 If Me.tradeType_Option(0).Checked = True Then
+                    If WLimitOption = 3 Then spPrice = 1 * OneTick * 20
                     sendparm = sendparm & "&BuySell=2"
                 Else
+                    If WLimitOption = 3 Then spPrice = -1 * OneTick * 20
                     sendparm = sendparm & "&BuySell=1"
                 End If
 
