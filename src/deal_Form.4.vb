@@ -91,7 +91,7 @@ Partial Friend Class deal_Form
         If charsetMatch.Success Then
             charset = charsetMatch.Result("$1")
             Dim upperCharset As String = UCase(spacealldel(charset))
-            If upperCharset = "WINDOWS-31J" OrElse upperCharset = "ISO-2022-CN " OrElse upperCharset = "ENC50229" Then
+            If upperCharset = "WINDOWS-31J" OrElse upperCharset = "ISO-2022-CN" OrElse upperCharset = "ENC50229" Then
                 charset = "Shift_JIS"
             End If
         Else
@@ -249,6 +249,7 @@ Partial Friend Class deal_Form
             searchmeigarax = ""
             searchzaimutanikabux = 1000
         Else
+            searchmeigaraidx = Int((sekkakukaisi + Choose) / 2)
             searchmeigarax = system_Renamed(Int((sekkakukaisi + Choose) / 2)).meigara
             ' The short name is the text before the first space, or at most 8 characters.
             If InStr(searchmeigarax, " ") > 0 Then
