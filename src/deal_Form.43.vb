@@ -87,6 +87,7 @@ Partial Friend Class deal_Form
 		Dim putname As String
 		Dim getflag As Boolean
 		Dim endflag As Boolean = False
+		Dim found(parmcount) As Boolean
 		
 		fncGetSendParm4 = ""
 		getparmcount = 0
@@ -116,7 +117,10 @@ Partial Friend Class deal_Form
 									Else
 										fncGetSendParm4 = fncGetSendParm4 & "&" & parm(m) & "=" & UrlEncode(out(2))
 									End If
-									getparmcount = getparmcount + 1
+									If Not found(m) Then
+										found(m) = True
+										getparmcount = getparmcount + 1
+									End If
 									outvalue(m) = out(2)
 									' Once the count reaches parmcount, endflag leaves all four
 									' loops.
