@@ -1082,23 +1082,23 @@ Partial Friend Class deal_Form
                 parm(3) = "dscrCd" '銘柄コード
                 parm(4) = "dscrNm" '銘柄名
                 parm(5) = "marketCd" '市場コード
-                parm(17) = "marginType" 'フォーム値＠MarginType
-                parm(18) = "marginTypeNm" 'フォーム値＠MarginTypeNm
-                parm(19) = "maturityType" 'フォーム値＠MaturityType
-                parm(20) = "maturityNm" 'フォーム値＠MaturityNm
-                parm(21) = "taxCondCd" 'フォーム値＠TaxCondCd
-                parm(21) = "accountCd" 'フォーム値＠AccountCd
-                parm(7) = "orderValue"
-                parm(22) = "orderCnt" '発注銘柄数
-                parm(23) = "orderSequence" '発注順序
-                parm(24) = "BV_SessionID" 'セッションID
-                parm(25) = "BV_EngineID" 'エンジンID
-                parm(26) = "eventType"
-                parm(27) = "type"
-                parm(28) = "sub_type"
-                parm(29) = "local"
+                parm(7) = "marginType" 'フォーム値＠MarginType
+                parm(8) = "marginTypeNm" 'フォーム値＠MarginTypeNm
+                parm(9) = "maturityType" 'フォーム値＠MaturityType
+                parm(10) = "maturityNm" 'フォーム値＠MaturityNm
+                parm(11) = "taxCondCd" 'フォーム値＠TaxCondCd
+                parm(12) = "accountCd" 'フォーム値＠AccountCd
+                parm(6) = "orderValue"
+                parm(13) = "orderCnt" '発注銘柄数
+                parm(14) = "orderSequence" '発注順序
+                parm(15) = "BV_SessionID" 'セッションID
+                parm(16) = "BV_EngineID" 'エンジンID
+                parm(17) = "eventType"
+                parm(18) = "type"
+                parm(19) = "sub_type"
+                parm(20) = "local"
 
-                parmcount = 29
+                parmcount = 20
 
                 fncMakeSendParm = fncGetSendParm(data)
             ' Two-pass composite. The second list of 23 names matches case 6120 exactly.
@@ -1247,23 +1247,23 @@ Partial Friend Class deal_Form
                 parm(3) = "dscrCd" '銘柄コード
                 parm(4) = "dscrNm" '銘柄名
                 parm(5) = "marketCd" '市場コード
-                parm(17) = "marginType"
-                parm(18) = "marginTypeNm"
-                parm(19) = "maturityType"
-                parm(20) = "maturityNm"
-                parm(21) = "taxCondCd"
-                parm(21) = "accountCd"
-                parm(7) = "orderValue"
-                parm(22) = "orderCnt" '発注銘柄数
-                parm(23) = "orderSequence" '発注順序
-                parm(24) = "BV_SessionID" 'セッションID
-                parm(25) = "BV_EngineID" 'エンジンID
-                parm(26) = "eventType"
-                parm(27) = "type"
-                parm(28) = "sub_type"
-                parm(29) = "local"
+                parm(7) = "marginType"
+                parm(8) = "marginTypeNm"
+                parm(9) = "maturityType"
+                parm(10) = "maturityNm"
+                parm(11) = "taxCondCd"
+                parm(12) = "accountCd"
+                parm(6) = "orderValue"
+                parm(13) = "orderCnt" '発注銘柄数
+                parm(14) = "orderSequence" '発注順序
+                parm(15) = "BV_SessionID" 'セッションID
+                parm(16) = "BV_EngineID" 'エンジンID
+                parm(17) = "eventType"
+                parm(18) = "type"
+                parm(19) = "sub_type"
+                parm(20) = "local"
 
-                parmcount = 29
+                parmcount = 20
 
                 fncMakeSendParm = fncGetSendParm(data)
             ' Two-pass composite, same lists as case 5120.
