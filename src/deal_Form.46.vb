@@ -186,9 +186,9 @@ Partial Friend Class deal_Form
                         ' decimal, so "21345.0" becomes "21,345.0".
                         If length > 1 And (fncchardel(str(2), vbNullChar) <> "00" And fncchardel(str(2), vbNullChar) <> "0000" And fncchardel(str(2), vbNullChar) <> "000000") Then
                             If IsNumeric(System.Text.Encoding.Default.GetString(b, 0, b.Length - 1).Trim) = True Then
-                                ' The value is formatted with one decimal place. For example,
+                                ' The value is formatted with one or two decimal places. For example,
                                 ' "21345.50" shows as "21,345.5".
-                                c = Format(CDec(System.Text.Encoding.Default.GetString(b, 0, b.Length - 1).Trim), "#,0.0")
+                                c = Format(CDec(System.Text.Encoding.Default.GetString(b, 0, b.Length - 1).Trim), "#,0.0#")
                             Else : c = ""
                             End If
                         Else
@@ -444,7 +444,7 @@ Partial Friend Class deal_Form
                         ' after the dot switches to the whole-number format.
                         If length > 1 And (fncchardel(str(2), vbNullChar) <> "00" And fncchardel(str(2), vbNullChar) <> "0000" And fncchardel(str(2), vbNullChar) <> "000000") Then
                             If IsNumeric(System.Text.Encoding.Default.GetString(b, 0, b.Length - 1).Trim) = True Then
-                                c = Format(CDec(System.Text.Encoding.Default.GetString(b, 0, b.Length - 1).Trim), "#,0.0")
+                                c = Format(CDec(System.Text.Encoding.Default.GetString(b, 0, b.Length - 1).Trim), "#,0.0#")
                             Else : c = ""
                             End If
                         Else
