@@ -595,6 +595,9 @@ Partial Friend Class deal_Form
                          "Excp:Source - " & ex.Source & vbCrLf & _
                          "Excp:StackTrace - " & ex.StackTrace & vbCrLf & _
                          "Excp:TargetSite - " & ex.TargetSite.ToString & vbCrLf
+            Finally
+                mes.Dispose()
+                smtp.Dispose()
             End Try
 
         Else
@@ -702,6 +705,9 @@ Partial Friend Class deal_Form
                          "Excp:Source - " & ex.Source & vbCrLf & _
                          "Excp:StackTrace - " & ex.StackTrace & vbCrLf & _
                          "Excp:TargetSite - " & ex.TargetSite.ToString & vbCrLf
+            Finally
+                mes.Dispose()
+                smtp.Dispose()
             End Try
 
         Else
