@@ -39,6 +39,7 @@ Partial Friend Class deal_Form
         ' would return the same number twice.
         lin_no = FreeFile()
         FileOpen(lin_no, infilename, OpenMode.Input, OpenAccess.Read)
+        Try
 
         lin_no_DetailFile = FreeFile()
         ' OpenMode.Output replaces any existing report file.
@@ -315,9 +316,11 @@ Partial Friend Class deal_Form
             PrintLine(lin_no_DetailFile, tmp_txt)
         Next
 
-        ' Both files are closed only here, after every table has been written.
+        Finally
+        ' Both files are closed here, after every table has been written or when the work fails.
         FileClose(lin_no)
         FileClose(lin_no_DetailFile)
+        End Try
     End Sub
 
 End Class
