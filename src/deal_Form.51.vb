@@ -77,7 +77,7 @@ Partial Friend Class deal_Form
                     損失_全 = 損失_全 + CDec(StrList(Index))
                 End If
 
-                If Month(Applieddate) <> Month(CDate(StrList(Dayindex))) And Applieddate <> "1960/03/30" Then
+                If (Month(Applieddate) <> Month(CDate(StrList(Dayindex))) Or Year(Applieddate) <> Year(CDate(StrList(Dayindex)))) And Applieddate <> "1960/03/30" Then
                     If 勝ちトレード数_月 + 負けトレード数_月 + 分けトレード数_月 = 0 Then
                         勝率 = 0
                     Else
