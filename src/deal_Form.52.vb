@@ -121,7 +121,7 @@ Partial Friend Class deal_Form
                         Me.Cursor = System.Windows.Forms.Cursors.Default
                     ElseIf calvafencompanyid = 4 Then
                         'モバイルサイトの銘柄コードは固定値（6501＞1000，2914，1000＞1001）なので
-                        If Login4mobile = True And (Positionlist(PositionlistClickIndex).meigaracode = "1000" Or Positionlist(PositionlistClickIndex).meigaracode = "1000") Then
+                        If Login4mobile = True And (Positionlist(PositionlistClickIndex).meigaracode = "1000" Or Positionlist(PositionlistClickIndex).meigaracode = "1001") Then
                             Call MsgBox("モバイルサイトで日経先物の売買はできません。", MsgBoxStyle.Exclamation, "株てくおーと")
                         Else
                             '返済注文可能口数がある場合
