@@ -76,6 +76,7 @@ Partial Friend Class deal_Form
 
         Dim logfilenumber As Integer
         Dim logfilepath As String
+        Dim preverrorcount As Integer = DdeErrorcount
         Dim errortime As Date
 
         errorcount = 0
@@ -110,7 +111,7 @@ Partial Friend Class deal_Form
             End If
         Loop
         FileClose(filenumber)
-        If errorcount > DdeErrorcount Then
+        If errorcount > preverrorcount Then
             logfilenumber = FreeFile()
             logfilepath = apppath & "Agent_Speak_" & Format(Now, "yyyyMMdd") & ".txt"
             data = Format(Now, "yyyyMMdd HH:mm:ss") & ",errorno:" & errorno & ",errormsg:" & errormsg & ",DdeErrorcount:" & CStr(DdeErrorcount) & ",errorcount:" & CStr(errorcount)
@@ -122,7 +123,7 @@ Partial Friend Class deal_Form
         ' A message is acted on only when it is new and its time is within the last ten minutes,
         ' or when an earlier one is still pending in DDEretry. Both sides carry the same default
         ' date, so only the time of day is compared.
-        If (errormsg <> "" And errortime > TimeOfDay.AddMinutes(-10)) Or DDEretry = True Then
+        If (errormsg <> "" And errortime.AddMinutes(10) > TimeOfDay) Or DDEretry = True Then
             DDEretry = True
             ' Zero-padded 24-hour "HH:mm" strings sort in time order, so plain string comparison
             ' works. For example, "07:30" is inside the window and "08:45" is not. Inside the
