@@ -21,8 +21,8 @@ Partial Friend Class deal_Form
 		Dim EvaluationBuysellDayDate() As Date
 		Dim EvaluationBuysellDayFileInfo As System.IO.FileInfo
 		Dim EvaluationBuysellDayFileLength As Long
-		' Indexes 1 to 5000 hold one category's merged lines and index 0 is unused, so a 5001st
-		' line would be out of range.
+		' Indexes from 1 hold one category's merged lines and index 0 is unused. The buffer
+		' starts at 5000 entries and grows when a category needs more.
 		Dim Evaluationwork() As String = New String(5000) {}
 		Dim EvaluationCount, i As Integer
 		Dim EvaluationTodayYMD As String
@@ -43,6 +43,7 @@ Partial Friend Class deal_Form
 		' files.
 		evaluation_Command.Enabled = False
 
+		Try
 		EvaluationDirectory = EvaluationPath
 		EvaluationOldDirectory = EvaluationCurrentOldDataPath
 
@@ -106,7 +107,7 @@ Partial Friend Class deal_Form
 
 			' Start and end follow the order of lines in the file, not date order.
 			EvaluationStartDate = EvaluationBuysellDayDate(1)
-			EvaluationEndDate = EvaluationBuysellDayDate(EvaluationBuysellDayLoop)
+			EvaluationEndDate = EvaluationBuysellDayDate(Math.Max(EvaluationBuysellDayLoop, 1))
 		Else
 			EvaluationBuysellDayLoop = 1
 
@@ -153,9 +154,10 @@ Partial Friend Class deal_Form
 
 					StrSdinfo = LineInput(Evaluationtodayfn)
 
-					StrSdinfo = Format(EvaluationBuysellDayDate(1), "yyyy/MM/dd") & " " & StrSdinfo
+					If Not EvaluationHasDayPrefix(StrSdinfo, EvaluationBuysellDayDate) Then StrSdinfo = Format(EvaluationBuysellDayDate(1), "yyyy/MM/dd") & " " & StrSdinfo
 
 					EvaluationCount = EvaluationCount + 1
+					If EvaluationCount > UBound(Evaluationwork) Then ReDim Preserve Evaluationwork(UBound(Evaluationwork) * 2)
 					Evaluationwork(EvaluationCount) = StrSdinfo
 				Loop
 
@@ -176,9 +178,10 @@ Partial Friend Class deal_Form
 
 					StrSdinfo = LineInput(Evaluationtodayfn)
 
-					StrSdinfo = Format(EvaluationBuysellDayDate(2), "yyyy/MM/dd") & " " & StrSdinfo
+					If Not EvaluationHasDayPrefix(StrSdinfo, EvaluationBuysellDayDate) Then StrSdinfo = Format(EvaluationBuysellDayDate(2), "yyyy/MM/dd") & " " & StrSdinfo
 
 					EvaluationCount = EvaluationCount + 1
+					If EvaluationCount > UBound(Evaluationwork) Then ReDim Preserve Evaluationwork(UBound(Evaluationwork) * 2)
 					Evaluationwork(EvaluationCount) = StrSdinfo
 				Loop
 
@@ -216,9 +219,10 @@ Partial Friend Class deal_Form
 
 					StrSdinfo = LineInput(Evaluationtodayfn)
 
-					StrSdinfo = Format(EvaluationBuysellDayDate(1), "yyyy/MM/dd") & " " & StrSdinfo
+					If Not EvaluationHasDayPrefix(StrSdinfo, EvaluationBuysellDayDate) Then StrSdinfo = Format(EvaluationBuysellDayDate(1), "yyyy/MM/dd") & " " & StrSdinfo
 
 					EvaluationCount = EvaluationCount + 1
+					If EvaluationCount > UBound(Evaluationwork) Then ReDim Preserve Evaluationwork(UBound(Evaluationwork) * 2)
 					Evaluationwork(EvaluationCount) = StrSdinfo
 				Loop
 
@@ -237,9 +241,10 @@ Partial Friend Class deal_Form
 
 					StrSdinfo = LineInput(Evaluationtodayfn)
 
-					StrSdinfo = Format(EvaluationBuysellDayDate(2), "yyyy/MM/dd") & " " & StrSdinfo
+					If Not EvaluationHasDayPrefix(StrSdinfo, EvaluationBuysellDayDate) Then StrSdinfo = Format(EvaluationBuysellDayDate(2), "yyyy/MM/dd") & " " & StrSdinfo
 
 					EvaluationCount = EvaluationCount + 1
+					If EvaluationCount > UBound(Evaluationwork) Then ReDim Preserve Evaluationwork(UBound(Evaluationwork) * 2)
 					Evaluationwork(EvaluationCount) = StrSdinfo
 				Loop
 
@@ -272,9 +277,10 @@ Partial Friend Class deal_Form
 
 					StrSdinfo = LineInput(Evaluationtodayfn)
 
-					StrSdinfo = Format(EvaluationBuysellDayDate(1), "yyyy/MM/dd") & " " & StrSdinfo
+					If Not EvaluationHasDayPrefix(StrSdinfo, EvaluationBuysellDayDate) Then StrSdinfo = Format(EvaluationBuysellDayDate(1), "yyyy/MM/dd") & " " & StrSdinfo
 
 					EvaluationCount = EvaluationCount + 1
+					If EvaluationCount > UBound(Evaluationwork) Then ReDim Preserve Evaluationwork(UBound(Evaluationwork) * 2)
 					Evaluationwork(EvaluationCount) = StrSdinfo
 				Loop
 
@@ -293,9 +299,10 @@ Partial Friend Class deal_Form
 
 					StrSdinfo = LineInput(Evaluationtodayfn)
 
-					StrSdinfo = Format(EvaluationBuysellDayDate(2), "yyyy/MM/dd") & " " & StrSdinfo
+					If Not EvaluationHasDayPrefix(StrSdinfo, EvaluationBuysellDayDate) Then StrSdinfo = Format(EvaluationBuysellDayDate(2), "yyyy/MM/dd") & " " & StrSdinfo
 
 					EvaluationCount = EvaluationCount + 1
+					If EvaluationCount > UBound(Evaluationwork) Then ReDim Preserve Evaluationwork(UBound(Evaluationwork) * 2)
 					Evaluationwork(EvaluationCount) = StrSdinfo
 				Loop
 
@@ -327,9 +334,10 @@ Partial Friend Class deal_Form
 
 					StrSdinfo = LineInput(Evaluationtodayfn)
 
-					StrSdinfo = Format(EvaluationBuysellDayDate(1), "yyyy/MM/dd") & " " & StrSdinfo
+					If Not EvaluationHasDayPrefix(StrSdinfo, EvaluationBuysellDayDate) Then StrSdinfo = Format(EvaluationBuysellDayDate(1), "yyyy/MM/dd") & " " & StrSdinfo
 
 					EvaluationCount = EvaluationCount + 1
+					If EvaluationCount > UBound(Evaluationwork) Then ReDim Preserve Evaluationwork(UBound(Evaluationwork) * 2)
 					Evaluationwork(EvaluationCount) = StrSdinfo
 				Loop
 
@@ -348,9 +356,10 @@ Partial Friend Class deal_Form
 
 					StrSdinfo = LineInput(Evaluationtodayfn)
 
-					StrSdinfo = Format(EvaluationBuysellDayDate(2), "yyyy/MM/dd") & " " & StrSdinfo
+					If Not EvaluationHasDayPrefix(StrSdinfo, EvaluationBuysellDayDate) Then StrSdinfo = Format(EvaluationBuysellDayDate(2), "yyyy/MM/dd") & " " & StrSdinfo
 
 					EvaluationCount = EvaluationCount + 1
+					If EvaluationCount > UBound(Evaluationwork) Then ReDim Preserve Evaluationwork(UBound(Evaluationwork) * 2)
 					Evaluationwork(EvaluationCount) = StrSdinfo
 				Loop
 
@@ -646,5 +655,16 @@ Partial Friend Class deal_Form
 		PutAnalysisSelectItem(EvaluationPath & "AUTO_DEAL_SUCCESS_TICKDATA_SIMULATION_", EvaluationTodayYMD)
 
 		evaluation_Command.Enabled = True
+		Catch
+			If Evaluationfn > 0 Then FileClose(Evaluationfn)
+			If Evaluationtodayfn > 0 Then FileClose(Evaluationtodayfn)
+			If EvaluationBuysellDayFn > 0 Then FileClose(EvaluationBuysellDayFn)
+			evaluation_Command.Enabled = True
+			Throw
+		End Try
 	End Sub
+
+	Private Function EvaluationHasDayPrefix(ByVal ResultLine As String, ByVal DayDates() As Date) As Boolean
+		Return ResultLine.StartsWith(Format(DayDates(1), "yyyy/MM/dd") & " ", StringComparison.Ordinal) OrElse ResultLine.StartsWith(Format(DayDates(2), "yyyy/MM/dd") & " ", StringComparison.Ordinal)
+	End Function
 End Class
