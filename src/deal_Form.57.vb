@@ -477,7 +477,9 @@ Partial Friend Class deal_Form
             ' On timeout, whatever body HTML is loaded at that moment is taken as the response.
             If DocumentCompletedCount >= DocumentCompletedWaitCount Then
 
-                ObjWebResponse = WebBrowser1.Document.Body.InnerHtml
+                If WebBrowser1.Document IsNot Nothing AndAlso WebBrowser1.Document.Body IsNot Nothing Then
+                    ObjWebResponse = WebBrowser1.Document.Body.InnerHtml
+                End If
 
                 oHttpStatus = True
 
