@@ -551,7 +551,7 @@ Partial Friend Class deal_Form
 
                         End Select
 
-                        If ((autodealdata.OrderPriceId <= -9 And autodealdata.OrderPriceId >= -20) Or (autodealdata.OrderPriceId >= 9 And autodealdata.OrderPriceId <= 20)) And autodealdata.TickPrice > 0 Then
+                        If ((autodealdata.OrderPriceId <= -9 And autodealdata.OrderPriceId >= -99) Or (autodealdata.OrderPriceId >= 9 And autodealdata.OrderPriceId <= 99)) And autodealdata.TickPrice > 0 Then
                             marketOrderPrice2_Text.Text = autodealdata.TickPrice
                         Else
                         End If
