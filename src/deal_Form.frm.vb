@@ -284,12 +284,17 @@ Partial Friend Class deal_Form
 		Next
 		' Fewer than eight prices means a short book, so it is shifted to start at slot 8 minus
 		' the count. Example: 5 prices gives j = 3, so itaK(1..13) land in slots 3 to 15, and
-		' slots 0 to 2 are not written and keep their previous text.
+		' slots 0 to 2 are cleared.
 		If j < 8 Then
 			j = 8 - j
 		Else
 			j = 0
 		End If
+		For i = 0 To j - 1
+			uri2_Text(i).Text = ""
+			kehaine2_Text(i).Text = ""
+			kai2_Text(i).Text = ""
+		Next
 		' The highest slot written is always 15 (i - 1 + j with i = 16 - j), so the three grids
 		' need at least 16 elements; with j = 0 all of itaK(1..16) is copied.
 		For i = 1 To 16 - j
@@ -646,8 +651,12 @@ Partial Friend Class deal_Form
 
 		kakaku2_Text(5).Text = kabuka_zenzituhikeritu
 
-		' This layout fills only rows 7 and 8 of the board; the other rows keep whatever text they
-		' held.
+		' This layout fills only rows 7 and 8 of the board; the other rows are cleared.
+		For i = 0 To 15
+			uri2_Text(i).Text = ""
+			kehaine2_Text(i).Text = ""
+			kai2_Text(i).Text = ""
+		Next
 		uri2_Text(7).Text = B_buywaku
 		kehaine2_Text(7).Text = B_itanehaba
 		kai2_Text(8).Text = B_sellwaku
@@ -710,6 +719,9 @@ Partial Friend Class deal_Form
 
 		Else '現引、現渡の時
 			nehaba2_Label.Text = ""
+
+			accountCd2_Option.Item(0).Enabled = True
+			accountCd2_Option.Item(1).Enabled = True
 
 			marketOrderKbn2_Option.Item(0).Enabled = False
 			marketOrderKbn2_Option.Item(1).Enabled = False
