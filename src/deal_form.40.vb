@@ -580,9 +580,8 @@ Partial Friend Class deal_Form
                 sendparm = sendparm & "&" & "deliveryTotalValue2=" & orderValue2_Text.Text
             End If
 
-            ' The account is read from accountCd_Option, the new-order controls, not
-            ' accountCd2_Option.
-            If accountCd_Option(0).Checked = True Then
+            ' The account is read from accountCd2_Option, the close-order controls.
+            If accountCd2_Option(0).Checked = True Then
                 '一般
                 sendparm = sendparm & "&accountCd=0"
             Else
@@ -711,7 +710,7 @@ Partial Friend Class deal_Form
                 '   現物の部分
                 sendparm = sendparm & "&marketCDInfo=19"
                 '商品先物
-                sendparm = sendparm & "&mmarketCDOrder=9"
+                sendparm = sendparm & "&marketCDOrder=9"
             End If
             sendparm = sendparm & "&orderNominal=" & fncchardel(orderValue2_Text.Text, ",")
 
