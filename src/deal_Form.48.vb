@@ -39,12 +39,12 @@ Partial Friend Class deal_Form
 			s = System.Text.Encoding.Default.GetString(Data).ToString
 			
 			token(s, ".", ParamArr, Ai)
-			' One decimal is shown only when Ai is above 1 and ParamArr(2), after fncchardel with
-			' vbNullChar, is not "00", "0000" or "000000". Otherwise the value is shown as a whole
-			' number.
+			' One or two decimals are shown only when Ai is above 1 and ParamArr(2), after fncchardel
+			' with vbNullChar, is not "00", "0000" or "000000". Otherwise the value is shown as a
+			' whole number.
 			If Ai > 1 And fncchardel(ParamArr(2), vbNullChar) <> "00" And fncchardel(ParamArr(2), vbNullChar) <> "0000" And fncchardel(ParamArr(2), vbNullChar) <> "000000" Then
 				If IsNumeric(System.Text.Encoding.Default.GetString(Data, 0, Data.Length - 1).Trim) = True Then
-					data_decimal = Format(CDec(System.Text.Encoding.Default.GetString(Data, 0, Data.Length - 1).Trim), "#,0.0")
+					data_decimal = Format(CDec(System.Text.Encoding.Default.GetString(Data, 0, Data.Length - 1).Trim), "#,0.0#")
 				Else
 					data_decimal = ""
 				End If

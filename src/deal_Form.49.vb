@@ -44,13 +44,13 @@ Partial Friend Class deal_Form
 		Else
 			token(Encoding.Default.GetString(NewDdeClientChangeValueData_Renamed).ToString, ".", Aryko, Byko)
 
-			' When Byko is above 1 and the second piece is not 2, 4 or 6 zeros, one decimal place
-			' is shown; for example, 1234.56 becomes 1,234.6. Otherwise the value is shown as a
-			' whole number with separators.
+			' When Byko is above 1 and the second piece is not 2, 4 or 6 zeros, one or two decimal
+			' places are shown; for example, 1234.56 becomes 1,234.56 and 1234.50 becomes 1,234.5.
+			' Otherwise the value is shown as a whole number with separators.
 			If Byko > 1 And fncchardel(Aryko(2), vbNullChar) <> "00" And fncchardel(Aryko(2), vbNullChar) <> "0000" And fncchardel(Aryko(2), vbNullChar) <> "000000" Then 
 				'小数点
 				If IsNumeric(Encoding.Default.GetString(NewDdeClientChangeValueData_Renamed, 0, NewDdeClientChangeValueData_Renamed.Length - 1).Trim) Then
-					StrChange2 = Format(CDec(Encoding.Default.GetString(NewDdeClientChangeValueData_Renamed, 0, NewDdeClientChangeValueData_Renamed.Length - 1).Trim), "#,0.0")
+					StrChange2 = Format(CDec(Encoding.Default.GetString(NewDdeClientChangeValueData_Renamed, 0, NewDdeClientChangeValueData_Renamed.Length - 1).Trim), "#,0.0#")
 				Else
 					StrChange2 = ""
 				End If
