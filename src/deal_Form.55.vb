@@ -410,9 +410,8 @@ Partial Friend Class deal_Form
         '評価する日付を保持するファイルに日付を書く
         Do
 
-            ' Sundays are skipped by matching the Japanese day name, so this works only under a
-            ' Japanese culture. Under another culture every day is written.
-            If FromDate.ToString("dddd") <> "日曜日" Then
+            ' Sundays are skipped by the day of the week, so it works under any culture.
+            If FromDate.DayOfWeek <> DayOfWeek.Sunday Then
                 'ファイルに追記
                 PrintLine(EvaluationDayfileno, FromDate.ToString("yyyy/MM/dd"))
             End If
