@@ -319,9 +319,10 @@ Partial Friend Class deal_Form
             status2 = m1.Groups("status2").Value
 
             num = num + 1
-            ' Entries are filled from index 1. With no match nothing is resized and 0 is returned,
-            ' so callers read only 1 to the returned count.
-            ReDim Preserve Requestlist(num)
+            ' Entries are filled from index 1, and the first match starts the list over. With no
+            ' match nothing is resized and 0 is returned, so callers read only 1 to the returned
+            ' count.
+            If num = 1 Then ReDim Requestlist(num) Else ReDim Preserve Requestlist(num)
             'urlを分解し正しい形にして
             token(strurl, "&", str1, B)
             For num2 = 1 To B

@@ -264,7 +264,7 @@ Partial Friend Class deal_Form
 		iPart = 0
 		Do While aMatch.Success
 			iPart = iPart + 1
-			ReDim Preserve Requestlist(iPart)
+			If iPart = 1 Then ReDim Requestlist(iPart) Else ReDim Preserve Requestlist(iPart)
 			
 			strCode = fncchardel(fncchardel(fncchardel(aMatch.Groups("meigara").Value, vbCr), vbLf), vbTab)
 			segment = fncchardel(strCode, " ")

@@ -135,7 +135,7 @@ Partial Friend Class deal_Form
 
 		fncGetStkRequestlist3 = 0
 		x = 1
-        ReDim Preserve Requestlist(x)
+        ReDim Requestlist(x)
 		i2 = 0
 		dFirsrcreditflg = False
 
@@ -322,7 +322,7 @@ Partial Friend Class deal_Form
         Dim dFirsrcreditflg As Boolean
 		fncGetStkRequestlist4 = 0
         x = 1
-        ReDim Preserve Requestlist(x)
+        ReDim Requestlist(x)
 		i2 = 0
 		dFirsrcreditflg = False
 

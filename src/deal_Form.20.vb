@@ -27,7 +27,7 @@ Partial Friend Class deal_Form
 		Dim matchResult As Match
 		
 		m = 1
-		ReDim Preserve Requestlist(m)
+		ReDim Requestlist(m)
 		i = 0
 		cntr = False
 		counter = 0
@@ -276,7 +276,7 @@ Partial Friend Class deal_Form
 		Dim m As String
 		
 		l = 1
-		ReDim Preserve Positionlist(l)
+		ReDim Positionlist(l)
 		i = 0
 		
 		token(inputdata, vbLf, spLine1, n)

@@ -312,7 +312,7 @@ Partial Friend Class deal_Form
         Do While m.Success
 
             fncGetFtPositionlist3 = fncGetFtPositionlist3 + 1
-            ReDim Preserve Positionlist(fncGetFtPositionlist3)
+            If fncGetFtPositionlist3 = 1 Then ReDim Positionlist(fncGetFtPositionlist3) Else ReDim Preserve Positionlist(fncGetFtPositionlist3)
 
             targetContractKey = m.Groups("targetContractKey").Value
             ' Captures may span lines, so CR, LF and tab are removed from every field.
