@@ -54,6 +54,12 @@ Public Class AutoTradeTests
             Signals.Send("MsgId=3", "DscrCd=6501", "OderType=1", "DealType=3", "OrderValue=3", "OrderPriceId=9", "TickPrice=4100")
             Assert.Contains(",返済注文シミュレーション,マルチシステム番号：000,取引種別：返済（売埋）,価格：4100,株数：300,", WaitForLine(form, log, "返済注文"))
             Assert.True(Ui.WaitFor(Function() Logs.Read(holdings).Length = 0, 10000))
+
+            ' A holding above 32767 shares is reduced by a part repay.
+            Signals.Send("MsgId=3", "DscrCd=6501", "DealType=2", "OrderValue=500", "OrderPriceId=9", "TickPrice=4050")
+            Assert.Matches("^6501,HITACHI,4050,50000,", WaitForLine(form, holdings, "6501,"))
+            Signals.Send("MsgId=3", "DscrCd=6501", "OderType=1", "DealType=3", "OrderValue=200", "OrderPriceId=9", "TickPrice=4100")
+            Assert.True(Ui.WaitFor(Function() Logs.Read(holdings).Any(Function(l) l.StartsWith("6501,HITACHI,4050,30000,")), 10000))
         Finally
             Harness.Close(form)
         End Try

@@ -27,6 +27,10 @@ Public Class EvaluationTests
             Assert.Equal("7,寄付買い引け売り,300,300,0,0,100,150,0,150,9999,寄付で買い引けで売る", Logs.Read(prefix & "SYSTEM_EVALUATION_システム名毎の評価（全システム）_1_" & Ymd & ".csv")(1))
             Assert.True(File.Exists(Path.Combine(AppFolder, prefix & "SYSTEM_EVALUATION_売買履歴詳細（全システム）_1_" & Ymd & ".txt")))
             Assert.True(File.Exists(Path.Combine(AppFolder, prefix & "SYSTEM_EVALUATION_期間別評価（全システム）_1_" & Ymd & ".csv")))
+
+            ' A second run the same day reads the merged log again; its lines keep one day in front.
+            Harness.Click(form.evaluation_Command)
+            Assert.StartsWith(Today.ToString("yyyy/MM/dd") & " 10:00:00,", Logs.Read(prefix & "1_" & Ymd & ".txt")(0))
         Finally
             Harness.Close(form)
         End Try
@@ -34,7 +38,7 @@ Public Class EvaluationTests
 
     <Fact>
     Public Sub CustomRangeWritesEvaluationDaysAndEvaluatesThem()
-        ' Monday to Wednesday of last week: no Sunday, which the day list leaves out.
+        ' Sunday to Wednesday of last week: the day list leaves the Sunday out, whatever the culture.
         Dim first = Today.AddDays(-7 - (Today.DayOfWeek + 6) Mod 7)
         For Each day In {first, first.AddDays(2)}
             Logs.Put("evaluation_log.txt", "AUTO_DEAL_SUCCESS_SIMULATION_1_" & day.ToString("yyyyMMdd") & ".txt")
@@ -46,7 +50,7 @@ Public Class EvaluationTests
                      New Action(Of Form)(Sub(f)
                                              Dim range = DirectCast(f, analysisday_Form)
                                              range.DateTimePicker1.Value = first.AddDays(2)
-                                             range.DateTimePicker2.Value = first
+                                             range.DateTimePicker2.Value = first.AddDays(-1)
                                              range.Command2.PerformClick()
                                          End Sub))
             Harness.MouseDown(form.evaluation_Command, MouseButtons.Right)
