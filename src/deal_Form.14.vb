@@ -56,21 +56,21 @@ Partial Friend Class deal_Form
         orderValue2_Text.Text = Value
 
         '------------------------------株価------------------------------
-        Dim sell As String = ""
-        Dim buy As String = ""
-        Dim Upper As String = ""
+        Dim hajimene As String = ""
+        Dim takane As String = ""
+        Dim yasune As String = ""
         Dim last As String = ""
         Dim SP As String = ""
         Dim newhigh As String = ""
         Dim newlow As String = ""
-        Dim upperlimit As String = ""
-        Dim lowerlimit As String = ""
+        Dim kaikehaine As String = ""
+        Dim urikehaine As String = ""
         Dim estimation As String = ""
         Dim bidqty As String = ""
         Dim askqty As String = ""
         Dim turnover As String = ""
         Dim baseprice As String = ""
-        Dim meigaraname As String = ""
+        Dim dekidaka As String = ""
         Dim Name As String = ""
 
         parm(1) = "productCode"
@@ -81,7 +81,7 @@ Partial Friend Class deal_Form
         productCode = outvalue(1)
         strURI = BrokerUrl(3) & "/fopwebpresen/json/MarketData.do?productCode=" & productCode
         GetoHttp(strURI, "Get_先物株価表示")
-        subGetKabuka3f(ObjWebResponse, sell, buy, Upper, last, meigaraname, baseprice, lowerlimit, upperlimit)
+        subGetKabuka3f(ObjWebResponse, hajimene, takane, yasune, last, dekidaka, baseprice, urikehaine, kaikehaine)
         ' The saved form text is put back into the ByRef inputdata. The caller thus gets the form
         ' response, whatever the calls above left in it.
         inputdata = PositionOrderFormResponseText
@@ -93,9 +93,9 @@ Partial Friend Class deal_Form
             SP = "-"
         End If
 
-        kakaku2_Text(0).Text = sell
-        kakaku2_Text(1).Text = buy
-        kakaku2_Text(2).Text = Upper
+        kakaku2_Text(0).Text = hajimene
+        kakaku2_Text(1).Text = takane
+        kakaku2_Text(2).Text = yasune
         kakaku2_Text(3).Text = last
         kakaku2_Text(4).Text = SP
         ' The change is shown in red when positive and blue when negative (OLE colours are BGR).
@@ -111,11 +111,11 @@ Partial Friend Class deal_Form
         Else
             kakaku2_Text(4).ForeColor = System.Drawing.ColorTranslator.FromOle(&H80000008)
         End If
-        kakaku2_Text(5).Text = meigaraname
+        kakaku2_Text(5).Text = dekidaka
 
         uri2_Text(7).Text = askqty
-        kehaine2_Text(7).Text = lowerlimit
-        kehaine2_Text(8).Text = upperlimit
+        kehaine2_Text(7).Text = urikehaine
+        kehaine2_Text(8).Text = kaikehaine
         kai2_Text(8).Text = bidqty
 
         If Name = "" Then
@@ -186,28 +186,28 @@ Partial Friend Class deal_Form
         orderValue2_Text.ReadOnly = False
 
         '------------------------------株価,平均気配単価------------------------------
-        Dim sell As String = ""
-        Dim buy As String = ""
-        Dim Upper As String = ""
+        Dim hajimene As String = ""
+        Dim takane As String = ""
+        Dim yasune As String = ""
         Dim last As String = ""
         Dim SP As String = ""
-        Dim newhigh As String = ""
-        Dim newlow As String = ""
+        Dim urikehaine As String = ""
+        Dim kaikehaine As String = ""
         Dim upperlimit As String = ""
         Dim lowerlimit As String = ""
 
-        Dim estimation As String = ""
+        Dim yoryoku As String = ""
         Dim bidqty As String = ""
         Dim askqty As String = ""
-        Dim turnover As String = ""
-        Dim meigaraname As String = ""
+        Dim tangenkabu As String = ""
+        Dim dekidaka As String = ""
         Dim Name As String = ""
 
-        subGetKabuka4f(inputdata, sell, buy, Upper, last, meigaraname, SP, newhigh, askqty, newlow, bidqty, estimation, turnover, lowerlimit, upperlimit, meigaracode)
+        subGetKabuka4f(inputdata, hajimene, takane, yasune, last, dekidaka, SP, urikehaine, askqty, kaikehaine, bidqty, yoryoku, tangenkabu, lowerlimit, upperlimit, meigaracode)
         token(Name, "/", outvalue, i)
-        kakaku2_Text(0).Text = sell
-        kakaku2_Text(1).Text = buy
-        kakaku2_Text(2).Text = Upper
+        kakaku2_Text(0).Text = hajimene
+        kakaku2_Text(1).Text = takane
+        kakaku2_Text(2).Text = yasune
         kakaku2_Text(3).Text = last
         kakaku2_Text(4).Text = SP
         If IsNumeric(SP) Then
@@ -221,11 +221,11 @@ Partial Friend Class deal_Form
         Else
             kakaku2_Text(4).ForeColor = System.Drawing.ColorTranslator.FromOle(&H80000008)
         End If
-        kakaku2_Text(5).Text = meigaraname
+        kakaku2_Text(5).Text = dekidaka
 
         uri2_Text(7).Text = askqty
-        kehaine2_Text(7).Text = newhigh
-        kehaine2_Text(8).Text = newlow
+        kehaine2_Text(7).Text = urikehaine
+        kehaine2_Text(8).Text = kaikehaine
         kai2_Text(8).Text = bidqty
 
         If Name = "" Then
@@ -298,28 +298,28 @@ Partial Friend Class deal_Form
         orderValue2_Text.ReadOnly = True
 
         '------------------------------株価,平均気配単価------------------------------
-        Dim sell As String = ""
-        Dim buy As String = ""
-        Dim Upper As String = ""
+        Dim hajimene As String = ""
+        Dim takane As String = ""
+        Dim yasune As String = ""
         Dim last As String = ""
         Dim SP As String = ""
-        Dim newhigh As String = ""
-        Dim newlow As String = ""
+        Dim urikehaine As String = ""
+        Dim kaikehaine As String = ""
         Dim upperlimit As String = ""
         Dim lowerlimit As String = ""
 
-        Dim estimation As String = ""
+        Dim yoryoku As String = ""
         Dim bidqty As String = ""
         Dim askqty As String = ""
-        Dim turnover As String = ""
-        Dim meigaraname As String = ""
+        Dim tangenkabu As String = ""
+        Dim dekidaka As String = ""
         Dim Name As String = ""
 
-        subGetKabuka4m2(inputdata, sell, buy, Upper, last, meigaraname, SP, newhigh, askqty, newlow, bidqty, estimation, turnover, lowerlimit, upperlimit)
+        subGetKabuka4m2(inputdata, hajimene, takane, yasune, last, dekidaka, SP, urikehaine, askqty, kaikehaine, bidqty, yoryoku, tangenkabu, lowerlimit, upperlimit)
         token(Name, "/", outvalue, i)
-        kakaku2_Text(0).Text = sell
-        kakaku2_Text(1).Text = buy
-        kakaku2_Text(2).Text = Upper
+        kakaku2_Text(0).Text = hajimene
+        kakaku2_Text(1).Text = takane
+        kakaku2_Text(2).Text = yasune
         kakaku2_Text(3).Text = last
         kakaku2_Text(4).Text = SP
         If IsNumeric(SP) Then
@@ -333,11 +333,11 @@ Partial Friend Class deal_Form
         Else
             kakaku2_Text(4).ForeColor = System.Drawing.ColorTranslator.FromOle(&H80000008)
         End If
-        kakaku2_Text(5).Text = meigaraname
+        kakaku2_Text(5).Text = dekidaka
 
         uri2_Text(7).Text = askqty
-        kehaine2_Text(7).Text = newhigh
-        kehaine2_Text(8).Text = newlow
+        kehaine2_Text(7).Text = urikehaine
+        kehaine2_Text(8).Text = kaikehaine
         kai2_Text(8).Text = bidqty
 
         If Name = "" Then
