@@ -1,5 +1,5 @@
 ''' <summary>
-''' Issue 8: a notice spoken by the Agent character. The program uses MS Agent only when its server
+''' A notice spoken by the Agent character. The program uses MS Agent only when its server
 ''' (C:\Windows\Msagent\Agentsvr.exe) is installed, which this machine lacks, so the test sets the
 ''' state that Load and Agent_init leave when it is: the Agent object, the chosen character loaded.
 ''' </summary>

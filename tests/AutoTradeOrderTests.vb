@@ -1,4 +1,4 @@
-''' <summary>Issue 7: live order signals (MsgId 2) placed, repaid and cancelled through the trading tabs at the brokers' stand-in.</summary>
+''' <summary>Live order signals (MsgId 2) placed, repaid and cancelled through the trading tabs at the brokers' stand-in.</summary>
 Public Class AutoTradeOrderTests
     Inherits TradingTest
 

@@ -1,4 +1,4 @@
-''' <summary>Issue 7: auto-trade signals from the analysis program's stand-in, read by Timer1 after login.</summary>
+''' <summary>Auto-trade signals from the analysis program's stand-in, read by Timer1 after login.</summary>
 Public Class AutoTradeTests
     Implements IDisposable
 

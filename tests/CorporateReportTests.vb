@@ -1,5 +1,5 @@
 ''' <summary>
-''' Issue 8: 四季報 against broker 1's stand-in. ログイン２ needs the WebBrowser, which has no engine
+''' 四季報 against broker 1's stand-in. ログイン２ needs the WebBrowser, which has no engine
 ''' under Mono, so the test sets the state it leaves (session id, base URL, button enabled).
 ''' </summary>
 Public Class CorporateReportTests

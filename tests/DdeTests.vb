@@ -1,5 +1,5 @@
 ''' <summary>
-''' Issue 8: ＤＤＥ quotes on the new-order and repay boards, and the second instrument, from the
+''' ＤＤＥ quotes on the new-order and repay boards, and the second instrument, from the
 ''' NDde stand-in's data file. The issue is shown as a search leaves it (code and name labels).
 ''' </summary>
 Public Class DdeTests

@@ -1,4 +1,4 @@
-''' <summary>Issue 7: the evaluation jobs on the 保守 tab, on auto-trade logs in the program's folder.</summary>
+''' <summary>The evaluation jobs on the 保守 tab, on auto-trade logs in the program's folder.</summary>
 Public Class EvaluationTests
     Implements IDisposable
 

@@ -1,4 +1,4 @@
-''' <summary>Issue 3: log in and log out against the brokers' stand-in.</summary>
+''' <summary>Log in and log out against the brokers' stand-in.</summary>
 Public Class LoginTests
     <Theory, InlineData(1), InlineData(2), InlineData(3), InlineData(4)>
     Public Sub LogInThenOut(ByVal companyId As Integer)

@@ -1,4 +1,4 @@
-''' <summary>Issue 8: the order notice and 障害情報 mails, through the mail server's stand-in.</summary>
+''' <summary>The order notice and 障害情報 mails, through the mail server's stand-in.</summary>
 Public Class MailTests
     Private Function OpenWithMail(ByVal server As String, ByVal port As Integer) As deal_Form
         MailSink.TakeMessages()

@@ -1,4 +1,4 @@
-''' <summary>Issue 8: the 保守 tab's response panes and ヘルプ.</summary>
+''' <summary>The 保守 tab's response panes and ヘルプ.</summary>
 Public Class MaintenanceTests
     Private Shared Sub Raise(ByVal target As Object, ByVal method As String)
         Ui.Run(Sub() target.GetType().GetMethod(method, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(target, New Object() {EventArgs.Empty}))

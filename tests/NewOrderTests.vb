@@ -1,4 +1,4 @@
-''' <summary>Issue 4: the 新規注文 tab of each broker (company ids 1-4) against the brokers' stand-in.</summary>
+''' <summary>The 新規注文 tab of each broker (company ids 1-4) against the brokers' stand-in.</summary>
 Public Class NewOrderTests
     Inherits TradingTest
 

@@ -1,4 +1,4 @@
-''' <summary>Issue 6: the 注文照会・取消 tab of each broker (company ids 1-4) against the brokers' stand-in.</summary>
+''' <summary>The 注文照会・取消 tab of each broker (company ids 1-4) against the brokers' stand-in.</summary>
 Public Class OrderListTests
     Inherits TradingTest
 

@@ -1,4 +1,4 @@
-''' <summary>Issue 5: the 返済注文 tab of each broker (company ids 1-4) against the brokers' stand-in.</summary>
+''' <summary>The 返済注文 tab of each broker (company ids 1-4) against the brokers' stand-in.</summary>
 Public Class RepayTests
     Inherits TradingTest
 

@@ -1,4 +1,4 @@
-''' <summary>Issue 3: Timer1's work, the administrator's tick-data login and the analysis-password check.</summary>
+''' <summary>Timer1's work, the administrator's tick-data login and the analysis-password check.</summary>
 Public Class SessionTests
     <Fact>
     Public Sub PriceNoticeSpeaksOnceWhenThePriceComesToMeetTheCondition()

@@ -1,4 +1,4 @@
-''' <summary>Issue 3: the start.</summary>
+''' <summary>The start.</summary>
 Public Class StartTests
     <Fact>
     Public Sub NewUserSeesExpiredTrialWithToolsHiddenAndLoginOff()

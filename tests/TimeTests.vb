@@ -1,4 +1,4 @@
-''' <summary>Issue 8: 時刻取得 against chronyd on localhost.</summary>
+''' <summary>時刻取得 against chronyd on localhost.</summary>
 Public Class TimeTests
     <Fact>
     Public Sub TimeFromLocalhostIsReportedInTheMaintenancePane()
