@@ -2,7 +2,7 @@
 Public Class EvaluationTests
     Implements IDisposable
 
-    ''' <summary>The day the evaluation names its files for: yesterday until 07:00, else today (54:131).</summary>
+    ''' <summary>The day the evaluation names its files for: yesterday until 07:00, else today (deal_Form.EvaluationCommand.vb).</summary>
     Private ReadOnly Ymd As String = If(Now.ToString("HH:mm") <= "07:00", Today.AddDays(-1), Today).ToString("yyyyMMdd")
 
     Public Sub Dispose() Implements IDisposable.Dispose

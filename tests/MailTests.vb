@@ -27,7 +27,7 @@ Public Class MailTests
                        form.orderValue_Text.Text = "100" : form.marketOrderPrice_Text.Text = "4,060"
                        form.marketOrderKbn_Option(0).Checked = True
                    End Sub)
-            ' What a new order's success passes on (deal_Form.39.vb).
+            ' What a new order's success passes on (deal_Form.NewOrderParamsKabuComAndSimulation.vb).
             Dim record = "新規注文シミュレーション," & CStr(Harness.Invoke(form, "fncNewOderFormInfomation"))
             Harness.Invoke(form, "OutPrintSuccessInfomation", record, "注文を受け付けました。")
             ' One mail: a sent mail is not retried.
