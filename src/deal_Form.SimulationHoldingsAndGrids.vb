@@ -22,14 +22,14 @@ Partial Friend Class deal_Form
 
         ' Index 0 is unused because the count is incremented before each store, so at most 1000
         ' rows can be kept.
-        Dim Positionlistdummy(1000) As String
-        Dim date_Renamedlistdummy(1000) As String
-        Dim timelistdummy(1000) As String
         Dim meigaracodelistdummy(1000) As String
         Dim meigaralistdummy(1000) As String
-        Dim tradeTypelistdummy(1000) As String
-        Dim AccountCdlistdummy(1000) As String
-        Dim OrderValuelistdummy(1000) As String
+        Dim pricelistdummy(1000) As String
+        Dim positionValuelistdummy(1000) As String
+        Dim timelistdummy(1000) As String
+        Dim datelistdummy(1000) As String
+        Dim TradeSimulationModelistdummy(1000) As String
+        Dim marketOrderKbnlistdummy(1000) As String
         Dim Positionlistcountdummy As Short
         Positionlistcountdummy = 0
 
@@ -76,18 +76,18 @@ Partial Friend Class deal_Form
                             If Multisystemsimulation = False And CInt(items(4)) - (autodealdata.OrderValue * orderprice) <= 0 Then
                             Else
                                 Positionlistcountdummy = Positionlistcountdummy + 1
-                                Positionlistdummy(Positionlistcountdummy) = items(1)
-                                date_Renamedlistdummy(Positionlistcountdummy) = items(2)
-                                timelistdummy(Positionlistcountdummy) = items(3)
+                                meigaracodelistdummy(Positionlistcountdummy) = items(1)
+                                meigaralistdummy(Positionlistcountdummy) = items(2)
+                                pricelistdummy(Positionlistcountdummy) = items(3)
                                 If CInt(items(4)) - (autodealdata.OrderValue * orderprice) > 0 Then
-                                    meigaracodelistdummy(Positionlistcountdummy) = CInt(items(4)) - (autodealdata.OrderValue * orderprice)
+                                    positionValuelistdummy(Positionlistcountdummy) = CInt(items(4)) - (autodealdata.OrderValue * orderprice)
                                 Else
-                                    meigaracodelistdummy(Positionlistcountdummy) = items(4)
+                                    positionValuelistdummy(Positionlistcountdummy) = items(4)
                                 End If
-                                meigaralistdummy(Positionlistcountdummy) = items(5)
-                                tradeTypelistdummy(Positionlistcountdummy) = items(6)
-                                AccountCdlistdummy(Positionlistcountdummy) = items(7)
-                                OrderValuelistdummy(Positionlistcountdummy) = items(8)
+                                timelistdummy(Positionlistcountdummy) = items(5)
+                                datelistdummy(Positionlistcountdummy) = items(6)
+                                TradeSimulationModelistdummy(Positionlistcountdummy) = items(7)
+                                marketOrderKbnlistdummy(Positionlistcountdummy) = items(8)
                             End If
                             ' Once set, any later row with the same code is kept; its column 4 is
                             ' reduced only when the result stays positive, otherwise it is written
@@ -96,14 +96,14 @@ Partial Friend Class deal_Form
                         End If
                     Else
                         Positionlistcountdummy = Positionlistcountdummy + 1
-                        Positionlistdummy(Positionlistcountdummy) = items(1)
-                        date_Renamedlistdummy(Positionlistcountdummy) = items(2)
-                        timelistdummy(Positionlistcountdummy) = items(3)
-                        meigaracodelistdummy(Positionlistcountdummy) = items(4)
-                        meigaralistdummy(Positionlistcountdummy) = items(5)
-                        tradeTypelistdummy(Positionlistcountdummy) = items(6)
-                        AccountCdlistdummy(Positionlistcountdummy) = items(7)
-                        OrderValuelistdummy(Positionlistcountdummy) = items(8)
+                        meigaracodelistdummy(Positionlistcountdummy) = items(1)
+                        meigaralistdummy(Positionlistcountdummy) = items(2)
+                        pricelistdummy(Positionlistcountdummy) = items(3)
+                        positionValuelistdummy(Positionlistcountdummy) = items(4)
+                        timelistdummy(Positionlistcountdummy) = items(5)
+                        datelistdummy(Positionlistcountdummy) = items(6)
+                        TradeSimulationModelistdummy(Positionlistcountdummy) = items(7)
+                        marketOrderKbnlistdummy(Positionlistcountdummy) = items(8)
                     End If
                 Else
                 End If
@@ -119,7 +119,7 @@ Partial Friend Class deal_Form
         iFileNumber = FreeFile()
         FileOpen(iFileNumber, filename, OpenMode.Output, OpenAccess.Write, OpenShare.Shared)
         For p = 1 To Positionlistcountdummy
-            line = Positionlistdummy(p) & "," & date_Renamedlistdummy(p) & "," & timelistdummy(p) & "," & meigaracodelistdummy(p) & "," & meigaralistdummy(p) & "," & tradeTypelistdummy(p) & "," & AccountCdlistdummy(p) & "," & OrderValuelistdummy(p)
+            line = meigaracodelistdummy(p) & "," & meigaralistdummy(p) & "," & pricelistdummy(p) & "," & positionValuelistdummy(p) & "," & timelistdummy(p) & "," & datelistdummy(p) & "," & TradeSimulationModelistdummy(p) & "," & marketOrderKbnlistdummy(p)
             PrintLine(iFileNumber, line)
         Next
         FileClose(iFileNumber)
@@ -138,14 +138,14 @@ Partial Friend Class deal_Form
 
         Dim p, j As Short
 
-        Dim Positionlistdummy(1000) As String
-        Dim date_Renamedlistdummy(1000) As String
-        Dim timelistdummy(1000) As String
         Dim meigaracodelistdummy(1000) As String
         Dim meigaralistdummy(1000) As String
-        Dim tradeTypelistdummy(1000) As String
-        Dim AccountCdlistdummy(1000) As String
-        Dim OrderValuelistdummy(1000) As String
+        Dim pricelistdummy(1000) As String
+        Dim positionValuelistdummy(1000) As String
+        Dim timelistdummy(1000) As String
+        Dim datelistdummy(1000) As String
+        Dim TradeSimulationModelistdummy(1000) As String
+        Dim marketOrderKbnlistdummy(1000) As String
         Dim Positionlistcountdummy As Short
         Positionlistcountdummy = 0
 
@@ -223,14 +223,14 @@ Partial Friend Class deal_Form
                     If items(1) = meigaracode Then
                     Else
                         Positionlistcountdummy = Positionlistcountdummy + 1
-                        Positionlistdummy(Positionlistcountdummy) = items(1)
-                        date_Renamedlistdummy(Positionlistcountdummy) = items(2)
-                        timelistdummy(Positionlistcountdummy) = items(3)
-                        meigaracodelistdummy(Positionlistcountdummy) = items(4)
-                        meigaralistdummy(Positionlistcountdummy) = items(5)
-                        tradeTypelistdummy(Positionlistcountdummy) = items(6)
-                        AccountCdlistdummy(Positionlistcountdummy) = items(7)
-                        OrderValuelistdummy(Positionlistcountdummy) = items(8)
+                        meigaracodelistdummy(Positionlistcountdummy) = items(1)
+                        meigaralistdummy(Positionlistcountdummy) = items(2)
+                        pricelistdummy(Positionlistcountdummy) = items(3)
+                        positionValuelistdummy(Positionlistcountdummy) = items(4)
+                        timelistdummy(Positionlistcountdummy) = items(5)
+                        datelistdummy(Positionlistcountdummy) = items(6)
+                        TradeSimulationModelistdummy(Positionlistcountdummy) = items(7)
+                        marketOrderKbnlistdummy(Positionlistcountdummy) = items(8)
                     End If
                 Else
                 End If
@@ -242,7 +242,7 @@ Partial Friend Class deal_Form
         iFileNumber = FreeFile()
         FileOpen(iFileNumber, logfilename, OpenMode.Output, OpenAccess.Write, OpenShare.Shared)
         For p = 1 To Positionlistcountdummy
-            line = Positionlistdummy(p) & "," & date_Renamedlistdummy(p) & "," & timelistdummy(p) & "," & meigaracodelistdummy(p) & "," & meigaralistdummy(p) & "," & tradeTypelistdummy(p) & "," & AccountCdlistdummy(p) & "," & OrderValuelistdummy(p)
+            line = meigaracodelistdummy(p) & "," & meigaralistdummy(p) & "," & pricelistdummy(p) & "," & positionValuelistdummy(p) & "," & timelistdummy(p) & "," & datelistdummy(p) & "," & TradeSimulationModelistdummy(p) & "," & marketOrderKbnlistdummy(p)
             PrintLine(iFileNumber, line)
         Next
         FileClose(iFileNumber)
