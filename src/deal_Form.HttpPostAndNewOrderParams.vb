@@ -83,7 +83,6 @@ System.Net.SecurityProtocolType.Tls12
 
             Using postData As Stream = oHttpRequest.GetRequestStream()
                 postData.Write(bytPostData, 0, bytPostData.Length)
-                postData.Close()
             End Using
 
             ' Counted after the body is written and before the response is read. It appears in
