@@ -13,19 +13,19 @@ Partial Friend Class deal_Form
 	''' Handles each DDE advise. The numeric paths parse every byte of e.Data except the last.
 	''' </summary>
 	Private Sub NewDdeClientChangeValue(ByVal sender As Object, ByVal e As NDde.Client.DdeAdviseEventArgs)
-		Dim NewDdeClientDarにおける株価ボードdde接続 As NDde.Client.DdeClient
+		Dim Client As NDde.Client.DdeClient
 		Dim NewDdeClientChangeValueData_Renamed As Byte()
 		Dim StrChange2 As String
 		Dim Byko As Short
 		Dim Aryko(10) As String
 
-		NewDdeClientDarにおける株価ボードdde接続 = sender
+		Client = sender
 		NewDdeClientChangeValueData_Renamed = e.Data
 
 		' Set on every advise, including values that fail to parse.
 		DdeLastUpdateTime = System.DateTime.Now
 
-		If NewDdeClientDarにおける株価ボードdde接続.Topic = "USD/JPY.T" Or NewDdeClientDarにおける株価ボードdde接続.Topic = "USD/JPY.R" Or NewDdeClientDarにおける株価ボードdde接続.Topic = "BID" Then 
+		If Client.Topic = "USD/JPY.T" Or Client.Topic = "USD/JPY.R" Or Client.Topic = "BID" Then 
 			'ＦＸの場合
 			If IsNumeric(Encoding.Default.GetString(NewDdeClientChangeValueData_Renamed, 0, NewDdeClientChangeValueData_Renamed.Length - 1).Trim) Then
 				
