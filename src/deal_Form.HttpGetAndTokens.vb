@@ -233,7 +233,6 @@ Partial Friend Class deal_Form
             stream = New System.IO.MemoryStream(utf8Bytes)
             sr = New System.IO.StreamReader(stream, System.Text.Encoding.GetEncoding(charsetname))
             Module1.ObjWebResponse = sr.ReadToEnd
-            objWin.Close()
         Catch ex As System.Net.WebException
             If ex.Response IsNot Nothing Then ex.Response.Close()
             PostErrReturn = "  GetPostカウント:" & Format(GetPostoHttpCount, "0000000") & vbNewLine & _

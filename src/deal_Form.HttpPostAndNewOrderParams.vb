@@ -100,7 +100,6 @@ System.Net.SecurityProtocolType.Tls12
 
             ObjWebResponse = StreamReader.ReadToEnd()
 
-            oHttpResponse.Close()
         Catch ex As System.Net.WebException
             ' The count is padded to 7 digits, so 42 becomes "0000042".
             wError = "  GetPostカウント:" + Format$(GetPostoHttpCount, "0000000") + vbCrLf + _

@@ -580,7 +580,6 @@ Partial Friend Class deal_Form
                 Try : smtp.ServicePoint.MaxIdleTime = 5000 : Catch ex As NotImplementedException : End Try
 
                 smtp.Send(mes)
-                mes.Dispose()
                 ' werror held the subject's price or cancel detail; a sent mail is no error.
                 werror = ""
 
@@ -693,7 +692,6 @@ Partial Friend Class deal_Form
                 Try : smtp.ServicePoint.MaxIdleTime = 5000 : Catch ex As NotImplementedException : End Try
 
                 smtp.Send(mes)
-                mes.Dispose()
 
 
             Catch ex As Exception
