@@ -79,7 +79,7 @@ Partial Friend Class deal_Form
                                 meigaracodelistdummy(Positionlistcountdummy) = items(1)
                                 meigaralistdummy(Positionlistcountdummy) = items(2)
                                 pricelistdummy(Positionlistcountdummy) = items(3)
-                                If CInt(items(4)) - (autodealdata.OrderValue * orderprice) > 0 Then
+                                If Multisystemsimulation = False And CInt(items(4)) - (autodealdata.OrderValue * orderprice) > 0 Then
                                     positionValuelistdummy(Positionlistcountdummy) = CInt(items(4)) - (autodealdata.OrderValue * orderprice)
                                 Else
                                     positionValuelistdummy(Positionlistcountdummy) = items(4)
@@ -89,9 +89,8 @@ Partial Friend Class deal_Form
                                 TradeSimulationModelistdummy(Positionlistcountdummy) = items(7)
                                 marketOrderKbnlistdummy(Positionlistcountdummy) = items(8)
                             End If
-                            ' Once set, any later row with the same code is kept; its column 4 is
-                            ' reduced only when the result stays positive, otherwise it is written
-                            ' back unchanged.
+                            ' Once set, any later row with the same code is kept and written back
+                            ' unchanged, so the order is taken from one row only.
                             Multisystemsimulation = True
                         End If
                     Else

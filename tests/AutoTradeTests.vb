@@ -60,6 +60,13 @@ Public Class AutoTradeTests
             Assert.Matches("^6501,HITACHI,4050,50000,", WaitForLine(form, holdings, "6501,"))
             Signals.Send("MsgId=3", "DscrCd=6501", "OderType=1", "DealType=3", "OrderValue=200", "OrderPriceId=9", "TickPrice=4100")
             Assert.True(Ui.WaitFor(Function() Logs.Read(holdings).Any(Function(l) l.StartsWith("6501,HITACHI,4050,30000,")), 10000))
+
+            ' With two rows for the code, a repay is taken from the first row only.
+            Signals.Send("MsgId=3", "DscrCd=6501", "DealType=2", "OrderValue=3", "OrderPriceId=9", "TickPrice=4060")
+            Assert.Matches("^6501,HITACHI,4060,300,", WaitForLine(form, holdings, "4060,"))
+            Signals.Send("MsgId=3", "DscrCd=6501", "OderType=1", "DealType=3", "OrderValue=1", "OrderPriceId=9", "TickPrice=4100")
+            Assert.True(Ui.WaitFor(Function() Logs.Read(holdings).Any(Function(l) l.StartsWith("6501,HITACHI,4050,29900,")), 10000))
+            Assert.Contains(Logs.Read(holdings), Function(l) l.StartsWith("6501,HITACHI,4060,300,"))
         Finally
             Harness.Close(form)
         End Try
