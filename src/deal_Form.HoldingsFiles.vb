@@ -94,10 +94,10 @@ Partial Friend Class deal_Form
 					meigara_time = Format(Today, "yyyy/MM/dd")
 				Else
 				End If
-				If (IsNumeric(Positionlist(i).nowPrice) And IsNumeric(Positionlist(i).positionValue) And IsNumeric(Positionlist(i).Profit)) Then
+				If (IsNumeric(Positionlist(i).nowPrice) And IsNumeric(Positionlist(i).positionValue) And IsNumeric(Positionlist(i).Profit) AndAlso Positionlist(i).positionValue <> 0) Then
 					' Average price = (nowPrice * qty - Profit) / qty. With 1200, 100 and 5000
 					' that is (120000 - 5000) / 100 = 1150. Assigning to an Integer rounds the
-					' result, and a zero quantity makes the conversion fail.
+					' result. A zero quantity takes the getPrice branch below.
 					meigara_price = ((Positionlist(i).nowPrice * Positionlist(i).positionValue) - Positionlist(i).Profit) / Positionlist(i).positionValue
 					own_lst_output_data = Positionlist(i).meigaracode & "," & Positionlist(i).meigara & "," & meigara_price & "," & fncchardel(Positionlist(i).positionValue, ",") & "," & meigara_setday & "," & meigara_time
 					PrintLine(own_senr, own_lst_output_data)
@@ -106,9 +106,9 @@ Partial Friend Class deal_Form
 					own_lst_data = own_lst_output_data & "," & Format(Now, "yyyy/MM/dd HH:mm:ss")
 					PrintLine(data_output, own_lst_data)
 				Else
-					' If the current figures are not numeric, getPrice is used. If that is not
-					' numeric either, the holding is not written, and its saved date is dropped
-					' from the list file.
+					' If the current figures are not numeric, or the quantity is zero, getPrice is
+					' used. If that is not numeric either, the holding is not written, and its
+					' saved date is dropped from the list file.
 					If IsNumeric(Positionlist(i).getPrice) Then
 						meigara_price = Positionlist(i).getPrice
 						own_lst_output_data = Positionlist(i).meigaracode & "," & Positionlist(i).meigara & "," & meigara_price & "," & fncchardel(Positionlist(i).positionValue, ",") & "," & meigara_setday & "," & meigara_time
@@ -144,7 +144,7 @@ Partial Friend Class deal_Form
 						meigara_time = Format(Today, "yyyy/MM/dd")
 					Else
 					End If
-					If (IsNumeric(Positionlist(i).nowPrice) And IsNumeric(Positionlist(i).positionValue) And IsNumeric(Positionlist(i).Profit)) Then
+					If (IsNumeric(Positionlist(i).nowPrice) And IsNumeric(Positionlist(i).positionValue) And IsNumeric(Positionlist(i).Profit) AndAlso Positionlist(i).positionValue <> 0) Then
 						' With option 3 checked, the price is nowPrice less Profit per unit scaled
 						' down by 1000, or by 100 for code 1005. With 20000, 30000 and 1 that is
 						' 20000 - 30 = 19970.
@@ -197,7 +197,7 @@ Partial Friend Class deal_Form
 							meigara_time = Format(Today, "yyyy/MM/dd")
 						Else
 						End If
-						If (IsNumeric(Positionlist(i).nowPrice) And IsNumeric(Positionlist(i).positionValue) And IsNumeric(Positionlist(i).Profit)) Then
+						If (IsNumeric(Positionlist(i).nowPrice) And IsNumeric(Positionlist(i).positionValue) And IsNumeric(Positionlist(i).Profit) AndAlso Positionlist(i).positionValue <> 0) Then
 							meigara_price = ((Positionlist(i).nowPrice * Positionlist(i).positionValue) - Positionlist(i).Profit) / Positionlist(i).positionValue
 							own_lst_output_data = Positionlist(i).meigaracode & "," & Positionlist(i).meigara & "," & meigara_price & "," & fncchardel(Positionlist(i).positionValue, ",") & "," & meigara_setday & "," & meigara_time
 							PrintLine(own_senr, own_lst_output_data)
@@ -239,7 +239,7 @@ Partial Friend Class deal_Form
 								meigara_time = Format(Today, "yyyy/MM/dd")
 							Else
 							End If
-							If (IsNumeric(Positionlist(i).nowPrice) And IsNumeric(Positionlist(i).positionValue) And IsNumeric(Positionlist(i).Profit)) Then
+							If (IsNumeric(Positionlist(i).nowPrice) And IsNumeric(Positionlist(i).positionValue) And IsNumeric(Positionlist(i).Profit) AndAlso Positionlist(i).positionValue <> 0) Then
 								' Buy-side closing adds Profit where sell-side subtracts it. With
 								' 1200, 100 and 5000 the result is (120000 + 5000) / 100 = 1250.
 								If Deal2_Option.Item((3)).Checked Then
@@ -291,7 +291,7 @@ Partial Friend Class deal_Form
 									meigara_time = Format(Today, "yyyy/MM/dd")
 								Else
 								End If
-								If (IsNumeric(Positionlist(i).nowPrice) And IsNumeric(Positionlist(i).positionValue) And IsNumeric(Positionlist(i).Profit)) Then
+								If (IsNumeric(Positionlist(i).nowPrice) And IsNumeric(Positionlist(i).positionValue) And IsNumeric(Positionlist(i).Profit) AndAlso Positionlist(i).positionValue <> 0) Then
 									' Same added-Profit formula as 返済（買埋）, but without the option
 									' 3 scaling.
 									meigara_price = ((Positionlist(i).nowPrice * Positionlist(i).positionValue) + Positionlist(i).Profit) / Positionlist(i).positionValue

@@ -17,6 +17,16 @@ Public Class RepayTests
         Assert.StartsWith("6501,日立製作所,3800,300,", lines(0))
     End Sub
 
+    <Fact>
+    Public Sub HoldingWithoutAQuantityLeavesTheOtherHoldingsInTheFile()
+        LogIn(3)
+        Holdings(0, 1)
+        Dim list = Path.Combine(Harness.AppFolder, "特定口座_持ち株情報_現物_証券会社_3.txt")
+        Ui.Run(Sub() DirectCast(Harness.Field(form, "Positionlist"), positionlisttype())(1).positionValue = "0")
+        Harness.Invoke(form, "position_lst_output", list, "現物売り")
+        Assert.StartsWith("9432,", File.ReadAllLines(list).Last())
+    End Sub
+
     <Theory, InlineData(1), InlineData(2), InlineData(3), InlineData(4)>
     Public Sub HoldingOpensThePanelAndItsSellIsPlaced(ByVal companyId As Integer)
         LogIn(companyId)
