@@ -551,8 +551,8 @@ Partial Friend Class deal_Form
 
         ' No position covers the order, so the order is split. With [1] 5, [2] 3 and an order of
         ' 8, this returns 2, OrderValue becomes 3 and PaymentRemainValue becomes 5. With no
-        ' positions on the page it returns 1 and OrderValue becomes 9999999.
-        If i = 0 Then
+        ' positions on the page it returns 0 and OrderValue is left as it is.
+        If i = 0 And l2 <> 9999999 Then
 
             ' This function only ever sets it to True and never clears it.
             PaymentDivision = True

@@ -157,6 +157,15 @@ Public Class RepayTests
     End Sub
 
     <Fact>
+    Public Sub RakutenFuturesRepayPageWithoutPositionsSplitsNothing()
+        LogIn(1)
+        Dim args As Object() = {"<html><body>エラーが発生しました。</body></html>", "3"}
+        Assert.Equal(0, Harness.Invoke(form, "fncGetRepaymentNo", args))
+        Assert.Equal("3", args(1))
+        Assert.False(Harness.Field(form, "PaymentDivision"))
+    End Sub
+
+    <Fact>
     Public Sub MatsuiRepayWithoutAQuantityIsRefused()
         LogIn(2)
         Holdings(0, 1)
