@@ -377,7 +377,8 @@ Partial Friend Class deal_Form
                     Else
                         If dateid = 5 Then
                             ToDate = Today
-                            FromDate = Me.DateTimePicker1.Value
+                            ' The picked day at midnight, as ToDate, so the day loop reaches today.
+                            FromDate = Me.DateTimePicker1.Value.Date
 
                             If FromDate > Today Then
                                 FromDate = Today

@@ -99,6 +99,24 @@ Public Class EvaluationTests
     End Sub
 
     <Fact>
+    Public Sub PresetFromADayRunsToToday()
+        Dim form = Session.Open(1)
+        Try
+            ' The picker holds a time of day, as after the user picks a date.
+            Ui.Run(Sub() form.DateTimePicker1.Value = Today.AddDays(-3).AddHours(14))
+            Harness.HoldKeys(Keys.Control Or Keys.Alt)
+            Ui.Reply("5")
+            Harness.MouseDown(form.evaluation_Command, MouseButtons.Right)
+            Harness.HoldKeys(Keys.None)
+            Ui.TakeDialogs()
+            Dim lastDay = If(Today.DayOfWeek = DayOfWeek.Sunday, Today.AddDays(-1), Today)
+            Assert.Equal(lastDay.ToString("yyyy/MM/dd"), File.ReadAllLines(Path.Combine(AppFolder, "Evaluation", "evaluation_day.txt")).Last())
+        Finally
+            Harness.Close(form)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub InputAnalysisReadsASavedPositionPage()
         Dim page = Path.Combine(AppFolder, "Data", "ft_position.html")
         Dim form = Session.Open(1)
