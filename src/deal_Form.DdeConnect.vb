@@ -185,7 +185,11 @@ Partial Friend Class deal_Form
                             NewDdeClient2 = New NDde.Client.DdeClient("RSS", "USD/JPY.R", Me)
                         End If
 
-                        NewDdeClient2.Connect()
+                        ' Without the exchange-rate server the stock's own feed still starts.
+                        Try
+                            NewDdeClient2.Connect()
+                        Catch ex As Exception
+                        End Try
                     Else
                     End If
                 Else
@@ -200,7 +204,11 @@ Partial Friend Class deal_Form
                             PositionDdeClient2 = New NDde.Client.DdeClient("RSS", "USD/JPY.R", Me)
                         End If
 
-                        PositionDdeClient2.Connect()
+                        ' Without the exchange-rate server the stock's own feed still starts.
+                        Try
+                            PositionDdeClient2.Connect()
+                        Catch ex As Exception
+                        End Try
                     Else
                     End If
                 End If

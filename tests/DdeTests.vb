@@ -77,6 +77,25 @@ Public Class DdeTests
     End Sub
 
     <Fact>
+    Public Sub BoardShowsTheStockWhenTheSecondInstrumentsServerIsAbsent()
+        Dim form = OpenWithIssue(False)
+        Try
+            File.WriteAllLines(DdeData.QuoteFile, File.ReadAllLines(DdeData.QuoteFile).Where(Function(l) Not l.StartsWith("RSS" & vbTab & "USD/JPY.R")))
+            Harness.PassAdministrator(form)
+            Harness.HoldKeys(Keys.Control Or Keys.Shift)
+            Ui.Reply(DialogResult.Yes)
+            Harness.MouseDown(form.dde_Command, MouseButtons.Right)
+            Harness.HoldKeys(Keys.None)
+            Ui.TakeDialogs()
+            Dde(form, form.dde_Command, DialogResult.Yes)
+            Assert.Equal("4,050", Box(form, "_kakaku_Text_3"))
+        Finally
+            Harness.Close(form)
+            DdeData.Remove()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub SecondInstrumentFromMt4UsesTheSymbolTheAdministratorSets()
         Dim form = OpenWithIssue(False)
         Try
