@@ -451,9 +451,9 @@ Partial Friend Class deal_Form
 		sendparm = sendparm & "&Qty=" & fncchardel(orderValue2_Text.Text, ",")
 		sendparm = sendparm & "&FrontOrderType=40&wSashineViewModel.BeforeTriggerHitPrice=" & fncchardel(marketOrderPrice2_Text.Text, ",")
 		sendparm = sendparm & "&wSashineViewModel.TriggerPrice=" & fncchardel(wmarketOrderPrice2_Text.Text, ",")
-		' The two prices are compared exactly as fncchardel returns them. Equal prices fall to
-		' UnderOrOver=1.
-		If fncchardel(marketOrderPrice2_Text.Text, ",") < fncchardel(wmarketOrderPrice2_Text.Text, ",") Then
+		' Val compares the comma-stripped prices as numbers, as the new order does. Equal prices
+		' fall to UnderOrOver=1.
+		If Val(fncchardel(marketOrderPrice2_Text.Text, ",")) < Val(fncchardel(wmarketOrderPrice2_Text.Text, ",")) Then
 			sendparm = sendparm & "&wSashineViewModel.UnderOrOver=2"
 		Else
 			sendparm = sendparm & "&wSashineViewModel.UnderOrOver=1"

@@ -157,6 +157,17 @@ Public Class RepayTests
     End Sub
 
     <Fact>
+    Public Sub KabuComFuturesWLimitRepayComparesThePricesAsNumbers()
+        LogIn(4)
+        Ui.Run(Sub()
+                   form.marketOrderPrice2_Text.Text = "9,500"
+                   form.wmarketOrderPrice2_Text.Text = "10,500"
+               End Sub)
+        Harness.Invoke(form, "subPositionOderFormSendParm4fw", "")
+        Assert.Contains("&wSashineViewModel.UnderOrOver=2&", CStr(Harness.Field(form, "sendparm")))
+    End Sub
+
+    <Fact>
     Public Sub RakutenFuturesRepayPageWithoutPositionsSplitsNothing()
         LogIn(1)
         Dim args As Object() = {"<html><body>エラーが発生しました。</body></html>", "3"}
