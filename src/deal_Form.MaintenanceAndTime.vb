@@ -658,8 +658,8 @@ Partial Friend Class deal_Form
 
             ' DNS名前解決する
             Dim ih As IPHostEntry = Dns.GetHostEntry(hostBox.Text)
-            ' Only the first resolved address is used, and the socket is IPv4.
-            Dim ia As IPAddress = ih.AddressList(0)
+            ' The socket is IPv4, so the first resolved IPv4 address is used.
+            Dim ia As IPAddress = Array.Find(ih.AddressList, Function(a) a.AddressFamily = AddressFamily.InterNetwork)
             Dim port As Integer = 123
             Dim ep As EndPoint = New IPEndPoint(ia, port)
 
