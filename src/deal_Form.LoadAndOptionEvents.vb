@@ -586,6 +586,11 @@ Partial Friend Class deal_Form
                 Mail_Receive_TextBox.Text = GetSetting("DRAVATIX", "Addin", "CalvaFenMailReceive", "")
                 Mail_Login_TextBox.Text = GetSetting("DRAVATIX", "Addin", "CalvaFenMailLogin", "")
                 Mail_Pass_TextBox.Text = GetSetting("DRAVATIX", "Addin", "CalvaFenMailPass", "")
+                ' Saved encrypted (DPAPI, Base64); a password saved before that is read as it stands.
+                Try
+                    Mail_Pass_TextBox.Text = System.Text.Encoding.UTF8.GetString(System.Security.Cryptography.ProtectedData.Unprotect(Convert.FromBase64String(Mail_Pass_TextBox.Text), Nothing, System.Security.Cryptography.DataProtectionScope.CurrentUser))
+                Catch ex As Exception
+                End Try
             Case 6
                 NTPhostid = GetSetting("DRAVATIX", "Addin", "CalvaFenNTPhostid", "8")
                 NTPInterval = GetSetting("DRAVATIX", "Addin", "CalvaFenNTPInterval", "120")

@@ -338,7 +338,8 @@ Partial Friend Class deal_Form
                 SaveSetting("DRAVATIX", "Addin", "CalvaFenMailReceive", CStr(Mail_Receive_TextBox.Text))
 
                 SaveSetting("DRAVATIX", "Addin", "CalvaFenMailLogin", CStr(Mail_Login_TextBox.Text))
-                SaveSetting("DRAVATIX", "Addin", "CalvaFenMailPass", CStr(Mail_Pass_TextBox.Text))
+                ' The password is kept encrypted for this Windows user (DPAPI), as Base64.
+                SaveSetting("DRAVATIX", "Addin", "CalvaFenMailPass", Convert.ToBase64String(System.Security.Cryptography.ProtectedData.Protect(System.Text.Encoding.UTF8.GetBytes(Mail_Pass_TextBox.Text), Nothing, System.Security.Cryptography.DataProtectionScope.CurrentUser)))
             Case 6
                 SaveSetting("DRAVATIX", "Addin", "CalvaFenNTPhostid", CStr(hostBox.SelectedIndex))
                 SaveSetting("DRAVATIX", "Addin", "CalvaFenNTPInterval", CStr(NTPInterval))

@@ -56,6 +56,22 @@ Public Class MailTests
     End Sub
 
     <Fact>
+    Public Sub MailPasswordIsSavedEncryptedAndReadBack()
+        Dim form = OpenWithMail("localhost", MailSink.Port())
+        Ui.Run(Sub() form.Close())
+        Harness.Close(form)
+        Dim saved = GetSetting("DRAVATIX", "Addin", "CalvaFenMailPass", "")
+        Assert.NotEqual("", saved)
+        Assert.DoesNotContain("mailpass", saved)
+        form = Harness.Open(keepSettings:=True)
+        Try
+            Assert.Equal("mailpass", Ui.Run(Function() form.Mail_Pass_TextBox.Text))
+        Finally
+            Harness.Close(form)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub MailToAServerThatDoesNotAnswerIsLoggedAsTheProgramsError()
         Dim closed As New TcpListener(Net.IPAddress.Loopback, 0)
         closed.Start()
