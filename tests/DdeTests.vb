@@ -24,16 +24,6 @@ Public Class DdeTests
         Assert.Single(Ui.TakeDialogs())
     End Sub
 
-    ''' <summary>The administrator's Ctrl+Shift right click on ＤＤＥ, answered yes: the second instrument is on.</summary>
-    Private Sub SecondInstrumentOn(ByVal form As deal_Form)
-        Harness.PassAdministrator(form)
-        Harness.HoldKeys(Keys.Control Or Keys.Shift)
-        Ui.Reply(DialogResult.Yes)
-        Harness.MouseDown(form.dde_Command, MouseButtons.Right)
-        Harness.HoldKeys(Keys.None)
-        Ui.TakeDialogs()
-    End Sub
-
     <Theory, InlineData(False), InlineData(True)>
     Public Sub BoardFollowsTheQuotesUntilStopped(ByVal repay As Boolean)
         Dim form = OpenWithIssue(repay)
@@ -67,7 +57,7 @@ Public Class DdeTests
     Public Sub SecondInstrumentIsTheDollarFromRss()
         Dim form = OpenWithIssue(False)
         Try
-            SecondInstrumentOn(form)
+            Harness.AdministratorCtrlShiftRightClick(form, form.dde_Command)
             Dde(form, form.dde_Command, DialogResult.Yes)
             DdeData.SetValue("RSS", "USD/JPY.R", "買気配値", "151.3")
             Assert.True(Ui.WaitFor(Function() Box(form, "_uri_Text_8") = "151.300"))
@@ -86,7 +76,7 @@ Public Class DdeTests
         Dim form = OpenWithIssue(False)
         Try
             File.WriteAllLines(DdeData.QuoteFile, File.ReadAllLines(DdeData.QuoteFile).Where(Function(l) Not l.StartsWith("RSS" & vbTab & "USD/JPY.R")))
-            SecondInstrumentOn(form)
+            Harness.AdministratorCtrlShiftRightClick(form, form.dde_Command)
             Dde(form, form.dde_Command, DialogResult.Yes)
             Assert.Equal("4,050", Box(form, "_kakaku_Text_3"))
         Finally

@@ -41,6 +41,16 @@ Module Harness
                End Sub)
     End Sub
 
+    ''' <summary>The administrator's Ctrl+Shift right click on a control, its question answered yes.</summary>
+    Public Sub AdministratorCtrlShiftRightClick(ByVal form As deal_Form, ByVal control As Control)
+        PassAdministrator(form)
+        HoldKeys(Keys.Control Or Keys.Shift)
+        Ui.Reply(DialogResult.Yes)
+        MouseDown(control, MouseButtons.Right)
+        HoldKeys(Keys.None)
+        Ui.TakeDialogs()
+    End Sub
+
     Public Function Field(ByVal form As Object, ByVal name As String) As Object
         Return Ui.Run(Function() FieldInfo(form, name).GetValue(form))
     End Function

@@ -21,12 +21,7 @@ Module Signals
     ''' </summary>
     Public Function TickDataLoggedIn() As deal_Form
         Dim form = Session.Open(1)
-        Harness.PassAdministrator(form)
-        Harness.HoldKeys(Keys.Control Or Keys.Shift)
-        Ui.Reply(DialogResult.Yes)
-        Harness.MouseDown(form.login_Command, MouseButtons.Right)
-        Harness.HoldKeys(Keys.None)
-        Ui.TakeDialogs()
+        Harness.AdministratorCtrlShiftRightClick(form, form.login_Command)
         Return form
     End Function
 
